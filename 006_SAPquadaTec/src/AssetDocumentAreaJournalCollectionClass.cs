@@ -1,0 +1,50 @@
+namespace SAPquadaTec
+{
+
+
+	   [System.Runtime.InteropServices.ComImportAttribute()]
+			[System.Runtime.InteropServices.GuidAttribute("90B64345-88CB-4D28-A9E1-FAD7EAB5FD56")]
+        [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
+        [System.Runtime.InteropServices.TypeLibTypeAttribute(
+            System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)]
+        [System.Reflection.DefaultMemberAttribute("Item")]
+    public class AssetDocumentAreaJournalCollectionClass : 
+                SAPquadaTec.IAssetDocumentAreaJournalCollection,
+				 SAPquadaTec.AssetDocumentAreaJournalCollection,
+				 System.Collections.IEnumerable
+    {
+
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.InteropServices.DispIdAttribute(-4)]
+        [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.CustomMarshaler, MarshalTypeRef=typeof(System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler))]
+        [System.Runtime.InteropServices.TypeLibFuncAttribute(
+            System.Runtime.InteropServices.TypeLibFuncFlags.FRestricted)]
+        public virtual extern System.Collections.IEnumerator GetEnumerator();
+
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.InteropServices.DispIdAttribute(0)]
+        [return: System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.Interface)]
+        public virtual extern SAPquadaTec.AssetDocumentAreaJournal Item([System.Runtime.InteropServices.In(), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Struct)] object vtIndex);
+
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [System.Runtime.InteropServices.DispIdAttribute(2)]
+        [return: System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.Interface)]
+        public virtual extern SAPquadaTec.AssetDocumentAreaJournal Add();
+
+		[System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+		[System.Runtime.InteropServices.DispIdAttribute(3)]
+		public virtual extern void ToXMLFile([System.Runtime.InteropServices.In, System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)] string bstrFileName);
+
+		[System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+		[System.Runtime.InteropServices.DispIdAttribute(4)]
+		[return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
+		public virtual extern string ToXMLString();
+
+		[System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+		[System.Runtime.InteropServices.DispIdAttribute(5)]
+		[return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)]
+		public virtual extern string GetXMLSchema();
+
+	}
+
+}

@@ -1,0 +1,21 @@
+namespace SAPquadaTec
+{
+	using System;
+	using System.Runtime.InteropServices;
+
+	[TypeLibType((System.Int16)2)]
+	[Guid("0C9CE0A9-AA16-4C81-A474-9D960E735AA5")]
+	[ClassInterface((System.Int16)0)]
+	[ComImport]
+    public class BPBankAccountsClass : IBPBankAccounts, BPBankAccounts
+	{
+        [DispId(22)]
+        public virtual extern void SetCurrentLine(int LineNum);
+
+        [DispId(23)]
+        public virtual extern void Add();
+
+        [DispId(33)]
+        public virtual extern void Delete();
+    }
+}

@@ -1,0 +1,29 @@
+namespace SAPquadaTec
+{
+	using System;
+	using System.Runtime.InteropServices;
+
+	[TypeLibType((System.Int16)2)]
+	[Guid("BACE2904-08D9-41F7-A963-FA3E550D9BF9")]
+	[ClassInterface((System.Int16)0)]
+	[ComImport]
+    public class BankChargesAllocationCodeParamsClass : IBankChargesAllocationCodeParams, BankChargesAllocationCodeParams
+	{
+        [DispId(1)]
+        public virtual extern void ToXMLFile([In][MarshalAs(UnmanagedType.BStr)]string bstrFileName);
+
+        [DispId(2)]
+        [return: MarshalAs(UnmanagedType.BStr)]
+        public virtual extern string ToXMLString();
+
+        [DispId(3)]
+        [return: MarshalAs(UnmanagedType.BStr)]
+        public virtual extern string GetXMLSchema();
+
+        [DispId(4)]
+        public virtual extern void FromXMLFile([In][MarshalAs(UnmanagedType.BStr)]string bstrFileName);
+
+        [DispId(5)]
+        public virtual extern void FromXMLString([In][MarshalAs(UnmanagedType.BStr)]string bstrXML);
+    }
+}

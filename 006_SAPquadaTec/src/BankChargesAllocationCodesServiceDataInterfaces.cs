@@ -1,0 +1,13 @@
+namespace SAPquadaTec
+{
+	using System;
+	using System.Runtime.InteropServices;
+	
+	[Guid("EE45CFCD-9930-41C0-9C2B-46115E50B8FC")]
+	public enum BankChargesAllocationCodesServiceDataInterfaces
+	{
+		bcacsBankChargesAllocationCode = 0,
+		bcacsBankChargesAllocationCodesParams = 1,
+		bcacsBankChargesAllocationCodeParams = 2,
+	}
+}

@@ -1,0 +1,27 @@
+namespace SAPquadaTec {
+    using System.Runtime.InteropServices;
+    
+    
+    [ComImportAttribute()]
+    [global::System.Runtime.InteropServices.TypeLibTypeAttribute(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable)]
+    [global::System.Runtime.InteropServices.GuidAttribute("ED62652D-EBC9-4CE8-8312-BA931EC0BB1A")]
+    public interface IPM_DocAttachement {
+        
+        [DispIdAttribute(1)]
+        void ToXMLFile([In] [MarshalAs(UnmanagedType.BStr)] string bstrFileName);
+        
+        [DispIdAttribute(2)]
+        [return: MarshalAs(UnmanagedType.BStr)]
+        string ToXMLString();
+        
+        [DispIdAttribute(3)]
+        [return: MarshalAs(UnmanagedType.BStr)]
+        string GetXMLSchema();
+        
+        [DispIdAttribute(4)]
+        void FromXMLFile([In] [MarshalAs(UnmanagedType.BStr)] string bstrFileName);
+        
+        [DispIdAttribute(5)]
+        void FromXMLString([In] [MarshalAs(UnmanagedType.BStr)] string bstrXML);
+    }
+}

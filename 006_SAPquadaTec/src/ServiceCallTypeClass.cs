@@ -1,0 +1,38 @@
+using System;
+using System.Diagnostics.CodeAnalysis;
+using System.Xml.Serialization;
+using System.Xml.Schema;
+using System.Runtime.CompilerServices;
+using System.Runtime.InteropServices;
+
+namespace SAPquadaTec
+{
+	[TypeLibType((short)2)]
+	[ClassInterface(ClassInterfaceType.None)]
+	[Guid("A59ECD2A-FD2C-47A5-8D59-BD3410E5E408")]
+	[ComImport]
+	public class ServiceCallTypeClass : IServiceCallType, ServiceCallType
+	{
+		[DispId(1)]
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		public virtual extern void ToXMLFile([In][MarshalAs(UnmanagedType.BStr)] string bstrFileName);
+
+		[DispId(2)]
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[return: MarshalAs(UnmanagedType.BStr)]
+		public virtual extern string ToXMLString();
+
+		[DispId(3)]
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[return: MarshalAs(UnmanagedType.BStr)]
+		public virtual extern string GetXMLSchema();
+
+		[DispId(4)]
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		public virtual extern void FromXMLFile([In][MarshalAs(UnmanagedType.BStr)] string bstrFileName);
+
+		[DispId(5)]
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		public virtual extern void FromXMLString([In][MarshalAs(UnmanagedType.BStr)] string bstrXML);
+	}
+}

@@ -1,0 +1,12 @@
+namespace SAPquadaTec
+{
+	using System;
+	using System.Runtime.InteropServices;
+
+	[Guid("86AFB9EE-C544-43D3-9EF4-A778B065C038")]
+	public enum SortOrderEnum
+	{
+		soAscending = 0,
+		soDescending = 1
+	}
+}

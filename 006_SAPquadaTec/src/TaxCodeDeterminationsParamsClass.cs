@@ -1,0 +1,44 @@
+using System;
+using System.Reflection;
+using System.Runtime.CompilerServices;
+using System.Runtime.InteropServices;
+namespace SAPquadaTec {
+
+	[ComImport]
+	[Guid("FC78A30F-5B21-4311-B9C3-7C684E870590")]
+	[DefaultMember("Item")]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
+	[ClassInterface(ClassInterfaceType.None)]
+	public class TaxCodeDeterminationsParamsClass : ITaxCodeDeterminationsParams, TaxCodeDeterminationsParams, System.Collections.IEnumerable {
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[DispId(-4)]
+		[TypeLibFunc(TypeLibFuncFlags.FRestricted)]
+		[return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType = "System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
+		public virtual extern System.Collections.IEnumerator GetEnumerator();
+
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[DispId(0)]
+		[return: MarshalAs(UnmanagedType.Interface)]
+		public virtual extern SAPquadaTec.TaxCodeDeterminationParams Item([In, MarshalAs(UnmanagedType.Struct)] object vtIndex);
+
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[DispId(2)]
+		[return: MarshalAs(UnmanagedType.Interface)]
+		public virtual extern SAPquadaTec.TaxCodeDeterminationParams Add();
+
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[DispId(3)]
+		public virtual extern void ToXMLFile([In, MarshalAs(UnmanagedType.BStr)] string bstrFileName);
+
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[DispId(4)]
+		[return: MarshalAs(UnmanagedType.BStr)]
+		public virtual extern String ToXMLString();
+
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[DispId(5)]
+		[return: MarshalAs(UnmanagedType.BStr)]
+		public virtual extern String GetXMLSchema();
+
+	}
+}
