@@ -378,7 +378,7 @@ Public Class ADONETTools
 			' connection errors included, gives False.
 			lRs.Open("SELECT * FROM " & ltableName & " WHERE 1=2", pADONETcn)
 			lRs.Close()
-			System.Runtime.InteropServices.Marshal.ReleaseComObject(lRs)
+			If System.Runtime.InteropServices.Marshal.IsComObject(lRs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(lRs)
 			lRs = Nothing
 			Return True
 		Catch ex As Exception
@@ -675,7 +675,7 @@ Err_CopieToADONET:
 		End SyncLock
 	End Sub
 	Public Shared Sub Background_Execute(ByRef ADOdestination As ADODB.Connection, ReqSql As String)
-		Proc_Background_Execute(ADOdestination, ReqSql)
+		Proc_Background_Execute(CObj(ADOdestination), ReqSql)
 	End Sub
 
 

@@ -449,7 +449,7 @@ Public Class ADOTools
                 If Not sTable.StartsWith("[") AndAlso Not sTable.StartsWith("""") Then sTable = "[" & sTable & "]"
                 Tb.Open("SELECT * FROM " & sTable & " WHERE 1=2", pADOcn)
                 Tb.Close()
-                Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
+                If Runtime.InteropServices.Marshal.IsComObject(Tb) Then Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
                 Tb = Nothing
                 Return True
             Catch ex As Exception
@@ -488,7 +488,7 @@ Public Class ADOTools
                     If Not sTable.StartsWith("[") AndAlso Not sTable.StartsWith("""") Then sTable = """" & sTable & """"
                     Tb.Open("SELECT * FROM " & sTable & " WHERE 1=2", pADOcn)
                     Tb.Close()
-                    Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
+                    If Runtime.InteropServices.Marshal.IsComObject(Tb) Then Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
                     Tb = Nothing
                     Return True
                 Catch ex2 As Exception
@@ -1544,7 +1544,7 @@ Public Class ADOTools
             GetSelect = Tb.Fields(0).Value
         End If
         ' Releases the COM recordset at once instead of waiting for garbage collection.
-        Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
+        If Runtime.InteropServices.Marshal.IsComObject(Tb) Then Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
         Tb = Nothing
     End Function
 
@@ -1563,7 +1563,7 @@ Public Class ADOTools
             GetSelectToCollection.Add(Tb.Fields(0).Value)
             Tb.MoveNext()
         Loop
-        Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
+        If Runtime.InteropServices.Marshal.IsComObject(Tb) Then Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
         Tb = Nothing
     End Function
 
@@ -2617,7 +2617,7 @@ Err_:
             If Background_Execute_Return = enBackground_Execute_Return.Failed Then Throw New Exception(ADOTools.LastErrorString & vbCrLf & "LastInsert : " & memoExecute) 'Dans ce cas, erreur d'Update/Insert
 
             Tb.Close()
-            Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
+            If Runtime.InteropServices.Marshal.IsComObject(Tb) Then Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
             ' LastErrorString is shared by all callers. A background failure recorded since the
             ' reset before the row loop aborts this run even if another caller caused it.
             If LastErrorString <> "" Then Throw New Exception(ADOTools.LastErrorString & vbCrLf & "LastInsert : " & memoExecute) 'Dans ce cas, erreur d'Update/Insert
@@ -3152,7 +3152,7 @@ Err_:
             Tb.MoveNext()
         Loop
         Tb.Close()
-        Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
+        If Runtime.InteropServices.Marshal.IsComObject(Tb) Then Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
         ' The previous text is restored only when it is still in the list.
         If pTryKeepVal AndAlso pComboBox.Items.Contains(OldVal) Then pComboBox.Text = OldVal
 

@@ -1,0 +1,16 @@
+''' <summary>Bases des tests : un fichier SQLite de société neuf, et la MariaDB locale lancée par .ci/mariadb.</summary>
+Public Module TestDb
+    Public ReadOnly OdbcCnx As String = If(Environment.GetEnvironmentVariable("OBSATIX_TEST_ODBC"),
+        "DRIVER={MariaDB Unicode};SERVER=127.0.0.1;PORT=33306;UID=root;PWD=;DATABASE=obsatix")
+
+    ''' <summary>Crée une base de société vide et rend sa chaîne de connexion SQL Server.</summary>
+    Public Function NewCompanyCnx(pNom As String) As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "b1apl-tests")
+        Directory.CreateDirectory(dir)
+        Environment.SetEnvironmentVariable("SAPQUADATEC_DATA", dir)
+        Dim file As String = Path.Combine(dir, pNom & ".sqlite")
+        IO.File.Delete(file)
+        IO.File.WriteAllBytes(file, New Byte() {})
+        Return "Provider=SQLNCLI11;Data Source=.;Initial Catalog=" & pNom
+    End Function
+End Module
