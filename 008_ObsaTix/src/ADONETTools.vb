@@ -120,9 +120,9 @@ Public Class ADONETTools
 				If Not String.IsNullOrEmpty(lDBName) Then
 					lCnxStr = (lCnxStr & ";" & lCatalogue).Replace("$[DB]", lDBName)
 				End If
-				' With Windows authentication the SQL Server templates hold no login placeholders,
-				' so no replacement is needed.
-				If pAuthWin = False Then lCnxStr = lCnxStr.Replace("$[Login]", pLogin).Replace("$[Password]", pPassword)
+				' With Windows authentication the SQL Server templates hold no login placeholders; the
+				' HANA one always does.
+				lCnxStr = lCnxStr.Replace("$[Login]", pLogin).Replace("$[Password]", pPassword)
 				Return lCnxStr
 
 			Case Else
@@ -409,7 +409,7 @@ Public Class ADONETTools
 			Case en_DataServerTypes.HANADB
 				lRs.Open("SELECT 1 FROM ""SYS"".""PROCEDURES"" WHERE ""SCHEMA_NAME"" = '" & Objets.StrClean(pDataBaseName) & "' AND ""PROCEDURE_NAME"" = '" & Objets.StrClean(pProcedureName) & "'", pADOCn)
 			Case en_DataServerTypes.MySQL
-				lRs.Open("SELECT 1 FROM `information_schema`.`PARAMETERS` WHERE `ROUTINE_TYPE` = 'PROCEDURE' AND `SPECIFIC_SCHEMA` = '" & Objets.StrClean(pDataBaseName) & "' AND `SPECIFIC_NAME` = '" & Objets.StrClean(pProcedureName) & "'", pADOCn)
+				lRs.Open("SELECT 1 FROM `information_schema`.`ROUTINES` WHERE `ROUTINE_TYPE` = 'PROCEDURE' AND `ROUTINE_SCHEMA` = '" & Objets.StrClean(pDataBaseName) & "' AND `SPECIFIC_NAME` = '" & Objets.StrClean(pProcedureName) & "'", pADOCn)
 			Case Else
 				lRs.Open("SELECT 1 FROM """ & Objets.StrClean(pDataBaseName) & """.""sys"".""procedures"" WHERE ""name"" = '" & Objets.StrClean(pProcedureName) & "'", pADOCn)
 		End Select
@@ -422,7 +422,7 @@ Public Class ADONETTools
 			Case en_DataServerTypes.HANADB
 				lRs.Open("SELECT 1 FROM ""SYS"".""FUNCTIONS"" WHERE ""SCHEMA_NAME"" = '" & Objets.StrClean(pDataBaseName) & "' AND ""FUNCTION_NAME"" = '" & Objets.StrClean(pFunctionName) & "'", pADOCn)
 			Case en_DataServerTypes.MySQL
-				lRs.Open("SELECT 1 FROM `information_schema`.`ROUTINES` WHERE `ROUTINE_TYPE` = 'FUNCTION' AND `SPECIFIC_SCHEMA` = '" & Objets.StrClean(pDataBaseName) & "' AND `SPECIFIC_NAME` = '" & Objets.StrClean(pFunctionName) & "'", pADOCn)
+				lRs.Open("SELECT 1 FROM `information_schema`.`ROUTINES` WHERE `ROUTINE_TYPE` = 'FUNCTION' AND `ROUTINE_SCHEMA` = '" & Objets.StrClean(pDataBaseName) & "' AND `SPECIFIC_NAME` = '" & Objets.StrClean(pFunctionName) & "'", pADOCn)
 			Case Else
 				' Covers scalar, inline and multi-statement table-valued functions and their CLR
 				' forms.
@@ -519,7 +519,9 @@ Public Class ADONETTools
 						Else
 							lSQLTMP &= ", " & lNomChamp.Trim & " "
 						End If
-						lSQLTMP &= " " & lRs.Fields(lIndex).Type
+						' Longueur (texte) ou précision (décimal) reprise du schéma de la source
+						Dim lSch As DataRow = lRs.DataReader.GetSchemaTable.Rows(lIndex), lTyp As String = lRs.Fields(lIndex).Type.ToUpper
+						lSQLTMP &= " " & lRs.Fields(lIndex).Type & If(lTyp.Contains("CHAR"), "(" & Objets.Min(lSch("ColumnSize"), 8000) & ")", If(lTyp = "DECIMAL" OrElse lTyp = "NUMERIC", "(" & lSch("NumericPrecision") & "," & lSch("NumericScale") & ")", ""))
 					End If
 				Next lIndex
 				' Mid from position 2 drops the leading comma before the first column definition.
@@ -541,7 +543,7 @@ Public Class ADONETTools
 			lSB.Remove(0, lSB.Length)
 			lSB.Append(") VALUES (")
 			For lIndex = 0 To lNbChamps
-				If Not lRs.Fields(lIndex).Type = 128 And Not lRs.Fields(lIndex).Type = 204 Then
+				If Not lRs.Fields(lIndex).Type.ToUpper.Contains("BINARY") Then ' binaires non copiés
 					lNomChamp = Objets.CleanNomChamp(lRs.Fields(lIndex).Name)
 					lValeur = lRs.Fields(lIndex).Value
 					If lNomChamp.Length > 0 Then
@@ -555,7 +557,7 @@ Public Class ADONETTools
 								lSQL &= lNomChamp.Trim & ", "
 							End If
 						End If
-						lTypeChamp = lRs.Fields(lIndex).Type
+						lTypeChamp = lRs.Fields(lIndex).Type.ToUpper ' les pilotes donnent les noms en minuscules ou majuscules
 						If lTypeChamp.Contains("CHAR") Then
 							If IsDBNull(lValeur) Then
 								lSB.Append("'',")
@@ -575,8 +577,7 @@ Public Class ADONETTools
 									lSB.Append(Format$(lValeur, "MM/dd/yyyy"))
 									lSB.Append("#,")
 								Else
-									lSB.Append(Format$(lValeur, "dd/MM/yyyy"))
-									lSB.Append(",")
+									lSB.Append("'" & CDate(lValeur).ToString("s") & "',") ' ISO 8601, entre quotes
 								End If
 							End If
 						Else
@@ -646,8 +647,9 @@ Err_CopieToADONET:
 		Dim lDT As DataTable
 		lDT = New DataTable()
 		If Not pTableName = "" Then lDT.TableName = pTableName
-		' Load reads the data reader through to its end.
-		lDT.Load(pTb.DataReader)
+		' Open a déjà lu la première ligne du lecteur : la commande est relancée pour tout charger.
+		pTb.Close()
+		lDT.Load(pTb.Command.ExecuteReader())
 		Return lDT
 	End Function
 	'Background_Execute
@@ -763,7 +765,7 @@ Err_CopieToADONET:
 			' value, so the first value fixes the type. Strings default to size 255.
 			If Not _Command.Parameters.Contains(pParamName) Then
 				If pForceParamType = Nothing Then
-					Select Case pParamValue.GetType
+					Select Case If(pParamValue, "").GetType ' Nothing : texte
 						Case GetType(Date)
 							_Command.Parameters.Add(pParamName, Odbc.OdbcType.DateTime)
 						Case GetType(String)
@@ -777,9 +779,8 @@ Err_CopieToADONET:
 					_Command.Parameters.Add(pParamName, pForceParamType, pForceParamSize)
 				End If
 			End If
-			' Under late binding, 0, "" and the default Date also compare equal to Nothing, so
-			' they are sent as DBNull.
-			If pParamValue = Nothing Then
+			' Nothing, DBNull and the default Date are sent as DBNull; 0 and "" are kept.
+			If pParamValue Is Nothing OrElse IsDBNull(pParamValue) OrElse (TypeOf pParamValue Is Date AndAlso CDate(pParamValue) = Date.MinValue) Then
 				_Command.Parameters(pParamName).Value = DBNull.Value
 			Else
 				_Command.Parameters(pParamName).Value = pParamValue

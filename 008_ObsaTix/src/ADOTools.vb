@@ -166,11 +166,8 @@ Public Class ADOTools
         End If
 
 
-        'Authentification
-        If Not pAuthWin Then
-            ' Login and password placeholders are replaced only with SQL authentication.
-            sCnxString = sCnxString.Replace("$[Login]", pLogin).Replace("$[Password]", pPassword)
-        End If
+        'Authentification : le modèle HANA garde UID/PWD même en authentification Windows
+        sCnxString = sCnxString.Replace("$[Login]", pLogin).Replace("$[Password]", pPassword)
 
         Return sCnxString
 
@@ -265,11 +262,11 @@ Public Class ADOTools
 
 
         Tb = New ADODB.Recordset
-        ' ACCESS and every MSSQL variant share GETDATE. A NULL value makes CDate throw.
+        ' Every MSSQL variant uses GETDATE, ACCESS and MySQL NOW(). A NULL value makes CDate throw.
         Select Case pServerType
             Case en_DataServerTypes.HANADB
                 Tb.Open("SELECT NOW() FROM DUMMY", pADOcn)
-            Case en_DataServerTypes.MySQL
+            Case en_DataServerTypes.MySQL, en_DataServerTypes.ACCESS
                 Tb.Open("SELECT NOW()", pADOcn)
             Case Else
                 Tb.Open("SELECT GETDATE()", pADOcn)
@@ -617,8 +614,8 @@ Public Class ADOTools
         End Select
 
         ' The column must exist. With no row, reading Fields(0) at EOF raises an error. The HANA
-        ' and MySQL queries return 1 or 0 through CASE.
-        bResult = Tb.Fields(0).Value = 1
+        ' and MySQL queries return 1 or 0 through CASE, MSSQL a bit (Boolean).
+        bResult = CBool(Tb.Fields(0).Value)
         Tb.Close()
 
         Return bResult
@@ -655,7 +652,8 @@ Public Class ADOTools
                 End If
         End Select
 
-        iResult = Tb.Fields(0).Value
+        ' Plafonné à Integer.MaxValue (LONGTEXT MySQL : 4294967295)
+        iResult = CInt(Math.Min(CDbl(Tb.Fields(0).Value), Integer.MaxValue))
         Tb.Close()
 
         Return iResult
@@ -730,7 +728,7 @@ Public Class ADOTools
             Case en_DataServerTypes.HANADB
                 Tb.Open("SELECT 1 FROM ""SYS"".""PROCEDURES"" WHERE ""SCHEMA_NAME"" = '" & Objets.StrClean(pDataBaseName, False) & "' AND ""PROCEDURE_NAME"" = '" & Objets.StrClean(pProcedureName, False) & "'", pADOCn)
             Case en_DataServerTypes.MySQL
-                Tb.Open("SELECT 1 FROM `information_schema`.`PARAMETERS` WHERE `ROUTINE_TYPE` = 'PROCEDURE' AND `SPECIFIC_SCHEMA` = '" & Objets.StrClean(pDataBaseName, False) & "' AND `SPECIFIC_NAME` = '" & Objets.StrClean(pProcedureName, False) & "'", pADOCn)
+                Tb.Open("SELECT 1 FROM `information_schema`.`ROUTINES` WHERE `ROUTINE_TYPE` = 'PROCEDURE' AND `ROUTINE_SCHEMA` = '" & Objets.StrClean(pDataBaseName, False) & "' AND `SPECIFIC_NAME` = '" & Objets.StrClean(pProcedureName, False) & "'", pADOCn)
             Case Else
                 Tb.Open("SELECT 1 FROM """ & Objets.StrClean(pDataBaseName, False) & """.""sys"".""procedures"" WHERE ""name"" = '" & Objets.StrClean(pProcedureName, False) & "'", pADOCn)
         End Select
@@ -840,7 +838,7 @@ Public Class ADOTools
             Case en_DataServerTypes.HANADB
                 Tb.Open("SELECT 1 FROM ""SYS"".""FUNCTIONS"" WHERE ""SCHEMA_NAME"" = '" & Objets.StrClean(pDataBaseName, False) & "' AND ""FUNCTION_NAME"" = '" & Objets.StrClean(pFunctionName, False) & "'", pADOCn)
             Case en_DataServerTypes.MySQL
-                Tb.Open("SELECT 1 FROM `information_schema`.`ROUTINES` WHERE `ROUTINE_TYPE` = 'FUNCTION' AND `SPECIFIC_SCHEMA` = '" & Objets.StrClean(pDataBaseName, False) & "' AND `SPECIFIC_NAME` = '" & Objets.StrClean(pFunctionName, False) & "'", pADOCn)
+                Tb.Open("SELECT 1 FROM `information_schema`.`ROUTINES` WHERE `ROUTINE_TYPE` = 'FUNCTION' AND `ROUTINE_SCHEMA` = '" & Objets.StrClean(pDataBaseName, False) & "' AND `SPECIFIC_NAME` = '" & Objets.StrClean(pFunctionName, False) & "'", pADOCn)
             Case Else
                 Tb.Open("SELECT 1 FROM """ & Objets.StrClean(pDataBaseName, False) & """.""sys"".""objects"" WHERE ""type"" IN (N'FN', N'IF', N'TF', N'FS', N'FT') AND ""NAME"" = '" & Objets.StrClean(pFunctionName, False) & "'", pADOCn)
         End Select
@@ -974,7 +972,8 @@ Public Class ADOTools
                 sCurrentDB = CStr(GetSelect(pADOcn, "SELECT db_name()"))
                 If sCurrentDB <> pDataBaseName Then pADOcn.Execute("USE " & QuoteName(pDataBaseName, "[", "]"))
                 memoExecute = "DROP TRIGGER """ & Objets.StrClean(pTriggerName, False) & """"
-                If sCurrentDB <> pDataBaseName Then pADOcn.Execute("USE " & QuoteName(sCurrentDB, "[", "]"))
+                ' Retour à la DB d'origine après le DROP, dans le même lot
+                If sCurrentDB <> pDataBaseName Then memoExecute &= "; USE " & QuoteName(sCurrentDB, "[", "]")
         End Select
         pADOcn.Execute(memoExecute)
     End Sub
@@ -1023,7 +1022,7 @@ Public Class ADOTools
             Case en_DataServerTypes.MySQL
                 memoCreate = "ALTER TABLE `" & Objets.StrClean(pDataBaseName, False) & "`.`" & Objets.StrClean(pTableName, False) & "` MODIFY `" & Objets.StrClean(pColumnName, False) & "` " & pType
             Case Else
-                memoCreate = "ALTER TABLE """ & Objets.StrClean(pDataBaseName, False) & """.." & Objets.StrClean(pTableName, False) & " ALTER COLUMN """ & Objets.StrClean(pColumnName, False) & """ " & pType
+                memoCreate = "ALTER TABLE """ & Objets.StrClean(pDataBaseName, False) & """..""" & Objets.StrClean(pTableName, False) & """ ALTER COLUMN """ & Objets.StrClean(pColumnName, False) & """ " & pType
         End Select
 
         pADOcn.Execute(memoCreate)
@@ -1090,6 +1089,7 @@ Public Class ADOTools
             Case en_DataServerTypesSimple.HANADB
                 'Détermination du type d'Objet SQL
                 sType = CStr(GetSelect(pADOcn, "SELECT OBJECT_TYPE FROM PUBLIC.OBJECTS WHERE SCHEMA_NAME='" & Objets.StrClean(pDataBaseName, False) & "' AND OBJECT_NAME='" & Objets.StrClean(pObjectName, False) & "'"))
+                If sType = "" Then Return "" ' objet introuvable
                 ' The HANA object type chooses the catalog view. Example: "PROCEDURE" reads
                 ' PUBLIC.PROCEDURES filtered on PROCEDURE_NAME. For a VIEW, DEFINITION holds only
                 ' the query, so "CREATE VIEW "name" AS " is prepended.
@@ -1183,8 +1183,8 @@ Public Class ADOTools
     ''' <param name="pNouveauNom">Nom de l'Objet Sql de remplacement.</param>
     ''' <remarks></remarks>
     Public Shared Function ReplaceSQLObjectInReqSql(pReqSql As String, pAncienNom As String, pNouveauNom As String) As String
-        'On isole ici les mots correspondant à l'Objet Sql, qui ne sont pas précédés ni d'un @ ni d'un -
-        Return Regex.Replace(pReqSql, "(?<![-@])\b" & pAncienNom & "\b(?!-)", pNouveauNom, RegexOptions.IgnoreCase)
+        'On isole ici les mots correspondant à l'Objet Sql, qui ne sont pas précédés ni d'un @ ni d'un - (nom échappé : @ et . y sont littéraux)
+        Return Regex.Replace(pReqSql, "(?<![-@\w])" & Regex.Escape(pAncienNom) & "(?![-\w])", pNouveauNom.Replace("$", "$$"), RegexOptions.IgnoreCase)
     End Function
 
     ''' <summary>
@@ -1193,12 +1193,12 @@ Public Class ADOTools
     ''' <param name="pReqSql">Requete Sql.</param>
     ''' <param name="pObjetSql">Objet Sql.</param>
     ''' <remarks></remarks>
-    Public Shared Function ExistsSQLObjectInReqSql(pReqSql As String, pObjetSql As String) As String
+    Public Shared Function ExistsSQLObjectInReqSql(pReqSql As String, pObjetSql As String) As Boolean
         ' Same pattern as ReplaceSQLObjectInReqSql, so a name is found exactly where it would be
         ' replaced. It matches the name as a whole word, case-insensitively, when not preceded by
         ' "@" or "-" and not followed by "-". Example for Clients: "FROM dbo.Clients" and
         ' "[Clients]" match, while "@Clients" and "Clients-old" do not.
-        Return Regex.IsMatch(pReqSql, "(?<![-@])\b" & pObjetSql & "\b(?!-)", RegexOptions.IgnoreCase)
+        Return Regex.IsMatch(pReqSql, "(?<![-@\w])" & Regex.Escape(pObjetSql) & "(?![-\w])", RegexOptions.IgnoreCase)
     End Function
 
     ''' <summary>
@@ -1796,7 +1796,7 @@ Public Class ADOTools
                                             ' time of day is not copied.
                                             ColChamp.Append("#" & Format(Temp, "MM/dd/yyyy") & "#,")
                                         Else
-                                            ColChamp.Append(Format(Temp, "dd/MM/yyyy") & ",")
+                                            ColChamp.Append("'" & CDate(Temp).ToString("s") & "',") ' ISO 8601, entre quotes
                                         End If
                                     End If
                                 ' Str always writes a period as the decimal separator, whatever
@@ -1830,8 +1830,10 @@ Public Class ADOTools
                                     End If
                                 Case 205 'adImage
                                     'champ Image : Non transféré car non compatible access et SQl Server
+                                    ColChamp.Append("NULL,")
                                 Case Else
                                     frmMessageBoxOO.ShowMsg("ATTENTION: type " & Str(Tb.Fields(i).Type) & " inconnu !  -champ " & Tb.Fields(i).Name & " ignoré- ", 1, "OK", Nothing, Nothing, Nothing, frmMessageBoxOO.en_TypeMsg.avertissement)
+                                    ColChamp.Append("NULL,")
                             End Select
                         End If
                     End If
@@ -1990,6 +1992,7 @@ Err_:
             Else
                 ADOcn.Execute(SQL)
             End If
+            Return True
         Catch ex As Exception
             LastErrorNum = Err.Number
             LastErrorString = Err.Description
@@ -2021,6 +2024,7 @@ Err_:
         For Each idx In ADOX.Tables(st).Indexes
             pADOcn.Execute("DROP INDEX [" & idx.Name & "] ON [" & st & "]")
         Next
+        Return True
 
     End Function
 
@@ -2548,7 +2552,7 @@ Err_:
                         Case ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adChar, ADODB.DataTypeEnum.adLongVarChar, ADODB.DataTypeEnum.adLongVarWChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adWChar, ADODB.DataTypeEnum.adArray, ADODB.DataTypeEnum.adBSTR, ADODB.DataTypeEnum.adDBTimeStamp, ADODB.DataTypeEnum.adLongVarBinary, ADODB.DataTypeEnum.adPropVariant, ADODB.DataTypeEnum.adVarBinary, ADODB.DataTypeEnum.adVariant
                             Try
                                 sbInsert.Append("'")
-                                sbInsert.Append(Objets.StrClean(RowCol(RowLoop)(CHP).ToString, False))
+                                sbInsert.Append(Objets.StrClean(If(TypeOf RowCol(RowLoop)(CHP) Is Date, CDate(RowCol(RowLoop)(CHP)).ToString("s"), RowCol(RowLoop)(CHP).ToString), False))
                                 sbInsert.Append("',")
                             Catch ex As Exception
                                 sbInsert.Append("',")
@@ -2599,7 +2603,8 @@ Err_:
 
                 ' The statement runs on a thread-pool thread over the same connection.
                 ' Proc_Background_Execute serializes it with every other background statement
-                ' through Background_Execute_Lock.
+                ' through Background_Execute_Lock. Running dès l'envoi : les attentes attendent cette requête.
+                Background_Execute_Return = enBackground_Execute_Return.Running
                 Background_Execute.BeginInvoke(pADOcn, memoExecute, Nothing, Nothing)
 
                 If IsProgressBarePresent AndAlso pPrgBar.Value < NbEnreg Then
@@ -2845,7 +2850,7 @@ Err_:
                                 End Try
                             Case TypeCode.DateTime
                                 Try
-                                    sDate = Objets.StrClean(RowCol(RowLoop)(CHP).ToString, False)
+                                    sDate = Objets.Date2SQL(CDate(RowCol(RowLoop)(CHP)), False, False)
                                     If Not String.IsNullOrEmpty(sDate) Then
                                         sb.Append("'")
                                         sb.Append(sDate)
@@ -2898,7 +2903,24 @@ Err_:
         Dim Result As DataTable
         Result = New DataTable
         If pTableName <> "" Then Result.TableName = pTableName
-        oCon.Fill(Result, pTB)
+        If Runtime.InteropServices.Marshal.IsComObject(pTB) Then
+            oCon.Fill(Result, pTB)
+        Else ' recordset géré (hors COM, ex. Mono) : copie des lignes, type de colonne pris sur la première valeur non nulle
+            Dim Lignes As New List(Of Object())
+            Do While Not pTB.EOF
+                Dim v(pTB.Fields.Count - 1) As Object
+                For i As Integer = 0 To v.Length - 1 : v(i) = pTB.Fields(i).Value : Next
+                Lignes.Add(v) : pTB.MoveNext()
+            Loop
+            For i As Integer = 0 To pTB.Fields.Count - 1
+                Dim t As Type = GetType(String)
+                For Each v As Object() In Lignes
+                    If Not IsDBNull(v(i)) Then t = v(i).GetType : Exit For
+                Next
+                Result.Columns.Add(pTB.Fields(i).Name, t)
+            Next
+            For Each v As Object() In Lignes : Result.Rows.Add(v) : Next
+        End If
 
         Return Result
     End Function

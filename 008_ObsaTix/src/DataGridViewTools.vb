@@ -258,6 +258,7 @@ Public Class DataGridViewTools
             If _dt.Columns.Count = 0 Then Return Nothing
 
             For Each _row As DataGridViewRow In pDGV.Rows
+                If _row.IsNewRow Then Continue For ' ligne de saisie vide : non exportée
                 Dim _drNewRow As DataRow = _dt.NewRow
                 For Each _column As DataColumn In _dt.Columns
                     _drNewRow(_column.ColumnName) = _row.Cells(_column.ColumnName).Value
