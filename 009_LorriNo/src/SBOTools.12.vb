@@ -288,9 +288,9 @@ Partial Public Class SBOTools
 			Return ADOTools.GetConnectionStringFromParameters(SBOcomp.Server, SBOcomp.DbServerType, "", "", True, SBOcomp.CompanyDB)
 		Else
 			If SBOcomp.UseTrusted = False Then
-				Return ADONETTools.GetConnectionStringFromParameters(GetType(SqlConnection), SBOcomp.Server, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.SQLSERVER2012)
+				Return ADONETTools.GetConnectionStringFromParameters(GetType(SqlConnection), SBOcomp.Server, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
 			End If
-			Return ADONETTools.GetConnectionStringFromParameters(GetType(SqlConnection), SBOcomp.Server, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.SQLSERVER2012)
+			Return ADONETTools.GetConnectionStringFromParameters(GetType(SqlConnection), SBOcomp.Server, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
 		End If
 	End Function
 
@@ -312,9 +312,9 @@ Partial Public Class SBOTools
 		End If
 
 		If SBOcomp.UseTrusted = False Then
-			Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.SQLSERVER2012)
+			Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
 		End If
-		Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.SQLSERVER2012)
+		Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
 
 	End Function
 
@@ -331,9 +331,9 @@ Partial Public Class SBOTools
 		End If
 
 		If SBOcomp.UseTrusted = False Then
-			Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.SQLSERVER2012)
+			Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
 		End If
-		Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.SQLSERVER2012)
+		Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
 
 	End Function
 
@@ -359,19 +359,19 @@ Partial Public Class SBOTools
 			Case BoDataServerTypes.dst_HANADB
 				lDataServerType = ADONETTools.en_DataServerTypes.HANADB
 			Case BoDataServerTypes.dst_MSSQL
-				lDataServerType = ADONETTools.en_DataServerTypes.SQLSERVER2000
+				lDataServerType = ADONETTools.en_DataServerTypes.MSSQL
 			Case BoDataServerTypes.dst_MSSQL2005
-				lDataServerType = ADONETTools.en_DataServerTypes.SQLSERVER2005
+				lDataServerType = ADONETTools.en_DataServerTypes.MSSQL2005
 			Case BoDataServerTypes.dst_MSSQL2008
-				lDataServerType = ADONETTools.en_DataServerTypes.SQLSERVER2008
+				lDataServerType = ADONETTools.en_DataServerTypes.MSSQL2008
 			Case BoDataServerTypes.dst_MSSQL2012
-				lDataServerType = ADONETTools.en_DataServerTypes.SQLSERVER2012
+				lDataServerType = ADONETTools.en_DataServerTypes.MSSQL2012
 			Case BoDataServerTypes.dst_MSSQL2014
-				lDataServerType = ADONETTools.en_DataServerTypes.SQLSERVER2014
+				lDataServerType = ADONETTools.en_DataServerTypes.MSSQL2014
 			Case BoDataServerTypes.dst_MSSQL2016
-				lDataServerType = ADONETTools.en_DataServerTypes.SQLSERVER2016
+				lDataServerType = ADONETTools.en_DataServerTypes.MSSQL2016
 			Case Else
-				lDataServerType = ADONETTools.en_DataServerTypes.SQLSERVER2019
+				lDataServerType = ADONETTools.en_DataServerTypes.MSSQL2019
 		End Select
 
 		Dim lCnStr As String = ""

@@ -11,7 +11,6 @@ Partial Public Class SBOTools
     'Déclarations
     '--------------------------------------------------------------------------------------------------------------------------------------------------------
 
-    Public Shared SBOforms As SAPbouiCOM.Forms
 
 
 #End Region
@@ -150,7 +149,7 @@ Partial Public Class SBOTools
             If oRS.EoF = False Then
                 oFormSearch.GetByKey(oRS.Fields.Item("IndexID").Value)
             End If
-            oFormSearch.Action = SAPquadaTec.BoFormattedSearchActionEnum.bofsa_Query
+            oFormSearch.Action = SAPquadaTec.BoFormattedSearchActionEnum.bofsaQuery
             oFormSearch.FormID = Form
             oFormSearch.ItemID = Item
             If Col <> "-1" Then oFormSearch.ColumnID = Col

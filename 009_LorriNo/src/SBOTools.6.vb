@@ -3,7 +3,6 @@ Imports System.Web
 Imports System.IO
 Imports System.Xml
 Imports ObsaTix
-Imports Interop = Shell32
 
 Partial Public Class SBOTools
 

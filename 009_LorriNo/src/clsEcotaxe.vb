@@ -612,7 +612,7 @@ Public Class clsEcotaxe
             Try
                 ' A failing count, for example when the table is missing, leaves iCount at 0. The
                 ' standard parameter file is then loaded.
-                iCount = GetSelect("SELECT COUNT(""Code"") FROM ""@OPT1_DEEE""")
+                iCount = SBOTools.GetSelect("SELECT COUNT(""Code"") FROM ""@OPT1_DEEE""")
             Catch ex2 As Exception
 
             End Try
@@ -675,7 +675,7 @@ Public Class clsEcotaxe
             Dim iCount As Integer
             iCount = 0
             Try
-                iCount = GetSelect("SELECT COUNT(""Code"") FROM ""@OPT1_SORECOP""")
+                iCount = SBOTools.GetSelect("SELECT COUNT(""Code"") FROM ""@OPT1_SORECOP""")
             Catch ex2 As Exception
 
             End Try
@@ -742,7 +742,7 @@ Public Class clsEcotaxe
         sReq = sReq.Replace("$[@[Table].ObjType]", "'" & pObjType.ToString & "'")
 
         ' An empty or non-numeric result goes through xVal before CInt.
-        Return CInt(Objets.xVal(GetSelect(sReq)))
+        Return CInt(Objets.xVal(SBOTools.GetSelect(sReq)))
     End Function
 
     Public Shared Function GetUnitPrice(pItemCode As String, pFretNum As Integer, pDocDate As Date, pCountryS As String, pCountryB As String, pU_OPT1_EcoExclu As Boolean, pObjType As Integer) As Double
@@ -763,7 +763,7 @@ Public Class clsEcotaxe
         ' At log level 6 the full query with its substituted values is written to the log.
         SBOTools.AddLog("clsEcotaxe.GetUnitPrice : Requête : " & sReq, 6)
 
-        Return Objets.xVal((GetSelect(sReq)))
+        Return Objets.xVal((SBOTools.GetSelect(sReq)))
     End Function
 
     Public Shared Function GetAmount(pItemCode As String, pFretNum As Integer, pDocDate As Date, pCountryS As String, pCountryB As String, pU_OPT1_EcoExclu As Boolean, pQuantity As Double, pObjType As Integer) As Double
@@ -788,7 +788,7 @@ Public Class clsEcotaxe
             sReq = "SELECT ""ECVatGroup"" FROM OCRD WHERE ""CardCode"" = '" & Objets.StrClean(pCardCode, False) & "'"
         End If
 
-        Return GetSelect(sReq)
+        Return SBOTools.GetSelect(sReq)
     End Function
 
     ''' <summary>
@@ -799,7 +799,7 @@ Public Class clsEcotaxe
 
         sReq = sReq.Replace("$[$4.0.0]", "'" & Objets.StrClean(pCardCode, False) & "'")
         ' The result is True only when the query returns exactly "Y".
-        Return GetSelect(sReq) = "Y"
+        Return SBOTools.GetSelect(sReq) = "Y"
     End Function
 
     Public Shared Function PromptEcotaxeManagement(pDBName As String) As en_EcotaxeManagement
@@ -895,13 +895,13 @@ Public Class clsEcotaxe
         ' If the code is not numeric, TryParse leaves 0, so the query looks up expense code 0.
         Integer.TryParse(pExpenseCode, iExpnsCode)
         Dim sReq As String = "SELECT ""VatGroupI"" FROM OEXD WHERE ""ExpnsCode"" = " & iExpnsCode.ToString
-        Return GetSelect(sReq)
+        Return SBOTools.GetSelect(sReq)
     End Function
 
     Public Shared Function GetVatCodeOFromOEXD(pExpenseCode As String) As String
         Dim iExpnsCode As Integer
         Integer.TryParse(pExpenseCode, iExpnsCode)
         Dim sReq As String = "SELECT ""VatGroupO"" FROM OEXD WHERE ""ExpnsCode"" = " & iExpnsCode.ToString
-        Return GetSelect(sReq)
+        Return SBOTools.GetSelect(sReq)
     End Function
 End Class

@@ -1,5 +1,5 @@
 Imports SAPbouiCOM
-Imports SBOTools
+Imports LorriNo.SBOTools
 Imports ObsaTix.Objets
 
 Public MustInherit Class clsSBOForms

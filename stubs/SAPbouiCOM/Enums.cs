@@ -1,6 +1,6 @@
 // Stand-in for the SAP Business One UI API (SAPbouiCOM): its enumerations. Values that LorriNo's code or its .srf
 // files write as numbers keep them (et_ALL_EVENTS 0, et_CLICK 6, mt_SHIFT 512, mt_CTRL 4096, dt_DATE 10 with
-// numbers 0-7, fbs_Sizable 0, bmt_* in seconds, item types 4 8 16 113 121 128); the others are this stand-in's own.
+// numbers 0-7, fbs_Sizable 0, bmt_* in seconds, it_GRID 117); the others are this stand-in's own.
 namespace SAPbouiCOM
 {
     public enum BoEventTypes
@@ -21,7 +21,7 @@ namespace SAPbouiCOM
     public enum BoFormTypes { ft_Sizable = 0, ft_Fixed = 1, ft_Floating = 3 }
     public enum BoFormItemTypes
     {
-        it_BUTTON = 4, it_STATIC = 8, it_EDIT = 16, it_COMBO_BOX = 113, it_CHECK_BOX = 121, it_GRID = 128,
+        it_BUTTON = 101, it_STATIC = 102, it_EDIT = 103, it_COMBO_BOX = 104, it_CHECK_BOX = 105, it_GRID = 117,
         it_EXTEDIT = 201, it_FOLDER = 202, it_RECTANGLE = 203, it_LINKED_BUTTON = 204, it_PICTURE = 205,
         it_OPTION_BUTTON = 206, it_MATRIX = 207, it_BUTTON_COMBO = 208
     }

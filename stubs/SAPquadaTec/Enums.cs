@@ -28,7 +28,7 @@ namespace SAPquadaTec
 	public enum BoUTBTableType { bott_NoObject }
 	public enum BoPermission { [V("N")] boper_None, [V("R")] boper_ReadOnly, [V("F")] boper_Full }
 	public enum BoUPTOptions { [V("N")] bou_FullReadNone }
-	public enum BoFormattedSearchActionEnum { [V("Q")] bofsa_Query, [V("Q")] bofsaQuery }
+	public enum BoFormattedSearchActionEnum { [V("Q")] bofsaQuery }
 	public enum BoMoneyPrecisionTypes { mpt_Price }
 	public enum BoAddressType { [V("S")] bo_ShipTo, [V("B")] bo_BillTo }
 	public enum BoContractTypes { [V("C")] ct_Customer, [V("I")] ct_ItemGroup, [V("S")] ct_SerialNumber }
