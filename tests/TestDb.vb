@@ -13,4 +13,14 @@ Public Module TestDb
         IO.File.WriteAllBytes(file, New Byte() {})
         Return "Provider=SQLNCLI11;Data Source=.;Initial Catalog=" & pNom
     End Function
+
+    ''' <summary>Crée une base de société avec le schéma SAP du stand-in et rend la société DI connectée.</summary>
+    Public Function NewDiCompany(pNom As String) As SAPquadaTec.Company
+        NewCompanyCnx(pNom)
+        Dim oCompany As New SAPquadaTec.Company With {.Server = ".", .CompanyDB = pNom, .UserName = "manager"}
+        Assert.Equal(0, oCompany.Connect())
+        Dim oRs As SAPquadaTec.Recordset = oCompany.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
+        oRs.DoQuery(IO.File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "schema.sql")))
+        Return oCompany
+    End Function
 End Module

@@ -54,7 +54,7 @@ Partial Public Class SBOTools
             Catch ex As Exception
                 ' Released before rethrowing. Throw without an argument keeps the original stack
                 ' trace.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUDF)
 
                 Throw
 

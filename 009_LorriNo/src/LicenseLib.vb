@@ -127,7 +127,7 @@ Partial Public Class LicenseLib
                 ObsaTix.Objets.StrClean(_Options, False) & "', '" & _
                 ObsaTix.Objets.StrClean(_Signature, False) & "')"
         RS.DoQuery(Tmp2)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+        If System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
     End Sub
 
     Friend Shared Sub SaveInReg()
@@ -233,7 +233,7 @@ Partial Public Class LicenseLib
 
         If _Statut = enLicenseStatut.Empty Then
             SBOtools.AddLog("LicenseLib.CheckLicense : enLicenseStatut.Empty => Licence non trouvée", SBOTools.SBOlogLevel.SBOlvl_DEBUG)
-            If Not RS Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+            If Not RS Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
             Return _Statut
         End If
         ' On intialise le statut, et on va procéder aux différents contrôles
@@ -253,7 +253,7 @@ Partial Public Class LicenseLib
                     End If
                 Else
                     _Statut = enLicenseStatut.Corrupted
-                    If Not RS Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+                    If Not RS Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
                     Return _Statut
                 End If
             End If
@@ -269,7 +269,7 @@ Partial Public Class LicenseLib
                 ' Test infructueux
                 SBOtools.AddLog("LicenseLib.CheckLicense : Signature de la licence n'est pas valide", SBOTools.SBOlogLevel.SBOlvl_DEBUG)
                 _Statut = enLicenseStatut.Corrupted
-                If Not RS Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+                If Not RS Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
                 Return _Statut
             End If
         End If
@@ -294,7 +294,7 @@ Partial Public Class LicenseLib
             If InstallId <> _InstallNr Then
                 SBOtools.AddLog("LicenseLib.CheckLicense : Vérification du numéro d'installation : InstallId <> _InstallNr => Numéro d'installation non valide (_InstallNr = " & _InstallNr & ")", SBOTools.SBOlogLevel.SBOlvl_DEBUG)
                 _Statut = enLicenseStatut.InvalidInstallNr
-                If Not RS Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+                If Not RS Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
                 Return _Statut
             End If
         End If
@@ -304,7 +304,7 @@ Partial Public Class LicenseLib
             ' Licence expirée
             SBOtools.AddLog("LicenseLib.CheckLicense : Vérification que la licence n'a pas expirée => La licence a expirée", SBOTools.SBOlogLevel.SBOlvl_DEBUG)
             _Statut = enLicenseStatut.Expired
-            If Not RS Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+            If Not RS Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
             Return _Statut
         ElseIf (LicenseLib.ExpirationDate - Now()).TotalDays < 15 AndAlso pReadFrom = en_StorageType.Database Then
             ' Licence presque expirée.. devons ajouter un avertissement
@@ -322,7 +322,7 @@ Partial Public Class LicenseLib
             RS.DoQuery("SELECT Count(*) FROM OUSR WHERE """ & _ZUName_avec_U & """='Y' AND UPPER(""USER_CODE"")<>'SUPPORT' ")
             If RS.Fields.Item(0).Value > NbUsers Then
                 _Statut = enLicenseStatut.TooManyUsers
-                If Not RS Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+                If Not RS Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
                 Return _Statut
             End If
             If SBOtools.SBOComp.UserName.ToUpper <> "SUPPORT" Then
@@ -330,7 +330,7 @@ Partial Public Class LicenseLib
                 If RS.EoF Then
                     ' L'utilisateur ne détient pas une licence et ce n'est pas SUPPORT (qui est toujours OK)
                     _Statut = enLicenseStatut.InvalidUser
-                    If Not RS Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+                    If Not RS Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
                     Return _Statut
                 End If
             End If
@@ -339,7 +339,7 @@ Partial Public Class LicenseLib
         SBOtools.AddLog("LicenseLib.CheckLicense : Vérification de la licence => OK ", SBOTools.SBOlogLevel.SBOlvl_DEBUG)
 
         _Statut = enLicenseStatut.Valid
-        If Not RS Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+        If Not RS Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
         Return _Statut
     End Function
 
@@ -432,7 +432,7 @@ Partial Public Class LicenseLib
                 oUserTablesMD.TableType = SAPquadaTec.BoUTBTableType.bott_NoObject
                 RetVal = oUserTablesMD.Add
                 If RetVal <> 0 Then Throw New Exception("Impossible de créer la table IXVINOR_Lic : " & .GetLastErrorDescription)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserTablesMD)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUserTablesMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserTablesMD)
                 Modif = True
             End If
 
@@ -447,7 +447,7 @@ Partial Public Class LicenseLib
                 oUserFieldsMD.Size = 30
                 RetVal = oUserFieldsMD.Add
                 If RetVal <> 0 Then Throw New Exception("Impossible de créer le champ 'InstallNr' pour la table 'IXVINOR_Lic' : " & .GetLastErrorDescription)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
                 Modif = True
             End If
             If SBOtools.UDFExists("IXVINOR_Lic", "NbUsers") = False Then
@@ -460,7 +460,7 @@ Partial Public Class LicenseLib
                 oUserFieldsMD.SubType = SAPquadaTec.BoFldSubTypes.st_Quantity
                 RetVal = oUserFieldsMD.Add
                 If RetVal <> 0 Then Throw New Exception("Impossible de créer le champ 'NbUsers' pour la table 'IXVINOR_Lic' : " & .GetLastErrorDescription)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
                 Modif = True
             End If
             If SBOtools.UDFExists("IXVINOR_Lic", "Expire") = False Then
@@ -472,7 +472,7 @@ Partial Public Class LicenseLib
                 oUserFieldsMD.Type = SAPquadaTec.BoFieldTypes.db_Date
                 RetVal = oUserFieldsMD.Add
                 If RetVal <> 0 Then Throw New Exception("Impossible de créer le champ 'Expire' pour la table 'IXVINOR_Lic' : " & .GetLastErrorDescription)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
                 Modif = True
             End If
             If SBOtools.UDFExists("IXVINOR_Lic", "Options") = False Then
@@ -484,7 +484,7 @@ Partial Public Class LicenseLib
                 oUserFieldsMD.Type = SAPquadaTec.BoFieldTypes.db_Memo
                 RetVal = oUserFieldsMD.Add
                 If RetVal <> 0 Then Throw New Exception("Impossible de créer le champ 'Options' pour la table 'IXVINOR_Lic' : " & .GetLastErrorDescription)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
                 Modif = True
             End If
             If SBOtools.UDFExists("IXVINOR_Lic", "Signature") = False Then
@@ -496,7 +496,7 @@ Partial Public Class LicenseLib
                 oUserFieldsMD.Type = SAPquadaTec.BoFieldTypes.db_Memo
                 RetVal = oUserFieldsMD.Add
                 If RetVal <> 0 Then Throw New Exception("Impossible de créer le champ 'Signature' pour la table 'IXVINOR_Lic' : " & .GetLastErrorDescription)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
                 Modif = True
             End If
 
@@ -513,7 +513,7 @@ Partial Public Class LicenseLib
                 oUserFieldsMD.ValidValues.Value = "N" : oUserFieldsMD.ValidValues.Description = "Non activée"
                 RetVal = oUserFieldsMD.Add
                 If RetVal <> 0 Then Throw New Exception("Impossible de créer le champ '" & _ZUName_sans_U & "' pour la table 'OUSR' : " & .GetLastErrorDescription)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
                 Modif = True
             End If
         End With

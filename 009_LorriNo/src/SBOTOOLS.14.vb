@@ -89,7 +89,7 @@ Partial Public Class SBOTools
                 pCLB.Items.Add(oRecordSet.Fields.Item("WhsName").Value.ToString(), False)
                 oRecordSet.MoveNext()
             End While
-            ReleaseComObject(oRecordSet)
+            If IsComObject(oRecordSet) Then ReleaseComObject(oRecordSet)
         End If
     End Sub
 
@@ -109,9 +109,9 @@ Partial Public Class SBOTools
                     oRecordSet.MoveNext()
                 End While
             End If
-            ReleaseComObject(oRecordSet)
+            If IsComObject(oRecordSet) Then ReleaseComObject(oRecordSet)
         Catch ex As Exception
-            ReleaseComObject(oRecordSet)
+            If IsComObject(oRecordSet) Then ReleaseComObject(oRecordSet)
             SetStatusBarMessage("SBOTools : CLBLoadZU : " + ex.Message, BoMessageTime.bmt_Long, True)
         End Try
     End Sub
@@ -126,7 +126,7 @@ Partial Public Class SBOTools
                 pCB.Items.Add(oRecordSet.Fields.Item("ListName").Value.ToString())
                 oRecordSet.MoveNext()
             End While
-            ReleaseComObject(oRecordSet)
+            If IsComObject(oRecordSet) Then ReleaseComObject(oRecordSet)
         End If
     End Sub
     ''' <summary>

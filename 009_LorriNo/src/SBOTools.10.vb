@@ -41,8 +41,8 @@ Partial Public Class SBOTools
             If Not oObj.GetByKey(pContractID) Then
                 LastErrorNum = -1
                 LastErrorString = "Contrat N°" & pContractID.ToString & " introuvable ou inaccessible"
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
                 Return False
             End If
 
@@ -114,14 +114,14 @@ Partial Public Class SBOTools
                 colBackupLinkServiceContract.Remove(pContractID)
                 AddLog("SBOTools:ReLinkServiceContract(" & pContractID.ToString & ") Ok", 4)
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
                 Return True
             Else
                 SBOcomp.GetLastError(LastErrorNum, LastErrorString)
                 LastErrorSource = "ReLinkServiceContract"
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
                 Return False
             End If
 
@@ -131,8 +131,8 @@ Partial Public Class SBOTools
             LastErrorSource = ex.StackTrace
             AddLog("SBOTools:ReLinkServiceContract(" & pContractID.ToString & ") FAILED : " & ex.Message, 0)
 
-            If oRset IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
-            If oObj IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
+            If oRset IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+            If oObj IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(oObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
             Return False
         End Try
 
@@ -189,8 +189,8 @@ Partial Public Class SBOTools
 
             AddLog("SBOTools:UnLinkCustomerEquipmentCard(" & pInsID.ToString & ") Ok", 5)
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
 
             Return True
 
@@ -200,8 +200,8 @@ Partial Public Class SBOTools
             LastErrorSource = ex.StackTrace
             AddLog("SBOTools:UnLinkCustomerEquipmentCard(" & pInsID.ToString & ") FAILED : " & ex.Message, 0)
 
-            If oRset IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
-            If oObj IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
+            If oRset IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+            If oObj IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(oObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObj)
 
             Return False
         End Try
@@ -308,16 +308,16 @@ Partial Public Class SBOTools
 
                 If oObjOri.Update <> 0 Then
                     SBOcomp.GetLastError(LastErrorNum, LastErrorString)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oObjOri) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oObjDest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
                     Return ""
                 End If
 
             End If
 
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oObjOri) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oObjDest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
             Return pDocEntry
 
         End If
@@ -464,16 +464,16 @@ Partial Public Class SBOTools
 
         If oObjDest.Add() = 0 Then
             'returns the key of the record added, separated by tabs (for tables that have a two-part primary key) 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oObjOri) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oObjDest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
             Return SBOcomp.GetNewObjectKey
         Else
             SBOcomp.GetLastError(LastErrorNum, LastErrorString)
             ' Written to the temp folder for inspection. Each failure overwrites the previous
             ' file.
             oXmlDoc.Save(My.Computer.FileSystem.SpecialDirectories.Temp & "\dbg_qut_xml.xml")
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oObjOri) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oObjDest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
             Return ""
         End If
 
@@ -499,24 +499,24 @@ Partial Public Class SBOTools
         If oRset.EoF Then
             LastErrorString = "Devis N°" & pDocNum & " introuvable."
             LastErrorNum = -1
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
             Return ""
         End If
 
         strDocEntry = QuotationSuperUpdate_ByDocEntry(oRset.Fields.Item("DocEntry").Value.ToString, pNewCardCode, True, True, pShipTo, pUDFname, pUDFvalue, pNewSouche, pInitDate, pForceNouveauDevis, pUDF2name, pUDF2value)
         If strDocEntry = "" Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
             Return ""
         End If
         oRset.DoQuery("SELECT ""DocNum"" FROM ""OQUT"" WHERE ""DocEntry""=" & strDocEntry)
         If oRset.EoF Then
             LastErrorString = "Nouvau devis DocEntry=" & strDocEntry & " introuvable."
             LastErrorNum = -1
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
             Return ""
         End If
         strDocNum = oRset.Fields.Item("DocNum").Value
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
         Return strDocNum
 
     End Function

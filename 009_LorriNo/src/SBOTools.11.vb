@@ -84,8 +84,8 @@ Partial Public Class SBOTools
             DuplicateClosedQuotations_ByDocEntry = ""
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oSession)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oSessionTarget)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oSession) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oSession)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oSessionTarget) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oSessionTarget)
 
     End Function
 
@@ -106,13 +106,13 @@ Partial Public Class SBOTools
         If rs.EoF Then
             LastErrorString = "Devis N°" & pDocNum & " introuvable."
             LastErrorNum = -1
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
             Return ""
         End If
 
         DocEntryTarget = DuplicateClosedQuotations_ByDocEntry(rs.Fields.Item("DocEntry").Value.ToString, pNewSouche, pInitDate)
         If DocEntryTarget = "" Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
             Return ""
         End If
 
@@ -121,12 +121,12 @@ Partial Public Class SBOTools
         If rs.EoF Then
             LastErrorString = "Nouvau devis DocEntry=" & DocEntryTarget & " introuvable."
             LastErrorNum = -1
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
             Return ""
         End If
 
         Fld = rs.Fields.Item("DocNum").Value
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
         Return Fld
 
     End Function
@@ -144,12 +144,12 @@ Partial Public Class SBOTools
             rs.DoQuery("UPDATE ""ONNM"" SET ""AutoKey""=(SELECT MAX(""ContractID"")+1 FROM ""OCTR"") WHERE ""ObjectCode""='190'")
             ' True only means the query ran. The number of rows updated is not checked.
             CorrectServiceContractNextKey = True
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
         Catch ex As Exception
             LastErrorNum = -1
             LastErrorSource = ex.StackTrace
             LastErrorString = "Echec à la correction du prochain numéro de contrat : " & ex.Message
-            If Not rs Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If Not rs Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
             Return False
         End Try
 
@@ -406,7 +406,7 @@ Partial Public Class SBOTools
 
         If oBP.DefaultBankCode.Trim = "-1" Then oBP.DefaultBankCode = Nothing
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
     End Sub
 
 

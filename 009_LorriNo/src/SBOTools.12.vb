@@ -112,7 +112,7 @@ Partial Public Class SBOTools
 			Dim lRSet As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
 			lRSet.DoQuery("SELECT ""SUPERUSER""  from ""OUSR"" where ""USER_CODE""='" & StrClean(SBOcomp.UserName, False) & "'")
 			IsSuperUser = If(lRSet.EoF = True OrElse lRSet.Fields.Item(0).Value.ToString <> "Y", False, True)
-			Marshal.ReleaseComObject(lRSet)
+			If Marshal.IsComObject(lRSet) Then Marshal.ReleaseComObject(lRSet)
 		Catch ex As Exception
 			IsSuperUser = False
 		End Try

@@ -217,7 +217,7 @@ Partial Public Class SBOTools
             eRetour = oUserTablesMD.Add()
 
             ' Each metadata object is released before the next one is requested from the company.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserTablesMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUserTablesMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserTablesMD)
 
             If eRetour <> 0 Then Return False
 
@@ -235,7 +235,7 @@ Partial Public Class SBOTools
 
             eRetour = oUserFieldsMD.Add()
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
 
             If eRetour <> 0 Then Return False
 
@@ -251,7 +251,7 @@ Partial Public Class SBOTools
 
             eRetour = oUserFieldsMD.Add()
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
 
             If eRetour <> 0 Then Return False
 
@@ -267,7 +267,7 @@ Partial Public Class SBOTools
 
             eRetour = oUserFieldsMD.Add()
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
 
             If eRetour <> 0 Then Return False
 
@@ -283,7 +283,7 @@ Partial Public Class SBOTools
 
             eRetour = oUserFieldsMD.Add()
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
 
             If eRetour <> 0 Then Return False
 
@@ -299,7 +299,7 @@ Partial Public Class SBOTools
 
             eRetour = oUserFieldsMD.Add()
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
 
             If eRetour <> 0 Then Return False
 

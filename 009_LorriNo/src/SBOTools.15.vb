@@ -216,7 +216,7 @@ Partial Public Class SBOTools
                 CodeEtatFederal = vRec.Fields.Item("Code").Value
                 EtatFederal = vRec.Fields.Item("Name").Value
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(vRec)
+            If System.Runtime.InteropServices.Marshal.IsComObject(vRec) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(vRec)
             vRec = Nothing
 
             Return ToString(vFormat)
@@ -276,7 +276,7 @@ Partial Public Class SBOTools
                     oForm.Items.Item("1").Click(BoCellClickType.ct_Regular)
                 End If
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRec)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRec) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRec)
         End Function
 
 

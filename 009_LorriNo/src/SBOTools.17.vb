@@ -104,7 +104,7 @@ Partial Public Class SBOTools
                 ' There is no saved query with this name, so release the recordset before
                 ' returning -1.
                 If rcdq.EoF Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(rcdq)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(rcdq) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rcdq)
                     Return -1
                 Else
                     ' If several queries share the name, the first returned row wins.
@@ -167,14 +167,14 @@ Partial Public Class SBOTools
                     ' The DI error code from Add or Update is not returned; callers only ever
                     ' see -1 or 0.
                     If err <> 0 Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(FS)
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(rcdq)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(FS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(FS)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(rcdq) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rcdq)
                         Return -1
                     Else
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(FS)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(FS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(FS)
                     End If
                 End If
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(rcdq)
+                If System.Runtime.InteropServices.Marshal.IsComObject(rcdq) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rcdq)
                 Return 0
             End Function
 
@@ -258,7 +258,7 @@ Partial Public Class SBOTools
             DT = RecordsetToDatatable(rcd)
             ' The recordset is released as soon as it has been copied into a DataTable, before
             ' the file is written.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rcd)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rcd) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rcd)
 
             WriteDataTableInFile(DT, pFileName, pSeparator, pIncludeFieldName, pEncoding, pAppend)
         End Sub

@@ -129,10 +129,10 @@ Partial Public Class SBOTools
                 If InnerTrans Then SBOcomp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_Commit)
 
                 If Not w_DocSource Is Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(w_DocSource)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(w_DocSource) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(w_DocSource)
                 End If
                 If Not w_DocToAddBisDoc Is Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(w_DocToAddBisDoc)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(w_DocToAddBisDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(w_DocToAddBisDoc)
                 End If
 
                 Return ret

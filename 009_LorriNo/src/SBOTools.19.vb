@@ -123,7 +123,7 @@ Partial Public Class SBOTools
                 If Not Me.disposedValue Then
                     For Each ObjIterator As Object In Me.ColObject
                         Try
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(ObjIterator)
+                            If System.Runtime.InteropServices.Marshal.IsComObject(ObjIterator) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ObjIterator)
                         Catch ex As Exception
 
                         End Try
@@ -379,7 +379,7 @@ Partial Public Class SBOTools
                 DTable.TableName = "UKD1"
                 Me.ds.Tables.Add(DTable)
                 ' One recordset serves all five queries and is released once at the end.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+                If System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
             End Sub
 
             '/// <summary>

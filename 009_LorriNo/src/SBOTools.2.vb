@@ -256,7 +256,7 @@ Partial Public Class SBOTools
 		RS.DoQuery("SELECT 1 FROM ""CUFD"" WHERE UPPER(""TableID"") =UPPER('" & StrClean(sTbl) & "') AND UPPER(""AliasID"") =UPPER('" & StrClean(sUDF) & "')")
 		Dim rc As Boolean = Not RS.EoF
 		' The recordset is released right away rather than left for the garbage collector.
-		Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+		If Runtime.InteropServices.Marshal.IsComObject(RS) Then Runtime.InteropServices.Marshal.ReleaseComObject(RS)
 		Return rc
 	End Function
 
@@ -293,7 +293,7 @@ Partial Public Class SBOTools
 		Dim RS As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(BoObjectTypes.BoRecordset)
 		RS.DoQuery("SELECT 1 FROM ""CUFD"" INNER JOIN ""UFD1"" ON ""UFD1"".""TableID""=""CUFD"".""TableID"" AND ""UFD1"".""FieldID""=""CUFD"".""FieldID"" WHERE UPPER(""CUFD"".""TableID"")=UPPER('" & StrClean(sTbl) & "') AND UPPER(""CUFD"".""AliasID"")=UPPER('" & StrClean(sUDF) & "')AND UPPER(""UFD1"".""FldValue"")=UPPER('" & StrClean(pValue) & "')")
 		Dim rc As Boolean = Not RS.EoF
-		Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+		If Runtime.InteropServices.Marshal.IsComObject(RS) Then Runtime.InteropServices.Marshal.ReleaseComObject(RS)
 		Return rc
 	End Function
 
@@ -303,7 +303,7 @@ Partial Public Class SBOTools
 		' The second query lets callers pass a user table name with or without "@".
 		If r.EoF Then r.DoQuery("select * from ""OUKD""  where UPPER(""TableName"") = UPPER('@" & StrClean(pTable) & "') and UPPER(""KeyName"") =UPPER('" & StrClean(pIndexName) & "')")
 		Dim c = Not r.EoF
-		Runtime.InteropServices.Marshal.ReleaseComObject(r)
+		If Runtime.InteropServices.Marshal.IsComObject(r) Then Runtime.InteropServices.Marshal.ReleaseComObject(r)
 		Return c
 	End Function
 
@@ -331,7 +331,7 @@ Partial Public Class SBOTools
 		If pUnique Then c.Unique = BoYesNoEnum.tYES Else c.Unique = BoYesNoEnum.tNO
 		' This returns the DI result code, where 0 means success.
 		CreateIndex = c.Add()
-		Runtime.InteropServices.Marshal.ReleaseComObject(c)
+		If Runtime.InteropServices.Marshal.IsComObject(c) Then Runtime.InteropServices.Marshal.ReleaseComObject(c)
 	End Function
 
 	Public Shared Function RenameUDT(pTable As String, pNewDesc As String) As Integer
@@ -344,7 +344,7 @@ Partial Public Class SBOTools
 			RenameUDT = c.Update()
 		End If
 
-		Runtime.InteropServices.Marshal.ReleaseComObject(c)
+		If Runtime.InteropServices.Marshal.IsComObject(c) Then Runtime.InteropServices.Marshal.ReleaseComObject(c)
 
 	End Function
 
@@ -355,7 +355,7 @@ Partial Public Class SBOTools
 
 		If c.GetByKey(pTable) Then RemoveUDT = c.Remove()
 
-		Runtime.InteropServices.Marshal.ReleaseComObject(c)
+		If Runtime.InteropServices.Marshal.IsComObject(c) Then Runtime.InteropServices.Marshal.ReleaseComObject(c)
 
 	End Function
 
@@ -369,7 +369,7 @@ Partial Public Class SBOTools
 			RenameUDF = c.Update()
 		End If
 
-		Runtime.InteropServices.Marshal.ReleaseComObject(c)
+		If Runtime.InteropServices.Marshal.IsComObject(c) Then Runtime.InteropServices.Marshal.ReleaseComObject(c)
 	End Function
 
 	Public Shared Function RemoveUDF(pTable As String, pNomUDF As String) As Integer
@@ -381,7 +381,7 @@ Partial Public Class SBOTools
 			RemoveUDF = c.Remove()
 		End If
 
-		Runtime.InteropServices.Marshal.ReleaseComObject(c)
+		If Runtime.InteropServices.Marshal.IsComObject(c) Then Runtime.InteropServices.Marshal.ReleaseComObject(c)
 	End Function
 
 	Public Shared Function ResizeUDF(pTable As String, pNomUDF As String, pNewsize As Integer) As Integer
@@ -394,7 +394,7 @@ Partial Public Class SBOTools
 			ResizeUDF = c.Update()
 		End If
 
-		Runtime.InteropServices.Marshal.ReleaseComObject(c)
+		If Runtime.InteropServices.Marshal.IsComObject(c) Then Runtime.InteropServices.Marshal.ReleaseComObject(c)
 	End Function
 
 	Public Shared Function GetUDTDescription(pTable As String) As String
@@ -406,7 +406,7 @@ Partial Public Class SBOTools
 		Else
 			GetUDTDescription = r.Fields.Item(0).Value
 		End If
-		Runtime.InteropServices.Marshal.ReleaseComObject(r)
+		If Runtime.InteropServices.Marshal.IsComObject(r) Then Runtime.InteropServices.Marshal.ReleaseComObject(r)
 	End Function
 
 End Class

@@ -166,11 +166,11 @@ Partial Public Class SBOTools
                 If mUDF.Remove <> 0 Then
                     ' The metadata object is released before throwing so that it does not stay
                     ' held after the failure.
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(mUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
                     Throw New Exception("Erreur lors de la suppression de la ZU " & pTableID & ".U_" & pZUName & " avec le message suivant : " & SBOTools.SBOcomp.GetLastErrorDescription)
                 End If
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(mUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
             End Sub
 
 
@@ -202,12 +202,12 @@ Partial Public Class SBOTools
                     If mUDF.Update <> 0 Then Throw New Exception("L'élément '" & pValidValue & "' n'a pas pu être ajouté dans la ZU " & pTableID & ".U_" & pZUName)
                     ' A modal message is shown only after a successful add.
                     MsgBox("Ajout dans la ZU " & pTableID & ".U_" & pZUName & " de l'élément '" & pValidValue & "'", MsgBoxStyle.Information)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(mUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
                     Return True
                 End If
 
                 lp = Nothing
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(mUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
                 Return False
             End Function
 
@@ -517,7 +517,7 @@ Partial Public Class SBOTools
                 Dim RS As SAPquadaTec.Recordset = SBOTools.SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
                 RS.DoQuery("SELECT 1 from ""@OPT1_CTR_STATUS"" ")
                 If RS.EoF Then RS.DoQuery("Insert into ""@OPT1_CTR_STATUS"" (""Code"", ""Name"") values ('1','1')")
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
+                If System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
 
             End Function
         End Class

@@ -32,7 +32,7 @@ Partial Public Class SBOTools
         ' Returns Nothing when no field matches.
         If _rst.EoF Then _res = Nothing Else _res = _rst.Fields.Item(0).Value
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(_rst)
+        If System.Runtime.InteropServices.Marshal.IsComObject(_rst) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(_rst)
 
         Return _res
     End Function
@@ -54,7 +54,7 @@ Partial Public Class SBOTools
         ' -1 means no field matches.
         If _rst.EoF Then _res = -1 Else _res = _rst.Fields.Item(0).Value
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(_rst)
+        If System.Runtime.InteropServices.Marshal.IsComObject(_rst) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(_rst)
 
         Return _res
     End Function
@@ -74,7 +74,7 @@ Partial Public Class SBOTools
         ' -1 means no field matches.
         If _rst.EoF Then _res = -1 Else _res = _rst.Fields.Item(0).Value
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(_rst)
+        If System.Runtime.InteropServices.Marshal.IsComObject(_rst) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(_rst)
 
         Return _res
     End Function
@@ -473,8 +473,8 @@ Partial Public Class SBOTools
                     ' the data source is left unchanged.
                     _rst = _sbobob.Format_MoneyToString(CDbl(pValue), SAPquadaTec.BoMoneyPrecisionTypes.mpt_Price)
                     SBOforms.Item(pFormUID).DataSources.UserDataSources.Item(pBindAlias).ValueEx = _rst.Fields.Item(0).Value.ToString
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(_sbobob)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(_rst)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(_sbobob) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(_sbobob)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(_rst) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(_rst)
             End Select
         Catch ex As Exception
 

@@ -43,7 +43,7 @@ Partial Public Class SBOTools
             SBOcompSepMilClean = True
 
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
         End If
 
         If Not SBOcompHasSepMil Then
@@ -86,7 +86,7 @@ Partial Public Class SBOTools
 
             SBOcompClean = True
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
 
             US_CultureInfo = CultureInfo.InvariantCulture.Clone()
             US_CultureInfo.NumberFormat.NumberDecimalSeparator = "."
@@ -167,7 +167,7 @@ Partial Public Class SBOTools
             GetIntituleSerie = Rs.Fields.Item("SeriesName").Value
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
     End Function
 
     ''' <summary>
@@ -195,7 +195,7 @@ Partial Public Class SBOTools
             GetUnitCode = Rs.Fields.Item("UnitCode").Value
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
     End Function
 
 
@@ -223,7 +223,7 @@ Partial Public Class SBOTools
             GetListNum = -1
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
     End Function
     Public Shared Function GetItemPrice(ByVal pItemCode As String,
                                         Optional pCardCode As String = "",
@@ -240,8 +240,8 @@ Partial Public Class SBOTools
 
         RetVal = Rs.Fields.Item(0).Value
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oSBObob)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oSBObob) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oSBObob)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
 
         Return RetVal
     End Function
@@ -261,8 +261,8 @@ Partial Public Class SBOTools
 
         RetVal = Rs.Fields.Item(1).Value
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oSBObob)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oSBObob) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oSBObob)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
 
         Return RetVal
     End Function
@@ -283,7 +283,7 @@ Partial Public Class SBOTools
             GetInstallLocationContrat = Rs.Fields.Item(0).Value
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
     End Function
 #End Region
 
@@ -302,7 +302,7 @@ Partial Public Class SBOTools
             GetCardName = Rs.Fields.Item(0).Value
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
     End Function
 
 #End Region
@@ -335,9 +335,9 @@ Partial Public Class SBOTools
             Else
                 GetSelect = Rs.Fields.Item(0).Value.ToString()
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
         Catch ex As Exception
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
             Throw
         End Try
     End Function
@@ -348,7 +348,7 @@ Partial Public Class SBOTools
         Rs = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
 
         Rs.DoQuery(pReqSql)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
     End Sub
 
 #Region "Date - Heure Tools"
@@ -493,7 +493,7 @@ Partial Public Class SBOTools
             errCode = oUserPermissionTree.Update()
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserPermissionTree)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oUserPermissionTree) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserPermissionTree)
         Return errCode
     End Function
 
@@ -505,7 +505,7 @@ Partial Public Class SBOTools
             RemoveAuth = oUserPermissionTree.Remove()
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserPermissionTree)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oUserPermissionTree) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserPermissionTree)
     End Function
 #End Region
 #End Region

@@ -47,8 +47,8 @@ Partial Public Class SBOTools
             oCat.Name = CatName
 
             If oCat.Add <> 0 Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oCat)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oCat) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oCat)
                 Return -1
             End If
 
@@ -56,11 +56,11 @@ Partial Public Class SBOTools
             ' missing, the call returns -1 and nothing further is created.
             oRS.DoQuery("SELECT ""CategoryId"" FROM ""OQCN"" WHERE ""CatName""='" & Objets.StrClean(CatName, False) & "'")
             If oRS.EoF Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oCat)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oCat) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oCat)
                 Return -1
             Else
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oCat)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oCat) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oCat)
             End If
         End If
         ' CategoryId comes from whichever lookup ran last: the first one if the category existed,
@@ -100,8 +100,8 @@ Partial Public Class SBOTools
             RetCode = oQuery.Add
         End If
         If RetCode <> 0 Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oQuery)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oQuery) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oQuery)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
             Return -1
         End If
 
@@ -110,8 +110,8 @@ Partial Public Class SBOTools
         'Recuperation internal key
         oRS.DoQuery("SELECT ""IntrnalKey"" FROM ""OUQR"" WHERE ""QCategory""=" + CatID.ToString + " AND ""QName""='" & Objets.StrClean(QueryName, False) & "'")
         If oRS.EoF Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oQuery)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oQuery) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oQuery)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
             Return -1
         End If
         QueryID = oRS.Fields.Item("IntrnalKey").Value
@@ -175,17 +175,17 @@ Partial Public Class SBOTools
 
             End If
             If RetCode <> 0 Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oQuery)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oFormSearch)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oQuery) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oQuery)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oFormSearch) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oFormSearch)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
                 Return -1
             End If
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oFormSearch)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oFormSearch) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oFormSearch)
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oQuery)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oQuery) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oQuery)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
         Return 0
     End Function
 
@@ -277,20 +277,20 @@ Partial Public Class SBOTools
                 oUPT.UserPermissionForms.FormType = "11" + oRS.Fields.Item("TblNum").Value.ToString.PadLeft(3, "0"c)
                 oUPT.Options = SAPquadaTec.BoUPTOptions.bou_FullReadNone
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
                 ' The return value is the result code of Add. An existing permission returns 0 and
                 ' is left unchanged, and a missing table returns -1.
                 Return oUPT.Add
 
             Else
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
                 Return 0
 
             End If
         Else
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
             Return -1
 
         End If
@@ -311,7 +311,7 @@ Partial Public Class SBOTools
         ' The raw BoPermission value is converted to its valid-value string. GetAuth returns the
         ' same value as the enum instead.
         Dim toRet As String = oSBObob.ConvertEnumValueToValidValue("BoPermission", oRS.Fields.Item(0).Value)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
         Return toRet
     End Function
 
@@ -326,7 +326,7 @@ Partial Public Class SBOTools
         oSBObob = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)
         oRS = oSBObob.GetSystemPermission(SBOcomp.UserName, PermKey)
         Dim toRet As SAPquadaTec.BoPermission = oRS.Fields.Item(0).Value
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
         Return toRet
     End Function
 
@@ -347,12 +347,12 @@ Partial Public Class SBOTools
             oSBObob = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)
             oRS = oSBObob.GetSystemPermission(SBOcomp.UserName, "IXVINOR_UDT" + oRS.Fields.Item("TblNum").Value.ToString)
             toRet = oSBObob.ConvertEnumValueToValidValue("BoPermission", oRS.Fields.Item(0).Value)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
             Return toRet
 
         Else
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRS)
             ' A table missing from OUTB is reported as "N".
             Return "N"
 
@@ -380,12 +380,12 @@ Partial Public Class SBOTools
         oRs.DoQuery("SELECT CAST(11000+""TblNum"" AS VARCHAR(5)) AS ""FormID"" FROM ""OUTB"" WHERE ""TableName""='" & Objets.StrClean(tbNom, False) & "'")
 
         If oRs.EoF Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oRs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
             Throw New System.Exception("Table utilisateur '" + pUserTable + "' inexistante")
         End If
 
         GetUserTableFormID = oRs.Fields.Item(0).Value
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oRs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
     End Function
 
     ''' <summary>

@@ -391,8 +391,8 @@ Partial Public Class SBOTools
                         End Try
                         ' Both field wrappers are released on every pass, so no COM references
                         ' build up across the loop.
-                        If objField1 IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objField1)
-                        If objField2 IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objField2)
+                        If objField1 IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(objField1) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objField1)
+                        If objField2 IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(objField2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objField2)
                     End If
 ' Jump target used when no destination line matches the mapped price list.
 AddNew2:

@@ -376,16 +376,16 @@ Partial Public Class SBOTools
         If oContract.GetByKey(CInt(pContractID)) = False Then
             LastErrorNum = -1
             LastErrorString = "Contrat N°" & pContractID.ToString & " introuvable ou inaccessible"
-            Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oContract)
+            If Runtime.InteropServices.Marshal.IsComObject(oRs) Then Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
+            If Runtime.InteropServices.Marshal.IsComObject(oContract) Then Runtime.InteropServices.Marshal.ReleaseComObject(oContract)
             Return False
         End If
 
         ' Vérife qu'il est en FE
         If oContract.ContractType = BoContractTypes.ct_ItemGroup = True Or oContract.ContractType = BoContractTypes.ct_Customer = True Then
             AddLog("SBOTools:UnLinkServiceContract(" & pContractID.ToString & ") : Contrat déjà de type groupe d'article ou client ; délinkage inutile", TYPE_MESSAGE.WARNING)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oContract)
+            If Runtime.InteropServices.Marshal.IsComObject(oRs) Then Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
+            If Runtime.InteropServices.Marshal.IsComObject(oContract) Then Runtime.InteropServices.Marshal.ReleaseComObject(oContract)
             Return True
         End If
 
@@ -446,8 +446,8 @@ Partial Public Class SBOTools
 
             AddLog("SBOTools:UnLinkServiceContract(" & pContractID.ToString & ") Ok", TYPE_MESSAGE.WARNING)
 
-            Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oContract)
+            If Runtime.InteropServices.Marshal.IsComObject(oRs) Then Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
+            If Runtime.InteropServices.Marshal.IsComObject(oContract) Then Runtime.InteropServices.Marshal.ReleaseComObject(oContract)
             Return True
         Else
             ' GetLastError fills LastErrorNum and LastErrorString from the DI API's last failure.
@@ -456,8 +456,8 @@ Partial Public Class SBOTools
 
             AddLog("SBOTools:UnLinkServiceContract(" & pContractID.ToString & ") FAILED : " & LastErrorString, TYPE_MESSAGE.ERREUR)
 
-            Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oContract)
+            If Runtime.InteropServices.Marshal.IsComObject(oRs) Then Runtime.InteropServices.Marshal.ReleaseComObject(oRs)
+            If Runtime.InteropServices.Marshal.IsComObject(oContract) Then Runtime.InteropServices.Marshal.ReleaseComObject(oContract)
 
             Return False
         End If

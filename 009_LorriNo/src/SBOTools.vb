@@ -46,7 +46,7 @@ Partial Public Class SBOTools
                 cUserTable.TableDescription = "Logs IXVINOR_SBOTools"
                 cUserTable.TableType = SAPquadaTec.BoUTBTableType.bott_NoObject
                 errCode = cUserTable.Add
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(cUserTable)
+                If System.Runtime.InteropServices.Marshal.IsComObject(cUserTable) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUserTable)
                 If errCode <> 0 Then
                     Return False
                 End If
@@ -58,7 +58,7 @@ Partial Public Class SBOTools
                 cUDF.Type = SAPquadaTec.BoFieldTypes.db_Alpha
                 cUDF.EditSize = 50
                 errCode = cUDF.Add
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
                 If errCode <> 0 Then
                     Return False
                 End If
@@ -70,7 +70,7 @@ Partial Public Class SBOTools
                 cUDF.Type = SAPquadaTec.BoFieldTypes.db_Alpha
                 cUDF.EditSize = 30
                 errCode = cUDF.Add
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
                 If errCode <> 0 Then
                     Return False
                 End If
@@ -82,7 +82,7 @@ Partial Public Class SBOTools
                 cUDF.Type = SAPquadaTec.BoFieldTypes.db_Alpha
                 cUDF.EditSize = 100
                 errCode = cUDF.Add
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
                 If errCode <> 0 Then
                     Return False
                 End If
@@ -94,7 +94,7 @@ Partial Public Class SBOTools
                 cUDF.Type = SAPquadaTec.BoFieldTypes.db_Alpha
                 cUDF.EditSize = 100
                 errCode = cUDF.Add
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
                 If errCode <> 0 Then
                     Return False
                 End If
@@ -105,7 +105,7 @@ Partial Public Class SBOTools
                 cUDF.Description = "Details"
                 cUDF.Type = SAPquadaTec.BoFieldTypes.db_Memo
                 errCode = cUDF.Add
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
                 cUDF = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserFields)
                 If errCode <> 0 Then
                     Return False
@@ -116,7 +116,7 @@ Partial Public Class SBOTools
                 cUDF.Description = "Level"
                 cUDF.Type = SAPquadaTec.BoFieldTypes.db_Numeric
                 errCode = cUDF.Add
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
                 If errCode <> 0 Then
                     Return False
                 End If
@@ -128,7 +128,7 @@ Partial Public Class SBOTools
                 cUDF.Type = SAPquadaTec.BoFieldTypes.db_Alpha
                 cUDF.Size = 30
                 errCode = cUDF.Add
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+                If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
                 If errCode <> 0 Then
                     Return False
                 End If
@@ -145,7 +145,7 @@ Partial Public Class SBOTools
             cUserTable.TableDescription = "Paramètres Logs IXVINOR_SBOTools"
             cUserTable.TableType = SAPquadaTec.BoUTBTableType.bott_NoObject
             errCode = cUserTable.Add
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUserTable)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUserTable) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUserTable)
             If errCode <> 0 Then
                 Return False
             End If
@@ -158,7 +158,7 @@ Partial Public Class SBOTools
             cUDF.Size = 30
             cUDF.DefaultValue = "*"
             errCode = cUDF.Add
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
             If errCode <> 0 Then
                 Return False
             End If
@@ -171,7 +171,7 @@ Partial Public Class SBOTools
             cUDF.Size = 30
             cUDF.DefaultValue = "*"
             errCode = cUDF.Add
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
             If errCode <> 0 Then
                 Return False
             End If
@@ -192,7 +192,7 @@ Partial Public Class SBOTools
             cUDF.ValidValues.Description = "UserReg Pref."
             cUDF.DefaultValue = "-"
             errCode = cUDF.Add
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
             If errCode <> 0 Then
                 Return False
             End If
@@ -213,7 +213,7 @@ Partial Public Class SBOTools
             cUDF.Size = 1
             cUDF.DefaultValue = "-"
             errCode = cUDF.Add
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
             If errCode <> 0 Then
                 Return False
             End If
@@ -225,7 +225,7 @@ Partial Public Class SBOTools
             cUDF.Type = SAPquadaTec.BoFieldTypes.db_Numeric
             cUDF.DefaultValue = -1
             errCode = cUDF.Add
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
             If errCode <> 0 Then
                 Return False
             End If
@@ -237,7 +237,7 @@ Partial Public Class SBOTools
             cUDF.Type = SAPquadaTec.BoFieldTypes.db_Numeric
             cUDF.DefaultValue = -1
             errCode = cUDF.Add
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
             If errCode <> 0 Then
                 Return False
             End If
@@ -251,17 +251,17 @@ Partial Public Class SBOTools
             cUDF.Size = 250
             cUDF.DefaultValue = ""
             errCode = cUDF.Add
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
             If errCode <> 0 Then
                 Return False
             End If
 
         End If
         If Not cUserTable Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUserTable)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUserTable) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUserTable)
         End If
         If Not cUDF Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
+            If System.Runtime.InteropServices.Marshal.IsComObject(cUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cUDF)
 
         End If
 
@@ -315,10 +315,10 @@ Partial Public Class SBOTools
                 End If
             End If
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
 
         Catch ex As Exception
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
             Throw ex
         End Try
 
@@ -458,10 +458,10 @@ Partial Public Class SBOTools
                 rs.DoQuery("COMMIT")
             End If
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
 
         Catch ex As Exception
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
+            If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
             Throw
         End Try
 

@@ -102,7 +102,7 @@ Partial Public Class SBOTools
 
                         ' Rows added before a failing row remain in the table.
                         If odt.Add <> 0 Then
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
+                            If System.Runtime.InteropServices.Marshal.IsComObject(odt) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
                             Throw New Exception("Erreur lors de l'ajout de la ligne suivante dans la table 'OPT1_DEEE' : '" & T & "'" & vbCrLf & _
                                                 "Avec le message suivant : " & SBOcomp.GetLastErrorDescription)
                         End If
@@ -115,7 +115,7 @@ Partial Public Class SBOTools
                         End If
                     Loop
 
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(odt) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
 
 
                     tmp = True
@@ -196,7 +196,7 @@ Partial Public Class SBOTools
                         odt.UserFields.Fields.Item("U_MontantS").Value = Values(6)
 
                         If odt.Add <> 0 Then
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
+                            If System.Runtime.InteropServices.Marshal.IsComObject(odt) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
                             Throw New Exception("Erreur lors de l'ajout de la ligne suivante dans la table 'OPT1_SORECOP' : '" & T & "'" & vbCrLf & _
                                                 "Avec le message suivant : " & SBOcomp.GetLastErrorDescription)
                         End If
@@ -209,7 +209,7 @@ Partial Public Class SBOTools
                         End If
                     Loop
 
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(odt) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
 
 
                     tmp = True

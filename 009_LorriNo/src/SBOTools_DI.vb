@@ -32,7 +32,7 @@ Partial Public Class SBOTools
                         efSta = CInt(Tb.Fields.Item("U_ApprovedValue").Value)
                         trmSta = CInt(Tb.Fields.Item("U_TerminatedValue").Value)
                     End If
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(Tb) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Tb)
                 End If
                 ' Any status not listed below makes the function return 0, the Integer default.
                 Select Case pRequiredStatus

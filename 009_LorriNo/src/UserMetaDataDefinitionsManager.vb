@@ -82,7 +82,7 @@ Partial Public Class SBOTools
                     If tb = "" Then ColIndexsToCreate.Add(tmpTable & "." & tmpIdxName)
                 Next
 
-                Marshal.ReleaseComObject(rs)
+                If Marshal.IsComObject(rs) Then Marshal.ReleaseComObject(rs)
 
                 If ColTablesToCreate.Count <= 0 AndAlso
                     ColFieldsToCreate.Count <= 0 AndAlso
@@ -188,7 +188,7 @@ Partial Public Class SBOTools
                     iRet = UserTable.Add
                     ' A throw here skips the ReleaseComObject call on the next line.
                     If iRet <> 0 Then Throw New Exception("Impossible de créer la table " & MainTableToCreate & " : " & SBOcomp.GetLastErrorDescription())
-                    Marshal.ReleaseComObject(UserTable)
+                    If Marshal.IsComObject(UserTable) Then Marshal.ReleaseComObject(UserTable)
 
                     ProgCurrentRecNb += 1
                     If useB1PB Then ProgBar.Value = ProgCurrentRecNb
@@ -261,7 +261,7 @@ Partial Public Class SBOTools
                     Dim iRet As Integer = -99
                     iRet = UserField.Add
                     If iRet <> 0 Then Throw New Exception("Impossible de créer le champ " & FieldToCreate & " : " & SBOcomp.GetLastErrorDescription())
-                    Marshal.ReleaseComObject(UserField)
+                    If Marshal.IsComObject(UserField) Then Marshal.ReleaseComObject(UserField)
 
                     ProgCurrentRecNb += 1
                     If useB1PB Then ProgBar.Value = ProgCurrentRecNb
@@ -299,7 +299,7 @@ Partial Public Class SBOTools
                     Dim iRet As Integer = -99
                     iRet = UserKeyIndex.Add
                     If iRet <> 0 Then Throw New Exception("Impossible de créer l'index " & IndexToCreate & " : " & SBOcomp.GetLastErrorDescription())
-                    Marshal.ReleaseComObject(UserKeyIndex)
+                    If Marshal.IsComObject(UserKeyIndex) Then Marshal.ReleaseComObject(UserKeyIndex)
 
                     ProgCurrentRecNb += 1
                     If useB1PB Then ProgBar.Value = ProgCurrentRecNb
@@ -308,7 +308,7 @@ Partial Public Class SBOTools
 
                 If useB1PB Then
                     ProgBar.Stop()
-                    Marshal.ReleaseComObject(ProgBar)
+                    If Marshal.IsComObject(ProgBar) Then Marshal.ReleaseComObject(ProgBar)
                 End If
 
                 If SBOapp IsNot Nothing Then

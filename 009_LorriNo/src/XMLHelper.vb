@@ -82,7 +82,7 @@ Public Class XMLHelper
         ''' </summary>
         Public Sub Dispose() Implements IDisposable.Dispose
             If Not Me.oDoc Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.oDoc)
+                If System.Runtime.InteropServices.Marshal.IsComObject(Me.oDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.oDoc)
                 Me.oDoc = Nothing
             End If
         End Sub
@@ -276,7 +276,7 @@ Public Class XMLHelper
                 End If
             End With
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(BrowseDoc)
+            If System.Runtime.InteropServices.Marshal.IsComObject(BrowseDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(BrowseDoc)
         End Sub
 
         Private Function CorrigeDoc(ByRef pDoc As SAPquadaTec.Documents)

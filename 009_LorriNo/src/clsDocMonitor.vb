@@ -59,7 +59,7 @@ Public Class clsDocMonitor
             lErr = objUserTablesMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer la table IXVINOR_DocOuverts : " & SBOcomp.GetLastErrorDescription)
 
-            Runtime.InteropServices.Marshal.ReleaseComObject(objUserTablesMD)
+            If Runtime.InteropServices.Marshal.IsComObject(objUserTablesMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(objUserTablesMD)
             blnResult = True
         End If
 
@@ -73,7 +73,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.EditSize = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'AppName' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -86,7 +86,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.EditSize = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'HostName' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -99,7 +99,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.EditSize = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'ProcessID' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -112,7 +112,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.EditSize = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'LoginWin' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -125,7 +125,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.EditSize = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'LoginSBO' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -138,7 +138,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.Size = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'Series' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -152,7 +152,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.Size = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'DocNum' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -166,7 +166,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.Size = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'FirstSeen' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -180,7 +180,7 @@ Public Class clsDocMonitor
             oUserFieldsMD.Size = 250
             lErr = oUserFieldsMD.Add
             If lErr <> 0 Then Throw New Exception("Impossible de créer le champ 'LastSeen' pour la table 'IXVINOR_DocOuverts' : " & SBOcomp.GetLastErrorDescription)
-            Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+            If Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
             blnResult = True
         End If
 
@@ -224,7 +224,7 @@ Public Class clsDocMonitor
         Else
             mrecTmp = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
             mrecTmp.DoQuery(mstrSQL)
-            Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
+            If Runtime.InteropServices.Marshal.IsComObject(mrecTmp) Then Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
         End If
 
     End Sub
@@ -244,7 +244,7 @@ Public Class clsDocMonitor
         Else
             Dim mrecTmp As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
             mrecTmp.DoQuery(mstrSQL)
-            Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
+            If Runtime.InteropServices.Marshal.IsComObject(mrecTmp) Then Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
         End If
     End Sub
 
@@ -264,7 +264,7 @@ Public Class clsDocMonitor
         Else
             Dim mrecTmp As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
             mrecTmp.DoQuery(mstrSQL)
-            Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
+            If Runtime.InteropServices.Marshal.IsComObject(mrecTmp) Then Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
         End If
 
 
@@ -298,7 +298,7 @@ Public Class clsDocMonitor
                 If SBOcomp Is Nothing Then SBOcomp = SBOTools.SBOcomp
                 Dim mrecTmp As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
                 mrecTmp.DoQuery(mstrSQL)
-                Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
+                If Runtime.InteropServices.Marshal.IsComObject(mrecTmp) Then Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
             Catch ex As Exception
                 SBOTools.AddLog("clsDocMonitor.ClearForProcess : " & ex.Message, 1)
             End Try
@@ -367,7 +367,7 @@ Public Class clsDocMonitor
                 mrstTmp.MoveNext()
             Loop
 
-            Runtime.InteropServices.Marshal.ReleaseComObject(mrstTmp)
+            If Runtime.InteropServices.Marshal.IsComObject(mrstTmp) Then Runtime.InteropServices.Marshal.ReleaseComObject(mrstTmp)
         End If
     End Sub
     Shared Sub ClearOlderThan(pSeconds As Long)
@@ -390,7 +390,7 @@ Public Class clsDocMonitor
         Else
             Dim mrecTmp As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
             mrecTmp.DoQuery(mstrSQL)
-            Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
+            If Runtime.InteropServices.Marshal.IsComObject(mrecTmp) Then Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
         End If
     End Sub
 #End Region

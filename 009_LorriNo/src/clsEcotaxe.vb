@@ -103,7 +103,7 @@ Public Class clsEcotaxe
                         If oUserFieldsMD.Update() <> 0 Then Throw New Exception(SBOcomp.GetLastErrorDescription)
                         blnOutput = True
                     End If
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oUserFieldsMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFieldsMD)
                 End If
             Else
                 'Suppression des champs en trop
@@ -128,7 +128,7 @@ Public Class clsEcotaxe
 
                         If oUMD.Add() <> 0 Then Throw New Exception("Impossible de créer le champ '" & CategoryFMS & i.ToString & "' pour la table 'OITM' : " & SBOcomp.GetLastErrorDescription)
 
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(oUMD)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(oUMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUMD)
                         blnOutput = True
                     End If
                 Next
@@ -171,7 +171,7 @@ Public Class clsEcotaxe
                 If oUDOMD.Add <> 0 Then Throw New Exception("Impossible de créer l'UDO OPT1_ECOTAXE : " & SBOcomp.GetLastErrorDescription)
                 blnOutput = True
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUDOMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUDOMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUDOMD)
             oUDOMD = Nothing
 
             'Ajout du champ formaté de liaison de l'UDO à Fret SAP
@@ -316,7 +316,7 @@ Public Class clsEcotaxe
                     End Try
                 End If
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oGS)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oGS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oGS)
 
             Catch ex As Exception
                 Throw New Exception("Erreur lors de la récupération des règles d'ecotaxe (ancien système vers le nouveau) : " & ex.Message, ex)
@@ -656,9 +656,9 @@ Public Class clsEcotaxe
                     If line Is Nothing Then Exit While
 
                     colonne = line.Split(vbTab)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oGDLine)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oGDColl)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oGD)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oGDLine) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oGDLine)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oGDColl) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oGDColl)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oGD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oGD)
                 End While
             End If
 
@@ -717,9 +717,9 @@ Public Class clsEcotaxe
 
                     colonne = line.Split(vbTab)
 
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oGDLine)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oGDColl)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oGD)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oGDLine) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oGDLine)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oGDColl) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oGDColl)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oGD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oGD)
                 End While
             End If
 
@@ -818,7 +818,7 @@ Public Class clsEcotaxe
         ' missing.
         If Not CBool(oUMD.GetByKey("OPT1_ECOTAXE")) Then
             AddLog("L'UDO ""OPT1_ECOTAXE"" n'existe pas => vérification par présence de l'UDT ""OPT1_DEEE""", 6)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUMD)
             If UDTExists("OPT1_DEEE") Then
                 AddLog("L'UDT ""OPT1_DEEE"" existe => mode de gestion = " & en_EcotaxeManagement.DEEE_SORECOP_UDT.ToString, 6)
                 Return en_EcotaxeManagement.DEEE_SORECOP_UDT
@@ -828,7 +828,7 @@ Public Class clsEcotaxe
             End If
         Else
             AddLog("L'UDO ""OPT1_ECOTAXE"" existe => mode de gestion = " & en_EcotaxeManagement.Ecotaxe_UDO.ToString, 6)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUMD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oUMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUMD)
             Return en_EcotaxeManagement.Ecotaxe_UDO
         End If
     End Function

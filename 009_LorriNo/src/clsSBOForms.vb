@@ -278,10 +278,10 @@ Public MustInherit Class clsSBOForms
                 Else
                     tKey = tRs.Fields.Item("U_" & KeyField).Value
                 End If
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(tRs)
+                If System.Runtime.InteropServices.Marshal.IsComObject(tRs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(tRs)
                 Load(tKey)
             ElseIf tRs.RecordCount > 1 Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(tRs)
+                If System.Runtime.InteropServices.Marshal.IsComObject(tRs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(tRs)
                 Dim tUID2 As String = UI.Forms.LoadFromXML("frmSelect.srf", "")
                 Dim tdlg As SAPbouiCOM.Form = SBOforms.Item(tUID2)
                 tdlg.Title = "Recherche " & MyForm.SBOForm.Title
