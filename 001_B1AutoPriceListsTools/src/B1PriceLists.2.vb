@@ -67,17 +67,8 @@ Partial Public Class B1PriceLists
     Public UpdateNomenclatureVentesComp As Boolean = False
     Public UpdateNomenclatureProdComp As Boolean = False
 
-    Public Enum en_UpdateNomenclatureProdComp_CalculationMethod
-        Standard = 0
-        VariableBasePrice
-    End Enum
     Public UpdateNomenclatureProdComp_CalculationMethod As en_UpdateNomenclatureProdComp_CalculationMethod = en_UpdateNomenclatureProdComp_CalculationMethod.Standard
 
-    Public Enum en_DisassemblyBoM_VentilationType
-        Equivalence = 0
-        Cost
-        Quantity
-    End Enum
     Public DisassemblyBoM_VentilationType As en_DisassemblyBoM_VentilationType = en_DisassemblyBoM_VentilationType.Quantity
 #End Region
 

@@ -13,7 +13,7 @@ Partial Public Class B1PriceLists
     ''' </summary>
     Private Function DoNomenclatureUpdatePrice(ByVal pMode As Char, ByRef pComp As SAPquadaTec.Company, _
                                                ByVal pItemCode As String, ByRef pColAlreadyUpdated As Collection, _
-                                               ByVal pinfos, ByVal pmyapp) As Boolean
+                                               ByVal pinfos As Object, ByVal pmyapp As Object) As Boolean
 
         Dim BasePriceNomenclautreComponents As String
         Dim TargetPriceListNomenclatures As String

@@ -139,17 +139,10 @@ Partial Public Class B1PriceLists : Implements System.Runtime.Serialization.ISer
 #End Region
 
 #Region "Update NomenclaturePrice Composants"
-    Public Enum en_UpdateNomenclatureProdComp_CalculationMethod
-        BasicVariableCost
-    End Enum
 #End Region
 
 #Region "Update BoM Disassembly"
     Public DisassemblyBoM_BasePrice As String
-    Public Enum en_DisassemblyBoM_VentilationType
-        Quantity
-        UDF_Coeff
-    End Enum
     Private Const en_DisassemblyBoM_VentilationType_strQty As String = "Quantité"
     Private Const en_DisassemblyBoM_VentilationType_strUDF As String = "ZU Coefficient"
     Public Shared Function en_DisassemblyBoM_VentilationType_ToString(pVentilationType As en_DisassemblyBoM_VentilationType) As String

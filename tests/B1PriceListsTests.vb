@@ -1,0 +1,55 @@
+Imports B1_AutoPriceLists_Tools
+
+Public Class B1PriceListsTests
+
+    Private Shared Function NewCompanyWithParamsTable(pNom As String) As SAPquadaTec.Company
+        Dim oCompany As SAPquadaTec.Company = NewDiCompany(pNom)
+        LorriNo.SBOTools.SBOcomp = oCompany
+        LorriNo.SBOTools.SQLExec("CREATE TABLE ""@SYMETIX_B1APL_PARAMS"" (Code nvarchar(30), Name nvarchar(30), U_Params ntext, U_Instance int)")
+        Return oCompany
+    End Function
+
+    <Fact>
+    Public Sub A1_RulesRoundTripThroughXmlAndTheUserTable()
+        Dim oCompany = NewCompanyWithParamsTable("B1APL_A1")
+        Dim rules As New B1PriceLists With {.DBName = "B1APL_A1", .UpdatePricesFromZU = True}
+        rules.AddPriceList_FromZU("Prix public", "U_PrixPublic", "EUR")
+        rules.AddPriceList_FromZU("Prix d'été", "U_PrixEte", "USD")
+        Assert.Throws(Of Exception)(Sub() rules.AddPriceList_FromZU("", "U_X", "EUR"))
+
+        Dim copie As B1PriceLists = B1PriceLists.FromXML(rules.ToXML())
+        Assert.Equal(2, copie.ZU_ListCount)
+        Assert.Equal("Prix d'été", copie.ZU_ListName(1))
+
+        rules.SaveToUDT()
+        Dim relu As B1PriceLists = B1PriceLists.LoadFromUDT("B1APL_A1", 0, oCompany)
+        Assert.True(relu.UpdatePricesFromZU)
+        Assert.Equal(2, relu.ZU_ListCount)
+        Assert.Equal("U_PrixEte", relu.ZU_Src(1))
+        Assert.Equal("USD", relu.ZU_Devise(1))
+    End Sub
+
+    <Fact>
+    Public Sub Licence_WithoutOneTheUpdatesRefuseToRun()
+        Assert.NotEqual("OK", B1AutoPriceLists_Tools.CheckLicence())
+        NewCompanyWithParamsTable("B1APL_LIC")
+        Dim rules As New B1PriceLists With {.DBName = "B1APL_LIC", .UpdatePricesFromZU = True}
+        rules.AddPriceList_FromZU("Prix public", "U_PrixPublic", "EUR")
+        Assert.False(rules.DoPriceUpdate())
+        Assert.Contains("Votre licence ne permet pas d'exécuter cette mise à jour", B1AutoPriceLists_Tools.logger.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Service_WithoutLicenceLogsAndEnds()
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim log As String = Path.Combine(dir, "B1AutoPriceLists.log")
+        Dim verrou As String = Path.Combine(Path.GetTempPath(), "b1apl-test-" & Guid.NewGuid().ToString("N") & ".lock")
+        IO.File.Delete(log)
+        Dim psi As New ProcessStartInfo("mono-service", "-d:" & dir & " -l:" & verrou & " -n:Service1 --debug B1AutoPriceListsSRV.exe") With {.UseShellExecute = False, .WorkingDirectory = dir}
+        Using p As Process = Process.Start(psi)
+            Assert.True(p.WaitForExit(60000))
+        End Using
+        Assert.Contains("Impossible de démarrer le service : ", IO.File.ReadAllText(log))
+        IO.File.Delete(verrou)
+    End Sub
+End Class
