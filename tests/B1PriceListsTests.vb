@@ -30,6 +30,28 @@ Public Class B1PriceListsTests
     End Sub
 
     <Fact>
+    Public Sub A2_PriceListTakesTheItemUserField()
+        Dim oCompany = NewCompanyWithParamsTable("B1APL_A2")
+        LorriNo.SBOTools.SQLExec("INSERT INTO OADM (CompnyName, MainCurncy) VALUES ('Test', 'EUR')")
+        LorriNo.SBOTools.SQLExec("INSERT INTO OPLN (ListNum, ListName) VALUES (1, 'Base'), (2, 'Prix public')")
+        LorriNo.SBOTools.SQLExec("ALTER TABLE OITM ADD COLUMN U_PrixPublic numeric(19,6)")
+        LorriNo.SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName, U_PrixPublic) VALUES ('A1', 'Article 1', 12.5), ('A2', 'Article 2', 7)")
+        LorriNo.SBOTools.SQLExec("INSERT INTO ITM1 (ItemCode, PriceList, Price, Currency) VALUES ('A1', 1, 3, 'EUR'), ('A1', 2, 10, 'EUR'), ('A2', 1, 3, 'EUR'), ('A2', 2, 7, 'EUR')")
+        Dim rules As New B1PriceLists With {.DBName = "B1APL_A2", .UpdatePricesFromZU = True}
+        rules.AddPriceList_FromZU("Prix public", "U_PrixPublic", "USD")
+
+        ' Les options qu'une licence chargée donnerait, posées par le test lui-même
+        Dim options = GetType(LorriNo.LicenseLib).GetField("_Options", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        options.SetValue(Nothing, "UPDATELIST")
+        Try
+            Assert.True(rules.DoPriceUpdate(), B1AutoPriceLists_Tools.logger.Text)
+        Finally
+            options.SetValue(Nothing, "")
+        End Try
+        Assert.Equal("12.5 USD|7 USD|3 EUR", LorriNo.SBOTools.GetSelect("SELECT group_concat(Price || ' ' || Currency, '|') FROM (SELECT Price, Currency FROM ITM1 ORDER BY PriceList DESC, ItemCode LIMIT 3)"))
+    End Sub
+
+    <Fact>
     Public Sub Licence_WithoutOneTheUpdatesRefuseToRun()
         Assert.NotEqual("OK", B1AutoPriceLists_Tools.CheckLicence())
         NewCompanyWithParamsTable("B1APL_LIC")

@@ -1,3 +1,6 @@
+' SBOTools.SBOcomp et les paramètres du registre sont partagés : les tests tournent l'un après l'autre.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>Bases des tests : un fichier SQLite de société neuf, et la MariaDB locale lancée par .ci/mariadb.</summary>
 Public Module TestDb
     Public ReadOnly OdbcCnx As String = If(Environment.GetEnvironmentVariable("OBSATIX_TEST_ODBC"),
