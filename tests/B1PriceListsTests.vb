@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports B1_AutoPriceLists_Tools
 
 Public Class B1PriceListsTests
@@ -59,6 +60,30 @@ Public Class B1PriceListsTests
         rules.AddPriceList_FromZU("Prix public", "U_PrixPublic", "EUR")
         Assert.False(rules.DoPriceUpdate())
         Assert.Contains("Votre licence ne permet pas d'exécuter cette mise à jour", B1AutoPriceLists_Tools.logger.Text)
+    End Sub
+
+    <Fact>
+    Public Sub P3_ConfigurationProgramSavesTheRulesOfTheChosenCompany()
+        Dim oCompany = NewCompanyWithParamsTable("B1APL_P3")
+        ObsaTix.Objets.GlobalSaveSetting("B1AutoPriceLists", "ConfigGénérale", "Societes", "B1APL_P3")
+        Try
+            B1AutoPriceLists_Tools.Settings(True)
+            Using f As New B1_AutoPriceLists.FrmMaster
+                Dim c = Function(pNom As String) f.GetType().GetProperty(pNom, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                f.Show()
+                Dim cSociete As ComboBox = c("cSociete")
+                Assert.Equal({"B1APL_P3"}, cSociete.Items.Cast(Of String).ToArray())
+                cSociete.SelectedIndex = 0
+                CType(c("chUpdateZU"), CheckBox).Checked = True
+                CType(c("bSaveSoc"), Button).PerformClick()
+                Assert.Contains("enregistrés", CType(c("tStatusText"), ToolStripStatusLabel).Text)
+                f.Close()
+            End Using
+            Assert.True(B1PriceLists.LoadFromUDT("B1APL_P3", 0, oCompany).UpdatePricesFromZU)
+        Finally
+            ObsaTix.Objets.GlobalDropSetting("B1AutoPriceLists", "ConfigGénérale", "Societes")
+            B1AutoPriceLists_Tools.Settings(True)
+        End Try
     End Sub
 
     <Fact>
