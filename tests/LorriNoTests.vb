@@ -10,4 +10,18 @@ Public Class LorriNoTests
         Assert.Equal("", SBOTools.GetSelect("SELECT ItemName FROM OITM WHERE ItemCode = 'ZZ'"))
         Assert.Equal("Article 1", SBOTools.GetSelectFromWhere("ItemName", "OITM", "ItemCode", "'A1'"))
     End Sub
+
+    <Fact>
+    Public Sub S13_CorrigeFormSizeRaisesTheMaximumToTheLastItemButTheGrid()
+        Dim oGui As New SAPbouiCOM.SboGuiApi()
+        oGui.Connect("test")
+        Dim oApp As SAPbouiCOM.Application = oGui.GetApplication()
+        oApp.LoadBatchActions("<Application><forms><action type=""add""><form uid=""S13"" FormType=""S13"" client_width=""200"" client_height=""100""><items><action type=""add"">" &
+            "<item uid=""e"" type=""" & CInt(SAPbouiCOM.BoFormItemTypes.it_EDIT) & """ left=""10"" top=""300"" width=""400"" height=""15""/>" &
+            "<item uid=""g"" type=""117"" left=""0"" top=""0"" width=""900"" height=""900""/></action></items></form></action></forms></Application>")
+        Dim oForm As SAPbouiCOM.Form = oApp.Forms.Item("S13")
+        SBOTools.UI.Forms.CorrigeFormSize(oForm)
+        Assert.Equal(315, oForm.MaxHeight)
+        Assert.Equal(410, oForm.MaxWidth)
+    End Sub
 End Class

@@ -499,9 +499,9 @@ Partial Public Class SBOTools
                 ' and the largest end over all non-117 items becomes the height bound.
                 For Each item As XmlNode In oXmlDoc.SelectSingleNode("/Application/forms/action/form/items/action").ChildNodes
                     ' pas besoin de la grille ici
-                    If CType(item.Attributes.Item("type").Value, Integer) <> 117 Then ' grid
-                        Dim H As Integer = CType(item.Attributes.Item("top").Value, Integer) + CType(item.Attributes.Item("height").Value, Integer)
-                        Dim W As Integer = CType(item.Attributes.Item("left").Value, Integer) + CType(item.Attributes.Item("width").Value, Integer)
+                    If CType(item.Attributes("type").Value, Integer) <> 117 Then ' grid
+                        Dim H As Integer = CType(item.Attributes("top").Value, Integer) + CType(item.Attributes("height").Value, Integer)
+                        Dim W As Integer = CType(item.Attributes("left").Value, Integer) + CType(item.Attributes("width").Value, Integer)
                         If (endform < H) Then endform = H
                         If (rightform < W) Then rightform = W
                     End If
