@@ -26,4 +26,13 @@ Public Module TestDb
         oRs.DoQuery(IO.File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "schema.sql")))
         Return oCompany
     End Function
+
+    ''' <summary>Démarre une extension comme le client SAP : base de société neuve, SAPBOUICOM_COMPANYDB, puis SBOTools.Connect.</summary>
+    Public Function ConnectAddOn(pNom As String) As SAPquadaTec.Company
+        NewDiCompany(pNom).Disconnect()
+        Environment.SetEnvironmentVariable("SAPBOUICOM_COMPANYDB", pNom)
+        SAPbouiCOM.Application.Current = Nothing
+        Assert.True(LorriNo.SBOTools.Connect(), LorriNo.SBOTools.LastErrorString)
+        Return LorriNo.SBOTools.SBOcomp
+    End Function
 End Module

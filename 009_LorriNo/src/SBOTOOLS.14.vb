@@ -340,7 +340,7 @@ Partial Public Class SBOTools
     ''' License form events go to LicenseLib and stop there. Exceptions are shown in a message box
     ''' instead of propagating into the UI API event call.
     ''' </summary>
-    Private Shared Sub SBOapp_ItemEvent(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
+    Private Shared Sub SBOapp_ItemEvent(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean) Handles _SBOapp.ItemEvent
         Try
             If pVal.FormTypeEx = "IXVINOR_Licence" Then
                 LicenseLib.FrmLicense_ItemEvent(FormUID, pVal, BubbleEvent)

@@ -76,6 +76,7 @@ Partial Public Class SBOTools
 					If errCode = 0 Then
 						' SBOcomp is replaced only after Connect returns 0.
 						SBOcomp = cmp
+						IsB1HVersion = (SBOcomp.DbServerType = SAPquadaTec.BoDataServerTypes.dst_HANADB)
 						Return True
 					Else
 						LastErrorSource = "SBOTools.Connect"
@@ -104,6 +105,7 @@ Partial Public Class SBOTools
 				' The DI company is taken from the running UI session, so no separate login or
 				' cookie exchange is needed.
 				SBOcomp = SBOapp.Company.GetDICompany()
+				IsB1HVersion = (SBOcomp.DbServerType = SAPquadaTec.BoDataServerTypes.dst_HANADB)
 
 				Return True
 			End If

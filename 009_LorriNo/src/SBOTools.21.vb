@@ -1,7 +1,17 @@
-Partial Public Class SBOTools
+﻿Partial Public Class SBOTools
 
     ' Connexions UI et DI partagées (affectées par Connect, ConnectOnlyUI, clsExtensionBase ou l'appelant)
-    Public Shared SBOapp As SAPbouiCOM.Application
+    Private Shared WithEvents _SBOapp As SAPbouiCOM.Application
+    ''' <summary>Application UI connectée ; UI.SBOApp la suit, et ses événements vont aux gestionnaires de UI.</summary>
+    Public Shared Property SBOapp As SAPbouiCOM.Application
+        Get
+            Return _SBOapp
+        End Get
+        Set(value As SAPbouiCOM.Application)
+            _SBOapp = value
+            UI.SBOApp = value
+        End Set
+    End Property
     Public Shared SBOcomp As SAPquadaTec.Company
 
     ''' <summary>

@@ -23,7 +23,7 @@ Partial Public Class SBOTools
         ''' events pass through untouched. Errors inside go to the status bar, and anything escaping
         ''' that goes to a message box.
         ''' </summary>
-        Private Shared Sub SBOapp_ItemEvent(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
+        Private Shared Sub SBOapp_ItemEvent(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean) Handles SBOApp.ItemEvent
             Try
                 ' On load la version PCL 
                 Static SearchLayoutMode As Boolean = True
@@ -247,7 +247,7 @@ Partial Public Class SBOTools
         ''' runs first. Automatic new and browse run only before the action and only if BubbleEvent
         ''' is still True; nothing runs after.
         ''' </summary>
-        Private Shared Sub SBOApp_MenuEvent(ByRef pVal As SAPbouiCOM.MenuEvent, ByRef BubbleEvent As Boolean)
+        Private Shared Sub SBOApp_MenuEvent(ByRef pVal As SAPbouiCOM.MenuEvent, ByRef BubbleEvent As Boolean) Handles SBOApp.MenuEvent
             Try
                 Try
                     ' filtering on pVal.FormType = 0 dont seems to work
@@ -326,7 +326,7 @@ Partial Public Class SBOTools
         ''' A right-click goes only to the handler of the active form when it is registered. There
         ''' is no automatic handling here.
         ''' </summary>
-        Private Shared Sub SBOApp_RightClickEvent(ByRef eventInfo As SAPbouiCOM.ContextMenuInfo, ByRef BubbleEvent As Boolean)
+        Private Shared Sub SBOApp_RightClickEvent(ByRef eventInfo As SAPbouiCOM.ContextMenuInfo, ByRef BubbleEvent As Boolean) Handles SBOApp.RightClickEvent
             Try
                 Try
                     If SboActiveForm Is Nothing Then Exit Sub
