@@ -33,9 +33,7 @@ Namespace Global.IXVINOR_GeneralServiceSettings
             UseTrusted = Lire("AuthentificationWindows", "N") = "Y"
             DBUser = Lire("UtilisateurSQL") : DBPassword = StrDecrypt(Lire("MotDePasseSQL"), AppName)
             B1User = Lire("UtilisateurB1") : B1Password = StrDecrypt(Lire("MotDePasseB1"), AppName)
-            For Each s As String In Lire("Societes").Split(";"c)
-                If s.Trim <> "" Then Databases.Add(New DBSetting With {.name = s.Trim})
-            Next
+            Societes = Lire("Societes")
             ErrToMail = Lire("ErreurParMail", "N") = "Y"
             SMTPServer = Lire("ServeurSMTP") : SMTPSSL = Lire("SSL", "N") = "Y"
             SMTPLogin = Lire("LoginSMTP") : SMTPPassword = StrDecrypt(Lire("MotDePasseSMTP"), AppName)
@@ -47,6 +45,38 @@ Namespace Global.IXVINOR_GeneralServiceSettings
         Private Function Lire(pCle As String, Optional pDefaut As String = "") As String
             Return GlobalGetSetting(AppName, Section, pCle, pDefaut, Nothing)
         End Function
+
+        ''' <summary>Enregistre les paramètres là où New les lit (mots de passe cryptés de la même façon)</summary>
+        Public Sub Save()
+            Ecrire("Serveur", Server) : Ecrire("ServeurLicence", LicenseServer)
+            Ecrire("TypeServeur", LorriNo.SBOTools.ServerType2Str(ServerType))
+            Ecrire("AuthentificationWindows", If(UseTrusted, "Y", "N"))
+            Ecrire("UtilisateurSQL", DBUser) : Ecrire("MotDePasseSQL", StrCrypt(DBPassword, AppName))
+            Ecrire("UtilisateurB1", B1User) : Ecrire("MotDePasseB1", StrCrypt(B1Password, AppName))
+            Ecrire("Societes", Societes)
+            Ecrire("ErreurParMail", If(ErrToMail, "Y", "N"))
+            Ecrire("ServeurSMTP", SMTPServer) : Ecrire("SSL", If(SMTPSSL, "Y", "N"))
+            Ecrire("LoginSMTP", SMTPLogin) : Ecrire("MotDePasseSMTP", StrCrypt(SMTPPassword, AppName))
+            Ecrire("Expediteur", MailFrom) : Ecrire("Destinataire", MailTo) : Ecrire("Copie", MailCC)
+            Ecrire("NiveauLog", LogLevel.ToString) : Ecrire("FichierLog", LogFile)
+        End Sub
+
+        Private Sub Ecrire(pCle As String, pValeur As String)
+            GlobalSaveSetting(AppName, Section, pCle, If(pValeur, ""))
+        End Sub
+
+        ''' <summary>Bases des sociétés, séparées par « ; »</summary>
+        Public Property Societes As String
+            Get
+                Return String.Join(";", Databases.ConvertAll(Function(d) d.name))
+            End Get
+            Set(value As String)
+                Databases.Clear()
+                For Each s As String In value.Split(";"c)
+                    If s.Trim <> "" Then Databases.Add(New DBSetting With {.name = s.Trim})
+                Next
+            End Set
+        End Property
 
         Public ReadOnly Property DBCount As Integer
             Get

@@ -32,14 +32,20 @@ Partial Class FrmMaster
             cTypeVentilationNomDisassembly.Items.Add(B1PriceLists.en_DisassemblyBoM_VentilationType_ToString(v))
         Next
         ' Aucun code ne gère les packages de requêtes : ces contrôles restent inactifs.
-        ' Aucun écran des paramètres généraux n'existe : ils se lisent dans le registre.
         For Each c As Control In New Control() {cPackageList, bImportPackageSQL, cPackageList_Lot, bImportPackageLots}
             c.Enabled = False
         Next
-        ParamètresGénérauxToolStripMenuItem.Enabled = False
         RemplirListes(Nothing)
+        ChargeSocietes(False)
+        Modes(Nothing, Nothing)
+        RefreshService(False)
+        Timer1.Start()
+    End Sub
+
+    Private Sub ChargeSocietes(pRelire As Boolean)
+        cSociete.Items.Clear()
         Try
-            With B1AutoPriceLists_Tools.Settings(False)
+            With B1AutoPriceLists_Tools.Settings(pRelire)
                 For i As Integer = 0 To .DBCount - 1
                     cSociete.Items.Add(.DBItem(i).name)
                 Next
@@ -48,9 +54,13 @@ Partial Class FrmMaster
         Catch ex As Exception
             Statut("Lecture des paramètres généraux impossible : " & ex.Message)
         End Try
-        Modes(Nothing, Nothing)
-        RefreshService(False)
-        Timer1.Start()
+    End Sub
+
+    Private Sub ParamètresGénérauxToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ParamètresGénérauxToolStripMenuItem.Click
+        Using f As New FrmParametresGeneraux(B1AutoPriceLists_Tools.Settings(True))
+            If f.ShowDialog(Me) <> DialogResult.OK Then Return
+        End Using
+        ChargeSocietes(True)
     End Sub
 
 #Region "Listes de choix"

@@ -3,6 +3,7 @@
 -- The add-on's own user tables and fields are not here: the project creates them through the DI metadata objects.
 CREATE TABLE OADM (CompnyName nvarchar(100), MainCurncy nvarchar(3), SysCurrncy nvarchar(3), DirectRate char(1), PriceDec int, DecSep nvarchar(1), ThousSep nvarchar(1), TreePricOn char(1));
 CREATE TABLE CINF (InstallNo nvarchar(32), Version int);
+CREATE TABLE OCRN (CurrCode nvarchar(3) PRIMARY KEY, CurrName nvarchar(20));
 CREATE TABLE OUSR (USERID int PRIMARY KEY, USER_CODE nvarchar(25) COLLATE NOCASE, SUPERUSER char(1));
 CREATE TABLE USR3 (UserLink int, PermId nvarchar(20), Permission char(1));
 CREATE TABLE OPLN (ListNum int PRIMARY KEY, ListName nvarchar(32));
