@@ -243,7 +243,7 @@ Partial Public Class SBOTools
         If pLoadFromGlobal Then
             ' A missing state defaults to fs_Restore. Any other stored state maximizes the form
             ' and skips position and size.
-            If Objets.GlobalGetSetting(pAppName, "FormsStates", KeyName, SAPbouiCOM.BoFormStateEnum.fs_Restore, Nothing) <> SAPbouiCOM.BoFormStateEnum.fs_Restore Then
+            If Objets.GlobalGetSetting(pAppName, "FormsStates", KeyName, CInt(SAPbouiCOM.BoFormStateEnum.fs_Restore), Nothing) <> SAPbouiCOM.BoFormStateEnum.fs_Restore Then
                 FRM.State = SAPbouiCOM.BoFormStateEnum.fs_Maximized
             Else
                 If pCenterByDefault Then
@@ -255,11 +255,11 @@ Partial Public Class SBOTools
                 End If
                 ' Only sizable forms take a stored size. Fixed forms keep their designed size.
                 If FRM.BorderStyle = SAPbouiCOM.BoFormBorderStyle.fbs_Sizable Then
-                    UI.Forms.Resize(FRM, Objets.GlobalGetSetting(pAppName, "FormsSettings", KeyName & ".W", FRM_W, Nothing), Objets.GlobalGetSetting(pAppName, "FormsSettings", KeyName & ".H", FRM_H, Nothing))
+                    UI.Forms.Resize(FRM, Objets.GlobalGetSetting(pAppName, "FormsSettings", KeyName & ".H", FRM_H, Nothing), Objets.GlobalGetSetting(pAppName, "FormsSettings", KeyName & ".W", FRM_W, Nothing))
                 End If
             End If
         Else
-            If Objets.LocalGetSetting(pAppName, "FormsStates", KeyName, SAPbouiCOM.BoFormStateEnum.fs_Restore) <> SAPbouiCOM.BoFormStateEnum.fs_Restore Then
+            If Objets.LocalGetSetting(pAppName, "FormsStates", KeyName, CInt(SAPbouiCOM.BoFormStateEnum.fs_Restore)) <> SAPbouiCOM.BoFormStateEnum.fs_Restore Then
                 FRM.State = SAPbouiCOM.BoFormStateEnum.fs_Maximized
             Else
                 If pCenterByDefault Then
@@ -270,7 +270,7 @@ Partial Public Class SBOTools
                     FRM.Top = Objets.LocalGetSetting(pAppName, "FormsSettings", KeyName & ".Y", FRM_Y)
                 End If
                 If FRM.BorderStyle = SAPbouiCOM.BoFormBorderStyle.fbs_Sizable Then
-                    UI.Forms.Resize(FRM, Objets.LocalGetSetting(pAppName, "FormsSettings", KeyName & ".W", FRM_W), Objets.LocalGetSetting(pAppName, "FormsSettings", KeyName & ".H", FRM_H))
+                    UI.Forms.Resize(FRM, Objets.LocalGetSetting(pAppName, "FormsSettings", KeyName & ".H", FRM_H), Objets.LocalGetSetting(pAppName, "FormsSettings", KeyName & ".W", FRM_W))
                 End If
             End If
         End If

@@ -86,6 +86,8 @@ Partial Public Class SBOTools
     Public Shared Function FormExists(ByVal pFormUID As String) As Boolean
         Dim _i As Integer = 0
 
+        ' Sans formulaire ouvert, Item(0) lèverait une exception.
+        If SBOforms.Count = 0 Then Return False
         ' The loop stops either on a match or on the last index, so _i never passes Count - 1.
         ' With 3 forms, _i ends at 2 at the latest.
         While SBOforms.Count - 1 > _i And SBOforms.Item(_i).UniqueID <> pFormUID
@@ -102,6 +104,7 @@ Partial Public Class SBOTools
     Public Shared Function FormTypeExists(ByVal pFormType As String) As Boolean
         Dim _i As Integer = 0
 
+        If SBOforms.Count = 0 Then Return False
         ' Same scan as FormExists, but it matches on TypeEx, so any open form of that type counts.
         While SBOforms.Count - 1 > _i And SBOforms.Item(_i).TypeEx <> pFormType
             _i += 1
@@ -462,9 +465,9 @@ Partial Public Class SBOTools
 
         Try
             Select Case SBOforms.Item(pFormUID).DataSources.UserDataSources.Item(pBindAlias).DataType
-                ' Date and text types get the value as a string. Every other type is taken as a
-                ' number and formatted with price precision first.
-                Case SAPbouiCOM.BoDataType.dt_DATE, SAPbouiCOM.BoDataType.dt_LONG_TEXT, SAPbouiCOM.BoDataType.dt_SHORT_TEXT, SAPbouiCOM.BoDataType.dt_LONG_TEXT, SAPbouiCOM.BoDataType.dt_MEMO
+                ' Date, text and integer types get the value as a string. Every other type is taken
+                ' as a number and formatted with price precision first.
+                Case SAPbouiCOM.BoDataType.dt_DATE, SAPbouiCOM.BoDataType.dt_LONG_TEXT, SAPbouiCOM.BoDataType.dt_SHORT_TEXT, SAPbouiCOM.BoDataType.dt_SHORT_NUMBER, SAPbouiCOM.BoDataType.dt_LONG_NUMBER, SAPbouiCOM.BoDataType.dt_MEMO
                     SBOforms.Item(pFormUID).DataSources.UserDataSources.Item(pBindAlias).ValueEx = CStr(pValue)
                 Case Else
                     _sbobob = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)

@@ -529,8 +529,8 @@ Partial Public Class SBOTools
                 ' CorrigeFormSize then raises it again if items reach past it.
                 pform.MaxWidth = pform.ClientWidth
 
-                pform.Resize(CInt(pHeight), _
-                             CInt(pWidth))
+                pform.Resize(CInt(pWidth), _
+                             CInt(pHeight))
 
                 CorrigeFormSize(pform)
             End Sub

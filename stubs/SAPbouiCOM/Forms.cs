@@ -153,7 +153,8 @@ namespace SAPbouiCOM
         public bool DisplayDesc { get; set; }
         public void Refresh() { }
         // A click on an enabled, visible item: et_CLICK, then for buttons, check boxes and option buttons
-        // et_ITEM_PRESSED (a check box toggles, an option button is selected between its two events).
+        // et_ITEM_PRESSED (a check box toggles, an option button is selected between its two events); a form closed
+        // by the before-action gets no after-action.
         public void Click(BoCellClickType ClickType = BoCellClickType.ct_Regular)
         {
             if (!Enabled || !Visible) return;
@@ -164,6 +165,7 @@ namespace SAPbouiCOM
             if (!app.RaiseItemEvent(Form.UniqueID, BoEventTypes.et_ITEM_PRESSED, UniqueID)) return;
             if (Specific is CheckBox c) c.Checked = !c.Checked;
             if (Specific is OptionBtn o) o.Selected = true;
+            if (!app.Forms.List.Contains(Form)) return;
             app.RaiseItemEvent(Form.UniqueID, BoEventTypes.et_ITEM_PRESSED, UniqueID, false);
         }
     }
