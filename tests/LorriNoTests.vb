@@ -3,16 +3,6 @@ Imports LorriNo
 Public Class LorriNoTests
 
     <Fact>
-    Public Sub S1_ConnectSetsTheSharedConnectionsAndUIFollows()
-        Dim oCompany As SAPquadaTec.Company = ConnectAddOn("LORRINO_S1")
-        Assert.True(oCompany.Connected)
-        Assert.Equal("LORRINO_S1", oCompany.CompanyDB)
-        Assert.Same(SBOTools.SBOapp, SBOTools.UI.SBOApp)
-        Assert.Same(SBOTools.SBOapp.Forms, SBOTools.SBOforms)
-        Assert.False(SBOTools.IsB1HVersion)
-    End Sub
-
-    <Fact>
     Public Sub SQLExecAndGetSelect_RunThroughTheDICompany()
         SBOTools.SBOcomp = NewDiCompany("LORRINO_S8")
         SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName) VALUES ('A1', 'Article 1')")

@@ -164,7 +164,7 @@ Partial Public Class SBOTools
                     SQLSaveMode = sSaveMode
 
                     'Affecte les paramètres de connexion
-                    cn.ConnectionString = GetConnectionString(pCn, False)
+                    cn.ConnectionString = GetConnectionString(pCn, True)
                     cn.Open()
 
                 End Try
@@ -200,7 +200,7 @@ Partial Public Class SBOTools
 
         Dim sTableName As String
 
-        sTableName = "IXVINOR_B1A_PARAMS"
+        sTableName = "IXVINOR_SBO_READPARAMS"
 
         ' The table and its fields are created only when the table is missing. If a field fails
         ' after the table was added, False is returned and the table stays. A later call then

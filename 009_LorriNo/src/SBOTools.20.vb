@@ -80,7 +80,8 @@ Partial Public Class SBOTools
                             Dim NextCode As Integer = CInt(xVal(MaxCode) + 1)
                             Dim Req As String
                             For u As Integer = 0 To Me.InsertListColPart.Count - 1
-                                Req = "INSERT INTO ""@" & Me.TableName & """ (""Code"", ""Name"", " & Me.InsertListColPart(u) & ")VALUES ('" & (NextCode + u).ToString & "', '" & (NextCode + u).ToString & "', " & Me.InsertValuesPart(u) & ")"
+                                Dim sCode As String = (NextCode + u).ToString.PadLeft(CodeFixedSize, "0"c)
+                                Req = "INSERT INTO ""@" & Me.TableName & """ (""Code"", ""Name"", " & Me.InsertListColPart(u) & ")VALUES ('" & sCode & "', '" & sCode & "', " & Me.InsertValuesPart(u) & ")"
                                 Me.RunQuery(Req)
                             Next
                         Catch ex As Exception
@@ -129,9 +130,11 @@ Partial Public Class SBOTools
                         ' An empty table starts at 0; otherwise numbering starts at max + 1.
                         ' The whole batch goes to the server as one statement.
                         sb.Append("SELECT @NextCode = coalesce(max(cast(""Code"" as integer)+1),0) from ""@" & Me.TableName & """ " & vbCrLf)
+                        ' Avec une taille fixe, le Code est complété de zéros à gauche (taille 8 : 42 → 00000042).
+                        Dim sCode As String = If(CodeFixedSize > 0, "right(replicate('0', " & CodeFixedSize & ") + cast(@NextCode as varchar(" & CodeFixedSize & ")), " & CodeFixedSize & ")", "@NextCode")
                         For ul As Integer = 0 To Me.InsertListColPart.Count - 1
                             sb.Append("Insert into ""@" & Me.TableName & """ (""Code"", ""Name"", " & Me.InsertListColPart(ul) & ")")
-                            sb.Append("Values (@NextCode, @NextCode, " & Me.InsertValuesPart(ul) & ")" & vbCrLf)
+                            sb.Append("Values (" & sCode & ", " & sCode & ", " & Me.InsertValuesPart(ul) & ")" & vbCrLf)
                             sb.Append("SELECT @NextCode = @NextCode + 1" & vbCrLf)
                         Next
                     End If

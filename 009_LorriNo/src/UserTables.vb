@@ -20,6 +20,7 @@ Partial Public Class SBOTools
                 Public Sub New(ByVal pTableName As String, Optional ByVal CodeSizeFixed As Integer = 0)
                     ' Quotes, "@" and brackets are stripped, so "[@MYTAB]" becomes "MYTAB".
                     TableName = pTableName.Replace("""", "").Replace("@", "").Replace("[", "").Replace("]", "")
+                    CodeFixedSize = CodeSizeFixed
                 End Sub
             End Class
 
