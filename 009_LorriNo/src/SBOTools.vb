@@ -385,7 +385,6 @@ Partial Public Class SBOTools
             If Not IsB1HVersion Then
                 sSQL = sSQL & "; " & Chr(13) & Chr(10) & "commit" & Chr(13) & Chr(10)
             End If
-            ' logs holds the lines waiting for the database.
             logs.Add(sSQL)
             ' While the DI company has a transaction open, lines only wait in logs. EndTransaction
             ' writes them after the DI transaction is closed, so a rollback does not remove them.
