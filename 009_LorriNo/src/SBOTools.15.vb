@@ -47,13 +47,13 @@ Partial Public Class SBOTools
                     vRep = Rue
 
                 Case "2" 'Block
-                    vRep = Ville 'Block
+                    vRep = Batiments 'Block
 
                 Case "3" 'Zip Code
                     vRep = CP
 
                 Case "4" 'City
-                    vRep = District 'City
+                    vRep = Ville 'City
 
                 Case "5" 'County
                     ' Style "D" asks for the name; the name is also used whenever the code is
@@ -72,7 +72,7 @@ Partial Public Class SBOTools
                     End If
 
                 Case "7" 'Building
-                    vRep = Batiments
+                    vRep = BatimentsEtagePorte
 
                 Case "B" 'ECC
                     vRep = BatimentsEtagePorte
@@ -137,7 +137,7 @@ Partial Public Class SBOTools
         End Sub
         ''' <summary>
         ''' Format syntax read here: "$" then a one-character code or a braced code like {FN}, then
-        ''' an optional [style]. Example: "$3 $4[U]" with CP "75001" and District "Paris" gives
+        ''' an optional [style]. Example: "$3 $4[U]" with CP "75001" and Ville "Paris" gives
         ''' "75001 PARIS".
         ''' </summary>
         Private Sub ReadField()

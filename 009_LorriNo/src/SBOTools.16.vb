@@ -44,13 +44,17 @@ Partial Public Class SBOTools
             ''' <param name="pReqSql">Requete Sql qui retourne OBLIGATOIREMENT 2 champs</param>
             ''' <remarks></remarks>
             Public Overloads Shared Sub LoadValidValuesByXML(ByVal pFormUID As String, ByVal pItemUID As String, ByVal pReqSql As String, Optional ByVal pAppend As Boolean = False)
-                ' Static: the connection is opened on the first call only, and every later call of
-                ' this method shares it.
+                ' Static: the connection is opened on the first call and again whenever the company
+                ' database changes; the calls in between share it.
                 Static bc As ADODB.Connection
+                Static bcCompanyDB As String = ""
                 Dim bVal1, bVal2 As String
                 Dim bHas2Fields As Boolean = False
 
-                If bc Is Nothing Then bc = GetADOcnx()
+                If bc Is Nothing OrElse bcCompanyDB <> SBOcomp.CompanyDB Then
+                    bc = GetADOcnx()
+                    bcCompanyDB = SBOcomp.CompanyDB
+                End If
                 Dim brs As ADODB.Recordset = bc.Execute(pReqSql)
                 ' When the query returns a single column, that column serves as both value and
                 ' description.
@@ -218,13 +222,13 @@ Partial Public Class SBOTools
                         ' Counts the non-leaf rows from the start row down to the first leaf.
                         ' Example: with CollapseLevel 3, if the start row and the next are group
                         ' rows and the third is a leaf, the count is 2 and the result is 1.
-                        For bRowCount = pGrid.Rows.SelectedRows.Item(0, SAPbouiCOM.BoOrderType.ot_RowOrder) To pGrid.Rows.Count
+                        For bRowCount = pGrid.Rows.SelectedRows.Item(0, SAPbouiCOM.BoOrderType.ot_RowOrder) To pGrid.Rows.Count - 1
                             If pGrid.Rows.IsLeaf(bRowCount) Then Exit For
                             bCountRows += 1
                         Next
                         Return (pGrid.CollapseLevel - bCountRows)
                     End If
-                    For bRowCount = pRow To pGrid.Rows.Count
+                    For bRowCount = pRow To pGrid.Rows.Count - 1
                         If pGrid.Rows.IsLeaf(bRowCount) Then Exit For
                         bCountRows += 1
                     Next

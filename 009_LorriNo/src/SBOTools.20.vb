@@ -263,11 +263,11 @@ Partial Public Class SBOTools
                 ' child.
                 For Each xNode As System.Xml.XmlNode In XD.SelectSingleNode("/Objects").ChildNodes
                     DIObjectName = xNode.Name
-                    TableName = xNode.Attributes.Item("Table").Value
+                    TableName = xNode.Attributes("Table").Value
                     If Not htDIObject_TableName.ContainsKey(DIObjectName) Then htDIObject_TableName.Add(DIObjectName, TableName)
                     If Not htTableName_DIObject.ContainsKey(TableName) Then htTableName_DIObject.Add(TableName, DIObjectName)
                     For Each xSubNode As System.Xml.XmlNode In xNode.SelectNodes("Property")
-                        PropertyName = xSubNode.Attributes.Item("Name").Value
+                        PropertyName = xSubNode.Attributes("Name").Value
                         FieldName = xSubNode.SelectSingleNode("Alias").InnerText
                         If Not htDIObjectProperty_FieldName.ContainsKey(DIObjectName & "." & PropertyName) Then htDIObjectProperty_FieldName.Add(DIObjectName & "." & PropertyName, FieldName)
                         If Not htTableNameFieldName_DIProperty.ContainsKey(TableName & "." & FieldName) Then htTableNameFieldName_DIProperty.Add(TableName & "." & FieldName, PropertyName)

@@ -21,9 +21,11 @@ Partial Public Class SBOTools
 
         Static SBOcompHasSepMil As Boolean = False
         Static SBOcompDecSepPoint As Boolean = False
+        Static SBOcompDB As String = ""
         Dim Rs As SAPquadaTec.Recordset
 
-        If Not SBOcompSepMilClean Then
+        'Séparateurs relus à chaque changement de base société
+        If Not SBOcompSepMilClean OrElse SBOcompDB <> SBOcomp.CompanyDB Then
             Rs = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
             Rs.DoQuery("SELECT ""ThousSep"", ""DecSep"" FROM ""OADM""")
 
@@ -32,15 +34,12 @@ Partial Public Class SBOTools
                 SBOSepDec = Rs.Fields.Item("DecSep").Value
             End If
 
-            If SBOSepMil <> "" AndAlso SBOSepMil <> " " Then
-                SBOcompHasSepMil = True
-            End If
+            SBOcompHasSepMil = (SBOSepMil <> "" AndAlso SBOSepMil <> " ")
 
-            If SBOSepDec <> "." Then
-                SBOcompDecSepPoint = True
-            End If
+            SBOcompDecSepPoint = (SBOSepDec <> ".")
 
             SBOcompSepMilClean = True
+            SBOcompDB = SBOcomp.CompanyDB
 
 
             If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
@@ -70,9 +69,11 @@ Partial Public Class SBOTools
         Static SBOcompDecSep As String = ""
         Static SBOcompDecSepPoint As Boolean = False
         Static US_CultureInfo As System.Globalization.CultureInfo = Nothing
+        Static SBOcompDB As String = ""
         Dim rs As SAPquadaTec.Recordset
 
-        If Not SBOcompClean Then
+        'Séparateur relu à chaque changement de base société
+        If Not SBOcompClean OrElse SBOcompDB <> SBOcomp.CompanyDB Then
             rs = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
             rs.DoQuery("SELECT ""DecSep"" FROM ""OADM""")
 
@@ -80,11 +81,10 @@ Partial Public Class SBOTools
                 SBOcompDecSep = rs.Fields.Item("DecSep").Value
             End If
 
-            If SBOcompDecSep <> "." Then
-                SBOcompDecSepPoint = True
-            End If
+            SBOcompDecSepPoint = (SBOcompDecSep <> ".")
 
             SBOcompClean = True
+            SBOcompDB = SBOcomp.CompanyDB
 
             If System.Runtime.InteropServices.Marshal.IsComObject(rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rs)
 

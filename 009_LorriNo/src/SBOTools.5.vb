@@ -418,8 +418,8 @@ Partial Public Class SBOTools
     Public Shared Sub SelectGridRow(ByRef pGrid As SAPbouiCOM.Grid, ByVal pEvent As SAPbouiCOM.ItemEvent)
 
         'Deselectionne tout si on clique dans le vide
-        If pEvent.Row = -1 Then
-            ' A click outside any row clears the whole selection.
+        If pEvent.Row = -1 AndAlso Not (pGrid.SelectionMode = SAPbouiCOM.BoMatrixSelect.ms_Auto AndAlso pEvent.ColUID = "RowsHeader") Then
+            ' A click outside any row clears the whole selection, except on RowsHeader in ms_Auto mode (select all below).
             If pGrid.Rows.SelectedRows.Count > 0 Then
                 pGrid.Rows.SelectedRows.Clear()
             End If
@@ -502,18 +502,20 @@ Partial Public Class SBOTools
         If pGrid.SelectionMode = SAPbouiCOM.BoMatrixSelect.ms_Auto Then
             If Not pGrid.Rows.IsLeaf(pRow) Then
                 If Not pGrid.Rows.IsExpanded(pRow) Then
-                    ' The row is expanded before the loop so its children exist as grid rows. The
-                    ' loop bound is read after this, so it includes them.
+                    ' The row is expanded before the loop so its children exist as grid rows.
                     pGrid.Rows.Expand(pRow)
                 End If
                 ' On part du principe que les lignes filles vont être placées après la ligne parente.
-                For i As Integer = pRow To pGrid.Rows.Count - 1
+                ' Rows.Count est relu à chaque tour : l'expansion d'une ligne petite-fille ajoute des lignes.
+                Dim i As Integer = pRow
+                While i < pGrid.Rows.Count
                     ' Only direct children are handled here. Each recursive call then handles that
                     ' child's own children.
                     If pGrid.Rows.GetParent(i) = pRow Then
                         SelectGridRow_Recurs(pGrid, i, pSelected)
                     End If
-                Next
+                    i += 1
+                End While
             End If
         End If
 

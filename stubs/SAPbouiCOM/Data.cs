@@ -213,7 +213,9 @@ namespace SAPbouiCOM
         public GridColumns Columns { get; }
         public GridRows Rows { get; }
         public BoMatrixSelect SelectionMode { get; set; } = BoMatrixSelect.ms_Auto;
-        public int CollapseLevel { get; set; }
+        int level;
+        // Setting the collapse level collapses every group.
+        public int CollapseLevel { get => level; set { level = value; Rows.Open.Clear(); } }
         public int GetDataTableRowIndex(int rowIndex) => Rows.Build()[rowIndex].Item1;
     }
 
@@ -263,36 +265,42 @@ namespace SAPbouiCOM
     }
 
     // Grid rows: with CollapseLevel n, a group row comes before each change of the first n columns' values,
-    // then the data rows (leaves). Every group is shown expanded.
+    // then the data rows (leaves). Groups start collapsed; Expand shows a group's rows (its sub-groups, collapsed, or its leaves).
     public class GridRows : UiObject
     {
         readonly Grid g;
+        internal readonly HashSet<string> Open = new HashSet<string>();
         internal GridRows(Grid g) { this.g = g; }
         public SelectedRows SelectedRows { get; } = new SelectedRows();
-        internal List<Tuple<int, int>> Build()
+        // Shown rows: data row index (-1 for a group), parent row, group path (the values of its columns).
+        internal List<Tuple<int, int, string>> Build()
         {
             var dt = g.DataTable;
             int n = Math.Max(0, Math.Min(g.CollapseLevel, dt.Cols.Count));
-            var res = new List<Tuple<int, int>>();
+            var res = new List<Tuple<int, int, string>>();
             var keys = new string[n]; var idx = new int[n];
             for (int r = 0; r < dt.Data.Count; r++)
             {
-                bool changed = false;
+                bool changed = false, shown = true; string path = "";
                 for (int l = 0; l < n; l++)
                 {
                     string k = Convert.ToString(dt.Data[r][l], CultureInfo.InvariantCulture);
-                    if (!changed && k == keys[l]) continue;
-                    changed = true; keys[l] = k; idx[l] = res.Count;
-                    res.Add(Tuple.Create(-1, l == 0 ? -1 : idx[l - 1]));
+                    path += "\u001f" + k;
+                    if (changed || k != keys[l])
+                    {
+                        changed = true; keys[l] = k;
+                        if (shown) { idx[l] = res.Count; res.Add(Tuple.Create(-1, l == 0 ? -1 : idx[l - 1], path)); }
+                    }
+                    shown = shown && Open.Contains(path);
                 }
-                res.Add(Tuple.Create(r, n == 0 ? -1 : idx[n - 1]));
+                if (shown) res.Add(Tuple.Create(r, n == 0 ? -1 : idx[n - 1], (string)null));
             }
             return res;
         }
         public int Count => Build().Count;
         public bool IsLeaf(int RowIndex) => Build()[RowIndex].Item1 >= 0;
-        public bool IsExpanded(int RowIndex) => true;
-        public void Expand(int RowIndex) { }
+        public bool IsExpanded(int RowIndex) => Open.Contains(Build()[RowIndex].Item3 ?? "");
+        public void Expand(int RowIndex) { var k = Build()[RowIndex].Item3; if (k != null) Open.Add(k); }
         public int GetParent(int RowIndex) => Build()[RowIndex].Item2;
         public bool IsSelected(int RowIndex) => SelectedRows.L.Contains(RowIndex);
     }

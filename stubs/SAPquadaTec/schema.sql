@@ -25,7 +25,7 @@ CREATE TABLE OADF (Code int PRIMARY KEY, Format ntext);
 CREATE TABLE OCST (Code nvarchar(3), Country nvarchar(3), Name nvarchar(100));
 CREATE TABLE OEXD (ExpnsCode int PRIMARY KEY, ExpnsName nvarchar(100), VatGroupI nvarchar(8), VatGroupO nvarchar(8));
 CREATE TABLE OCRD (CardCode nvarchar(15) PRIMARY KEY, CardName nvarchar(100), CardType char(1), ListNum int, Series int, FrozenFor char(1), VatStatus char(1), ECVatGroup nvarchar(8), CntctPrsn nvarchar(90), ShipToDef nvarchar(50), BillToDef nvarchar(50), PymCode nvarchar(15), PaymBlock char(1), PaymBlkDsc int, BankCode nvarchar(30), DflBranch nvarchar(50), BankCountr nvarchar(3), DflAccount nvarchar(50));
-CREATE TABLE CRD1 (CardCode nvarchar(15), Address nvarchar(50), AdresType char(1), LineNum int, Street nvarchar(100), Block nvarchar(100), ZipCode nvarchar(20), City nvarchar(100), County nvarchar(100), State nvarchar(3), Country nvarchar(3));
+CREATE TABLE CRD1 (CardCode nvarchar(15), Address nvarchar(50), AdresType char(1), LineNum int, Street nvarchar(100), Block nvarchar(100), ZipCode nvarchar(20), City nvarchar(100), County nvarchar(100), State nvarchar(3), Country nvarchar(3), StreetNo nvarchar(100), Building nvarchar(100), GlblLocNum nvarchar(50));
 CREATE TABLE OCPR (CntctCode int PRIMARY KEY, CardCode nvarchar(15), Name nvarchar(50), E_MailL nvarchar(100), Tel1 nvarchar(20));
 CREATE TABLE OCRB (CardCode nvarchar(15), BankCode nvarchar(30), Branch nvarchar(50), Country nvarchar(3), Account nvarchar(50));
 CREATE TABLE OSPG (CardCode nvarchar(15), ObjType int, ObjKey nvarchar(20), Discount numeric(19,6));
