@@ -386,9 +386,8 @@ Partial Public Class SBOTools
 
 	Public Shared Function GetADOcnx() As ADODB.Connection
 		Dim xADOCnSBO As ADODB.Connection
-		Dim guid As Guid = New Guid("00000514-0000-0010-8000-00AA006D2EA4")
-		Dim xtype As Type = Type.GetTypeFromCLSID(guid)
-		xADOCnSBO = CType(Activator.CreateInstance(xtype), ADODB.Connection)
+		' Created by its class, not by CLSID 00000514-0000-0010-8000-00AA006D2EA4 (no COM on Mono).
+		xADOCnSBO = New ADODB.Connection
 		xADOCnSBO.ConnectionString = GetConnectionString()
 		Try
 			xADOCnSBO.Open()

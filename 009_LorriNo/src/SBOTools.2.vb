@@ -239,7 +239,7 @@ Partial Public Class SBOTools
 				i += 1
 			End While
 
-			Return pSBO_Objet.UserFields.Fields.Item(i).Name = s
+			Return pSBO_Objet.UserFields.Fields.Item(i).Name.ToString.ToUpper = s
 		Else
 			Return False
 		End If
@@ -288,8 +288,8 @@ Partial Public Class SBOTools
 
 	Public Shared Function ValidValueExists(pTable As String, pNomUDF As String, pValue As String) As Boolean
 		Dim sTbl = pTable.ToUpper()
-		' Unlike UDFExists, only IXVINOR tables get the "@" prefix here.
-		If sTbl.StartsWith("IXVINOR") Then sTbl = "@" & sTbl
+		' As in UDFExists, IXVINOR and OPT1 tables get the "@" prefix.
+		If sTbl.StartsWith("IXVINOR") OrElse sTbl.StartsWith("OPT1") Then sTbl = "@" & sTbl
 		Dim sUDF = pNomUDF.ToUpper().Trim()
 		If sUDF.StartsWith("U_") Then sUDF = sUDF.Substring(2)
 		Dim RS As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(BoObjectTypes.BoRecordset)
@@ -365,7 +365,7 @@ Partial Public Class SBOTools
 		RenameUDF = 0
 		Dim c As SAPquadaTec.UserFieldsMD = SBOcomp.GetBusinessObject(BoObjectTypes.oUserFields)
 		Dim sTable = pTable.ToUpper
-		If sTable.StartsWith("IXVINOR") Then sTable = "@" & sTable
+		If sTable.StartsWith("IXVINOR") OrElse sTable.StartsWith("OPT1") Then sTable = "@" & sTable
 		If c.GetByKey(sTable, GetFieldID(sTable, pNomUDF)) Then
 			c.Description = pNewDesc
 			RenameUDF = c.Update()
@@ -378,7 +378,7 @@ Partial Public Class SBOTools
 		RemoveUDF = 0
 		Dim c As SAPquadaTec.UserFieldsMD = SBOcomp.GetBusinessObject(BoObjectTypes.oUserFields)
 		Dim sTable = pTable.ToUpper
-		If sTable.StartsWith("IXVINOR") Then sTable = "@" & sTable
+		If sTable.StartsWith("IXVINOR") OrElse sTable.StartsWith("OPT1") Then sTable = "@" & sTable
 		If c.GetByKey(sTable, GetFieldID(sTable, pNomUDF)) Then
 			RemoveUDF = c.Remove()
 		End If
@@ -390,7 +390,7 @@ Partial Public Class SBOTools
 		ResizeUDF = 0
 		Dim c As SAPquadaTec.UserFieldsMD = SBOcomp.GetBusinessObject(BoObjectTypes.oUserFields)
 		Dim sTable = pTable.ToUpper
-		If sTable.StartsWith("IXVINOR") Then sTable = "@" & sTable
+		If sTable.StartsWith("IXVINOR") OrElse sTable.StartsWith("OPT1") Then sTable = "@" & sTable
 		If c.GetByKey(sTable, GetFieldID(sTable, pNomUDF)) Then
 			c.EditSize = pNewsize
 			ResizeUDF = c.Update()

@@ -44,8 +44,8 @@ Partial Public Class SBOTools
         Dim _nomColonne As String
 
         _nomTable = pTable.ToUpper
-        ' Only names starting with IXVINOR get the "@" prefix here.
-        If _nomTable.StartsWith("IXVINOR") Then _nomTable = "@" & _nomTable
+        ' As in GetUDFDescription, names starting with IXVINOR or OPT1 get the "@" prefix.
+        If _nomTable.StartsWith("IXVINOR") OrElse _nomTable.StartsWith("OPT1") Then _nomTable = "@" & _nomTable
         _nomColonne = pNomUDF.ToUpper.Trim
         If _nomColonne.StartsWith("U_") Then _nomColonne = _nomColonne.Substring(2)
         _rst = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
@@ -66,7 +66,7 @@ Partial Public Class SBOTools
         Dim _nomColonne As String
 
         _nomTable = pTable.ToUpper
-        If _nomTable.StartsWith("IXVINOR") Then _nomTable = "@" & _nomTable
+        If _nomTable.StartsWith("IXVINOR") OrElse _nomTable.StartsWith("OPT1") Then _nomTable = "@" & _nomTable
         _nomColonne = pNomUDF.ToUpper.Trim
         If _nomColonne.StartsWith("U_") Then _nomColonne = _nomColonne.Substring(2)
         _rst = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
@@ -85,6 +85,8 @@ Partial Public Class SBOTools
     ''' <param name="pFormUID">UniqueID du form</param>
     Public Shared Function FormExists(ByVal pFormUID As String) As Boolean
         Dim _i As Integer = 0
+        ' No open form (every form closed by a metadata reload): Item(0) would throw.
+        If SBOforms.Count = 0 Then Return False
 
         ' The loop stops either on a match or on the last index, so _i never passes Count - 1.
         ' With 3 forms, _i ends at 2 at the latest.

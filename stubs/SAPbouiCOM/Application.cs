@@ -7,7 +7,7 @@
 //   app.RaiseMenuEvent(menuUID, beforeAction), app.RaiseFormDataEvent(formUID, eventType, beforeAction),
 //   app.RaiseRightClickEvent(formUID, itemUID, beforeAction), app.RaiseAppEvent(type);
 //   Item.Click, EditText.ClickPicker, Form.Select, Form.Close and ActivateMenuItem raise their events too; system
-//   menus open no form. Turning MetadataAutoRefresh back on closes every form, as the client reloading metadata.
+//   menus open no form. Setting MetadataAutoRefresh on closes every form, as the client reloading metadata.
 //   Events reach the add-on only when SetFilter's set lets them (default: every event of every form).
 //   app.MessageBoxReply (0 = the default button) answers MessageBox; app.LastMessageBox, StatusBar.LastText and
 //   StatusBar.LastType tell what was shown.
@@ -61,7 +61,7 @@ namespace SAPbouiCOM
         public bool MetadataAutoRefresh
         {
             get => refresh;
-            set { bool was = refresh; refresh = value; if (value && !was) foreach (Form f in Forms) if (Forms.List.Contains(f)) f.Close(); }
+            set { refresh = value; if (value) foreach (Form f in Forms) if (Forms.List.Contains(f)) f.Close(); }
         }
         public int MessageBoxReply { get; set; }
         public string LastMessageBox { get; private set; }

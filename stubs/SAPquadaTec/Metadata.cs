@@ -103,7 +103,7 @@ namespace SAPquadaTec
 			if (C.Cols(t).Count == 0) throw new InvalidOperationException("Table introuvable : " + TableName);
 			if (Name == "" || C.Cols(t).Any(k => string.Equals(k.Name, u, StringComparison.OrdinalIgnoreCase))) throw new InvalidOperationException("Champ invalide ou déjà existant : " + t + "." + u);
 			TableName = t;
-			P(C.Next(Tab, "FieldID", " WHERE \"TableID\"=@p0", t), "FieldID");
+			P(C.Scalar("SELECT COALESCE(MAX(\"FieldID\")+1,0) FROM \"CUFD\" WHERE \"TableID\"=@p0", t), "FieldID"); // numbered from 0 in each table
 			if (EditSize == 0) EditSize = Size;
 			foreach (var c in new[] { "TypeID", "EditType", "NotNull" }) if (!D.ContainsKey(c)) P(c == "TypeID" ? (object)Type : c == "EditType" ? (object)SubType : Mandatory, c);
 			string decl = Type == BoFieldTypes.db_Alpha ? "nvarchar(" + Math.Max(Size, 1) + ")" : Type == BoFieldTypes.db_Memo ? "ntext" : Type == BoFieldTypes.db_Numeric ? "int" : Type == BoFieldTypes.db_Float ? "numeric(19,6)" : "datetime";
