@@ -55,11 +55,6 @@ Public Class LorriNoMetadataTests
         sAnswer = Nothing
     End Sub
 
-    ''' <summary>Recopie un fichier livré à côté du programme là où xunit a chargé LorriNo.dll (shadow copy).</summary>
-    Private Shared Sub ShipBesideLorriNo(pFile As String)
-        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pFile), Path.Combine(Path.GetDirectoryName(GetType(SBOTools).Assembly.Location), pFile), True)
-    End Sub
-
     Private Shared Function WriteDefs(pText As String) As String
         Dim f As String = Path.Combine(Path.GetTempPath(), "b1apl-tests", "md_" & Guid.NewGuid.ToString("N") & ".o1umd")
         IO.File.WriteAllText(f, pText, Text.Encoding.UTF8)
@@ -123,7 +118,6 @@ Public Class LorriNoMetadataTests
     <Fact>
     Public Sub S6_ServiceContractsCheckInstallReadsItsFileBesideTheProgram()
         ConnectAddOn("MD_S6SC")
-        ShipBesideLorriNo("DI_ServiceContracts.o1umd")
         Assert.True(SBOTools.DI.ServiceContracts.CheckInstall(False))
         For Each c As String In {"B1Version", "DraftValue", "FrozenValue", "ApprovedValue", "TerminatedValue"}
             Assert.True(SBOTools.UDFExists("OPT1_CTR_STATUS", c), c)
@@ -208,7 +202,6 @@ Public Class LorriNoMetadataTests
 
             Assert.Equal(0, SBOTools.CheckFormatedSearch("MD", "Vue", "SELECT * FROM MD_VUE T0"))
             Assert.Equal(0, SBOTools.CheckFormatedSearch("MD", "Autre", "SELECT * FROM OITM"))
-            ShipBesideLorriNo("RenameSQLObjectScope.xml")
             Dim f As String = Path.Combine(Path.GetTempPath(), "b1apl-tests", "md_s7_export.sql")
             IO.File.Delete(f)
             ' La partie « champs » lit le catalogue de SQL Server (sys.databases) : elle ne va pas au bout sur SQLite.
