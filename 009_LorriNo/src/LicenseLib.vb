@@ -11,7 +11,12 @@ Partial Public Class LicenseLib
     End Enum
 
     Private Shared RSAPublicKey As String = "BgIAAACkAABSU0ExAAQAAAEAAQBxVjAqW9z4OWj49fc0kPDF7ovVWjE4GhldcLjZQlZyoOKey5rpZWeBn4Ybn5EiAiV7/JzOe6QFf5dbGV1+/PBR2pCd/oGa89JQviCPE0/4qo9j4qNSDjbkpoJ6DocwQTB84pXPK1BFR9RcxJyyUFCDwZAqe13LKxaq61614CqR1Q=="
-    Private Shared BaseURL As String = "http://licenses.example/"
+    ' Adresse du serveur de licences : paramètre global URLServeur de la section Licence, l'hôte d'origine par défaut
+    Private Shared ReadOnly Property BaseURL As String
+        Get
+            Return ObsaTix.Objets.GlobalGetSetting(LicenseLib.AppName, "Licence", "URLServeur", "http://licenses.example/", Nothing)
+        End Get
+    End Property
 
     ' Données
     Private Const S As String = vbCrLf
@@ -678,8 +683,8 @@ Partial Public Class LicenseLib
             Dim Items As SAPbouiCOM.Items = Frm.Items
             CType(Items.Item("tLicFile").Specific, SAPbouiCOM.EditText).Value = FileName.FileName
             FileName.Dispose()
-            FrmInfo.GoAway()
         End If
+        FrmInfo.GoAway()
 
     End Sub
 

@@ -388,7 +388,7 @@ Partial Public Class SBOTools
 		Dim xADOCnSBO As ADODB.Connection
 		Dim guid As Guid = New Guid("00000514-0000-0010-8000-00AA006D2EA4")
 		Dim xtype As Type = Type.GetTypeFromCLSID(guid)
-		xADOCnSBO = CType(Activator.CreateInstance(xtype), ADODB.Connection)
+		xADOCnSBO = New ADODB.Connection ' pas de COM ici : Activator.CreateInstance du type du CLSID ADO arrête le processus
 		xADOCnSBO.ConnectionString = GetConnectionString()
 		Try
 			xADOCnSBO.Open()

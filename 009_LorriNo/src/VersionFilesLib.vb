@@ -87,8 +87,8 @@ Public Class VersionFilesLib
                         DirSource = Directories(i)
                         DirDestiny = SharedDirectory & "\Save_" & VersionNumber.Replace(".", "_") & "\" & F.Substring(F.LastIndexOf("\") + 1)
 
-                        If System.IO.File.Exists(DirDestiny) Then
-                            System.IO.File.Delete(DirDestiny)
+                        If System.IO.Directory.Exists(DirDestiny) Then
+                            System.IO.Directory.Delete(DirDestiny, True)
                         End If
 
                         System.IO.Directory.Move(DirSource, DirDestiny)

@@ -52,7 +52,8 @@ namespace SAPquadaTec
 
 	internal class Col { internal string Name, Table = "", Default = ""; internal BoFieldTypes Type; }
 
-	public class CompanyClass : Company
+	// MarshalByRefObject, as the COM object it stands for: an extension in another AppDomain gets a proxy (clsExtensionBase.init).
+	public class CompanyClass : MarshalByRefObject, Company
 	{
 		internal SqliteConnection Cn;
 		int errCode; string errText = "";
@@ -181,6 +182,8 @@ namespace SAPquadaTec
 			foreach (var k in cl.Where(k => k.Type < 0))
 			{
 				var v = rows.Select(a => a[cl.IndexOf(k)]).FirstOrDefault(o => o != null);
+				// A numeric aggregate that is NULL (e.g. MAX(CAST(x AS int)) over no row) reads 0, as its SQL Server type is numeric.
+				if (v == null && Regex.IsMatch(k.Name, @"^\s*((SUM|AVG|COUNT)\s*\(|(MAX|MIN)\s*\(\s*CAST\s*\(.*\bAS\s+(INT|NUMERIC|DECIMAL|FLOAT))", RegexOptions.IgnoreCase)) { k.Type = BoFieldTypes.db_Numeric; continue; }
 				k.Type = v is int || v is long ? BoFieldTypes.db_Numeric : v is double || v is decimal ? BoFieldTypes.db_Float : v is DateTime ? BoFieldTypes.db_Date : BoFieldTypes.db_Alpha;
 			}
 			return rows;
