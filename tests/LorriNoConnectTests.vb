@@ -22,10 +22,11 @@ Public Class LorriNoConnectTests
     ''' <summary>Joue l'utilisateur : chaque fenêtre ouverte pendant pAction passe par pRepond ; rend les titres vus.</summary>
     Private Shared Function AvecDialogues(pAction As Action, pRepond As Action(Of Form), Optional pVues As List(Of String) = Nothing) As List(Of String)
         Dim vues As List(Of String) = If(pVues, New List(Of String))
+        Dim avant As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
         Using t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If f.Visible Then vues.Add(f.Text) : pRepond(f)
+                                       If f.Visible AndAlso Not avant.Contains(f) Then vues.Add(f.Text) : pRepond(f)
                                    Next
                                End Sub
             t.Start()

@@ -362,6 +362,10 @@ Public Class LorriNoLicenceTests
                 ObsaTix.Objets.LocalSaveSetting("Addon Opti-One", "Config", "ServerSAP", ancien)
             End If
             Environment.SetEnvironmentVariable("SAPBOUICOM_SERVER", srv)
+            ' L'écran de chargement reste ouvert : le lanceur est un processus qui se termine ensuite.
+            For Each f As Form In Application.OpenForms.OfType(Of FrmSplashScreen).ToList()
+                f.Close()
+            Next
             For Each d In {appli, serveur, temp}
                 If Directory.Exists(d) Then Directory.Delete(d, True)
             Next
