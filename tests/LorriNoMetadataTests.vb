@@ -30,8 +30,9 @@ Public Class LorriNoMetadataTests
         sAnswer?.Dispose()
         Dim t As New Timer With {.Interval = 100}
         sAnswer = t
+        Dim avant As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
         AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) Not avant.Contains(x)).ToList()
                                    pCount -= 1
                                    If pCount = 0 Then t.Stop()
                                    If TypeOf f Is frmConfirmeMetaData Then
