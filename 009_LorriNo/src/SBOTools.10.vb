@@ -282,7 +282,7 @@ Partial Public Class SBOTools
         oObjDest = SBOcomp.GetBusinessObject(BoObjectTypes.oQuotations)
 
         If Not oObjOri.GetByKey(pDocEntry) Then
-            LastErrorNum = 0
+            LastErrorNum = -1
             LastErrorString = "Devis " & pDocEntry & " inaccessible."
             Return ""
         End If
@@ -301,18 +301,21 @@ Partial Public Class SBOTools
             If pShipTo <> "<N/A>" Then
                 'mise à jour de l'adresse de livraison
                 oObjOri.ShipToCode = pShipTo
+            End If
 
-                If pUDFname <> "" Then
-                    oObjOri.UserFields.Fields.Item(pUDFname).Value = pUDFvalue
-                End If
+            ' Dates, adresse et champs utilisateurs sont enregistrés quelle que soit l'adresse de livraison
+            If pUDFname <> "" Then
+                oObjOri.UserFields.Fields.Item(pUDFname).Value = pUDFvalue
+            End If
+            If pUDF2name <> "" Then
+                oObjOri.UserFields.Fields.Item(pUDF2name).Value = pUDF2value
+            End If
 
-                If oObjOri.Update <> 0 Then
-                    SBOcomp.GetLastError(LastErrorNum, LastErrorString)
-                    If System.Runtime.InteropServices.Marshal.IsComObject(oObjOri) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
-                    If System.Runtime.InteropServices.Marshal.IsComObject(oObjDest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
-                    Return ""
-                End If
-
+            If oObjOri.Update <> 0 Then
+                SBOcomp.GetLastError(LastErrorNum, LastErrorString)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oObjOri) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjOri)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oObjDest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oObjDest)
+                Return ""
             End If
 
 
@@ -503,7 +506,7 @@ Partial Public Class SBOTools
             Return ""
         End If
 
-        strDocEntry = QuotationSuperUpdate_ByDocEntry(oRset.Fields.Item("DocEntry").Value.ToString, pNewCardCode, True, True, pShipTo, pUDFname, pUDFvalue, pNewSouche, pInitDate, pForceNouveauDevis, pUDF2name, pUDF2value)
+        strDocEntry = QuotationSuperUpdate_ByDocEntry(oRset.Fields.Item("DocEntry").Value.ToString, pNewCardCode, pKeepSalesPerson, pKeepPaymentMethod, pShipTo, pUDFname, pUDFvalue, pNewSouche, pInitDate, pForceNouveauDevis, pUDF2name, pUDF2value)
         If strDocEntry = "" Then
             If System.Runtime.InteropServices.Marshal.IsComObject(oRset) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oRset)
             Return ""

@@ -22,7 +22,7 @@ Partial Public Class SBOTools
 
         ' CInt throws on a non-numeric key rather than returning "".
         If Not oSession.GetByKey(CInt(pDocEntry)) Then
-            LastErrorNum = 0
+            LastErrorNum = -1
             LastErrorString = "Devis " & pDocEntry & " inaccessible."
             Return ""
         End If

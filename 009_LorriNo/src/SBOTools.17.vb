@@ -355,7 +355,7 @@ Partial Public Class SBOTools
                                     ' the value then goes through ConvertValidValueToEnumValue
                                     ' below. pFieldValue must therefore be a string for
                                     ' ToUpper to work.
-                                    Idx = System.Enum.Parse(typeObjSBO, pFieldValue, True)
+                                    Idx = System.Enum.Parse(ptType, pFieldValue, True)
                                     pFieldValue = TableObjSBO.ConvertEnumValueToValidValue(ptType.ToString, Idx)
                                     Exit For
                                 End If

@@ -56,7 +56,10 @@ Partial Public Class SBOTools
                     AddLog(My.Application.Info.ProductName & " : AddOrUpdate : Update : ret=" & ret.ToString, 5)
                 End If
 
-                If ret <> 0 Then Return ret
+                If ret <> 0 Then
+                    If InnerTrans Then SBOcomp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack)
+                    Return ret
+                End If
                 ' The document is reloaded to see the values DI actually stored.
                 w_DocToAddBisDoc.GetByKey(w_DocEntry)
                 Dim w_HasBeenCorrected As Boolean = False
@@ -119,6 +122,7 @@ Partial Public Class SBOTools
                         ' The reloaded document is written to errdoc.xml in the temp folder, and
                         ' each failure overwrites it.
                         w_DocToAddBisDoc.SaveXML(My.Computer.FileSystem.SpecialDirectories.Temp & "\errdoc.xml")
+                        If InnerTrans Then SBOcomp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack)
                         Return ret
                     End If
                 End If
@@ -137,8 +141,9 @@ Partial Public Class SBOTools
 
                 Return ret
             Catch ex As Exception
-                ' Rolls back and rethrows, so the caller still sees the original exception.
-                SBOcomp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack)
+                ' Rolls back the transaction opened here (an outer one is left to its owner) and
+                ' rethrows, so the caller still sees the original exception.
+                If InnerTrans AndAlso SBOcomp.InTransaction Then SBOcomp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack)
                 Throw
             End Try
         End Function
@@ -347,8 +352,9 @@ Partial Public Class SBOTools
             w_SpecLineDest = pDocDest.SpecialLines
             w_SpecLineSource = pDocSource.SpecialLines
 
-            ' Special lines are paired by index, and only AfterLineNumber is synchronised.
-            Dim w_maxSpec As Integer = Max(w_SpecLineDest.Count, w_SpecLineSource.Count)
+            ' Special lines are paired by index up to the shorter collection, and only
+            ' AfterLineNumber is synchronised.
+            Dim w_maxSpec As Integer = Min(w_SpecLineDest.Count, w_SpecLineSource.Count)
             For w_specLignes As Integer = 0 To w_maxSpec - 1
                 w_SpecLineDest.SetCurrentLine(w_specLignes)
                 If w_specLignes < w_SpecLineSource.Count Then w_SpecLineSource.SetCurrentLine(w_specLignes)

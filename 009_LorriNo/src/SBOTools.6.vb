@@ -111,9 +111,10 @@ Partial Public Class SBOTools
                     If LastErrorNum <> 0 Then Exit Sub
                 ElseIf Not pinfoProperty.CanWrite OrElse (exclusions IsNot Nothing AndAlso exclusions.Contains(pinfoProperty.Name)) Then
                     Try
-                        If pXMLDoc.SelectSingleNode(EmplacementXML).SelectSingleNode("//" + pinfoProperty.Name) IsNot Nothing Then
-                            pXMLDoc.SelectSingleNode(EmplacementXML).RemoveChild(pXMLDoc.SelectSingleNode("//" + pinfoProperty.Name))
-                        End If
+                        ' L'élément est cherché dans chaque ligne de la section, sous la ligne elle-même
+                        For Each oRow As XmlNode In pXMLDoc.SelectNodes(EmplacementXML)
+                            If oRow.SelectSingleNode(pinfoProperty.Name) IsNot Nothing Then oRow.RemoveChild(oRow.SelectSingleNode(pinfoProperty.Name))
+                        Next
                     Catch ex As Exception
                     End Try
                 End If

@@ -66,16 +66,16 @@ Partial Public Class SBOTools
                             End If
                         Next
                     ElseIf oPi.PropertyType.ToString.StartsWith("SAPquadaTec") AndAlso Not oPi.PropertyType.ToString.StartsWith("SAPquadaTec.Bo") _
-                    AndAlso Not oPi.PropertyType.ToString.StartsWith("SAPquadaTec.ItemTypeEnum") AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "OperationCode347Enum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "DiscountGroupBaseObjectEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "DiscountGroupRelationsEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "ShaamGroupEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "AssesseeTypeEnum" Then
+                    AndAlso Not oPi.PropertyType.ToString.StartsWith("SAPquadaTec.ItemTypeEnum") AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "OperationCode347Enum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "DiscountGroupBaseObjectEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "DiscountGroupRelationsEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "ShaamGroupEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "AssesseeTypeEnum" AndAlso Not oPi.PropertyType.IsEnum Then
                         ' This branch is reached for SAPquadaTec types that are neither Bo types
-                        ' nor one of the listed enums. These are compared by recursing with the
-                        ' type name stripped of its namespace. Browser is always skipped, whatever
-                        ' the exclusions.
+                        ' nor enums. These are compared by recursing with the type name stripped
+                        ' of its namespace and the same concordance tables. Browser is always
+                        ' skipped, whatever the exclusions.
                         If oPi.Name <> "Browser" AndAlso Not exclusions.Contains(oPi.Name) Then
                             ' Any exception while reading or comparing the nested object is
                             ' swallowed, and the property counts as equal.
                             Try
-                                If Not CompareSboObjectFromAnother(oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectSource, Nothing), oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectDest, Nothing), oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length), exclusions, ofileLog, pConcordanceSrc, pConcordanceDst) Then
+                                If Not CompareSboObjectFromAnother(oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectSource, Nothing), oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectDest, Nothing), oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length), exclusions, ofileLog, pConcordanceSrc, pConcordanceDst, pConcordanceDstReverse) Then
                                     'Si on a demandé à journaliser, on journalise et on passe à la propriété suivante, ou sinon on arrête tout 
                                     If ofileLog Is Nothing Then
                                         Return False
@@ -172,10 +172,10 @@ Partial Public Class SBOTools
                         If pTypeObjSBO.EndsWith("Items_Prices") AndAlso pConcordanceSrc("PriceList") IsNot Nothing AndAlso pConcordanceDst("PriceList") IsNot Nothing Then
                             Dim oIndexSrc As Hashtable = pConcordanceSrc("PriceList")
                             Dim oIndexActuel As Hashtable = pConcordanceDst("PriceList")
-                            ' Here the source table is looked up with the raw PriceList value, not
-                            ' its string form, so its keys must be of that type. The destination
-                            ' table gives a 1-based position, hence the minus one.
-                            oValueForAValueSBORef = oIndexSrc(oType.GetInterface("I" & pTypeObjSBO).GetProperty("PriceList").GetValue(pObjectSource, Nothing))
+                            ' The source table is looked up with the PriceList value as text, as
+                            ' for the other properties. The destination table gives a 1-based
+                            ' position, hence the minus one.
+                            oValueForAValueSBORef = oIndexSrc(oType.GetInterface("I" & pTypeObjSBO).GetProperty("PriceList").GetValue(pObjectSource, Nothing).ToString)
                             ' A missing PriceList key yields Nothing, which the late-bound
                             ' subtraction treats as 0, so the index becomes -1 and the line is
                             ' reported below as a price list not found.
@@ -195,10 +195,10 @@ Partial Public Class SBOTools
                             oType.GetInterface("I" & pTypeObjSBO).GetMethod("SetCurrentLine").Invoke(pObjectDest, BoustPP)
                             For Each oPi As PropertyInfo In oType.GetInterface("I" & pTypeObjSBO).GetProperties
                                 If oPi.PropertyType.ToString.StartsWith("SAPquadaTec") AndAlso Not oPi.PropertyType.ToString.StartsWith("SAPquadaTec.Bo") _
-                                AndAlso Not oPi.PropertyType.ToString.StartsWith("SAPquadaTec.ItemTypeEnum") AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "OperationCode347Enum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "DiscountGroupBaseObjectEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "DiscountGroupRelationsEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "ShaamGroupEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "AssesseeTypeEnum" Then
+                                AndAlso Not oPi.PropertyType.ToString.StartsWith("SAPquadaTec.ItemTypeEnum") AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "OperationCode347Enum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "DiscountGroupBaseObjectEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "DiscountGroupRelationsEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "ShaamGroupEnum" AndAlso oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length) <> "AssesseeTypeEnum" AndAlso Not oPi.PropertyType.IsEnum Then
                                     Try
                                         If Not exclusions.Contains(oPi.Name) Then
-                                            If Not CompareSboObjectFromAnother(oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectSource, Nothing), oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectDest, Nothing), oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length), exclusions, ofileLog, pConcordanceSrc, pConcordanceDst) Then
+                                            If Not CompareSboObjectFromAnother(oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectSource, Nothing), oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectDest, Nothing), oPi.PropertyType.ToString.Substring("SAPquadaTec.".Length), exclusions, ofileLog, pConcordanceSrc, pConcordanceDst, pConcordanceDstReverse) Then
                                                 'Si on a demandé à journaliser, on journalise et on passe à la propriété suivante, ou sinon on arrête tout 
                                                 If ofileLog Is Nothing Then
                                                     Return False

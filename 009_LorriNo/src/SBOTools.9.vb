@@ -215,8 +215,8 @@ Partial Public Class SBOTools
             ' the row before the load.
             For Each pinfo As Reflection.PropertyInfo In gettingAttribute2.GetInterface("ICustomerEquipmentCards").GetProperties
                 If Not pinfo.CanWrite Then
-                    If oXmlDocument.SelectSingleNode("/BOM/BO/CustomerEquipmentCards/row").SelectSingleNode("//" & pinfo.Name) IsNot Nothing Then
-                        oXmlDocument.SelectSingleNode("/BOM/BO/CustomerEquipmentCards/row").RemoveChild(oXmlDocument.SelectSingleNode("//" & pinfo.Name))
+                    If oXmlDocument.SelectSingleNode("/BOM/BO/CustomerEquipmentCards/row").SelectSingleNode(pinfo.Name) IsNot Nothing Then
+                        oXmlDocument.SelectSingleNode("/BOM/BO/CustomerEquipmentCards/row").RemoveChild(oXmlDocument.SelectSingleNode("/BOM/BO/CustomerEquipmentCards/row/" & pinfo.Name))
                     End If
 
                 End If
@@ -277,8 +277,8 @@ Partial Public Class SBOTools
 
             For Each pinfo As Reflection.PropertyInfo In gettingAttribute2.GetInterface("IServiceContracts").GetProperties
                 If Not pinfo.CanWrite Then
-                    If oXmlDocument.SelectSingleNode("/BOM/BO/ServiceContracts/row").SelectSingleNode("//" & pinfo.Name) IsNot Nothing Then
-                        oXmlDocument.SelectSingleNode("/BOM/BO/ServiceContracts/row").RemoveChild(oXmlDocument.SelectSingleNode("//" & pinfo.Name))
+                    If oXmlDocument.SelectSingleNode("/BOM/BO/ServiceContracts/row").SelectSingleNode(pinfo.Name) IsNot Nothing Then
+                        oXmlDocument.SelectSingleNode("/BOM/BO/ServiceContracts/row").RemoveChild(oXmlDocument.SelectSingleNode("/BOM/BO/ServiceContracts/row/" & pinfo.Name))
                     End If
 
                 End If

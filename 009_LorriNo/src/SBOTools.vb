@@ -14,10 +14,10 @@ Partial Public Class SBOTools
     Public Shared LogInFile As Boolean
     Public Shared LogLevel As Integer
 
-    Public Shared colBackupLinkServiceContract As Collection
+    Public Shared colBackupLinkServiceContract As New Collection
     Private Shared SAVcolBackupLinkServiceContract As Collection
     Public Shared InTransaction As Boolean
-    Public Shared colBackupLinkCustomerEquipmentCard As Collection
+    Public Shared colBackupLinkCustomerEquipmentCard As New Collection
     Private Shared SAVcolBackupLinkCustomerEquipmentCard As Collection
 
     Private Shared t As ADODB.Connection
@@ -25,7 +25,7 @@ Partial Public Class SBOTools
 
 
 #Region "Logs"
-    Public Shared logs As Collection
+    Public Shared logs As New Collection
 
     Public Shared Function InitLogTable() As Boolean
         Dim errCode As Integer
@@ -385,7 +385,6 @@ Partial Public Class SBOTools
             If Not IsB1HVersion Then
                 sSQL = sSQL & "; " & Chr(13) & Chr(10) & "commit" & Chr(13) & Chr(10)
             End If
-            ' logs must already hold a Collection before the first call with LogInDB set.
             logs.Add(sSQL)
             ' While the DI company has a transaction open, lines only wait in logs. EndTransaction
             ' writes them after the DI transaction is closed, so a rollback does not remove them.

@@ -57,7 +57,8 @@ Partial Public Class SBOTools
                 ' the end.
                 If SBOcomp.InTransaction Then
                     trsIsActive = True
-                    SBOcomp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack)
+                    ' Through SBOTools.EndTransaction when it was opened by StartTransaction, so that its flag is reset too
+                    If SBOTools.InTransaction Then SBOTools.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack) Else SBOcomp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack)
                 End If
 
                 ' création des 4 statuts : approved/draft/frozen/terminated

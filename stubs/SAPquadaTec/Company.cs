@@ -437,7 +437,13 @@ namespace SAPquadaTec
 			return Rs("SELECT @p0", Money.ToString("N" + (int)Conv.To(typeof(int), Conv.V(d, "PriceDec")), f));
 		}
 		public string ConvertEnumValueToValidValue(string EnumTypeName, int EnumValue) => Conv.Str(Conv.Db((Enum)Enum.ToObject(Conv.EnumType(EnumTypeName), EnumValue)));
-		public int ConvertValidValueToEnumValue(string EnumTypeName, string ValidValue) => Convert.ToInt32(Conv.EnumOf(Conv.EnumType(EnumTypeName), ValidValue));
+		// Only a value the company tables hold converts (an enum member name is refused).
+		public int ConvertValidValueToEnumValue(string EnumTypeName, string ValidValue)
+		{
+			var e = Enum.GetValues(Conv.EnumType(EnumTypeName)).Cast<Enum>().FirstOrDefault(v => string.Equals(Conv.Str(Conv.Db(v)), (ValidValue ?? "").Trim(), StringComparison.OrdinalIgnoreCase));
+			if (e == null) throw new COMException("Valeur valide inconnue pour " + EnumTypeName + " : " + ValidValue);
+			return Convert.ToInt32(e);
+		}
 	}
 
 	public interface ICompanyService

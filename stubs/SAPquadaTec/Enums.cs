@@ -37,4 +37,6 @@ namespace SAPquadaTec
 	public enum DiscountGroupBaseObjectEnum { dgboItemGroups, dgboItemProperties, dgboManufacturer }
 	public enum SeriesServiceDataInterfaces { ssdiSeries, ssdiDocumentTypeParams }
 	public enum GeneralServiceDataInterfaces { gsGeneralData }
+	public enum BoDocumentSubType { [V("--")] bod_None }
+	public enum BoDocWhsUpdateTypes { [V("N")] dwh_No }
 }

@@ -79,6 +79,11 @@ namespace SAPquadaTec
 		double DiscountPercent { get; set; }
 		BoYesNoEnum ReserveInvoice { get; set; }
 		string Comments { get; set; }
+		int SalesPersonCode { get; set; }
+		BoDocumentSubType DocumentSubType { get; set; }
+		BoDocWhsUpdateTypes WareHouseUpdateType { get; set; }
+		int NumberOfInstallments { get; set; }
+		BoYesNoEnum HandWritten { get; set; }
 		Document_Lines Lines { get; }
 		Document_SpecialLines SpecialLines { get; }
 		AddressExtension AddressExtension { get; }
@@ -129,6 +134,11 @@ namespace SAPquadaTec
 		public double DiscountPercent { get => G<double>("DiscPrcnt"); set => P(value, "DiscPrcnt"); }
 		public BoYesNoEnum ReserveInvoice { get => G<BoYesNoEnum>("isIns"); set => P(value, "isIns"); }
 		public string Comments { get => G<string>(); set => P(value); }
+		public int SalesPersonCode { get => G<int>("SlpCode"); set => P(value, "SlpCode"); }
+		public BoDocumentSubType DocumentSubType { get => G<BoDocumentSubType>("DocSubType"); set => P(value, "DocSubType"); }
+		public BoDocWhsUpdateTypes WareHouseUpdateType { get => G<BoDocWhsUpdateTypes>(); set => P(value); }
+		public int NumberOfInstallments { get => G<int>("Installmnt"); set => P(value, "Installmnt"); }
+		public BoYesNoEnum HandWritten { get => G<BoYesNoEnum>("Handwrtten"); set => P(value, "Handwrtten"); }
 		public Document_Lines Lines { get; }
 		public Document_SpecialLines SpecialLines { get; }
 		public AddressExtension AddressExtension { get; }
@@ -222,6 +232,7 @@ namespace SAPquadaTec
 		internal override string Tab => ((DocumentsClass)Up).Code + "10";
 		internal override string[] Fk => new[] { "DocEntry" };
 		internal override string Num => "LineSeq";
+		internal override void Load() { base.Load(); if (Rows.Count == 1 && Empty(Rows[0])) Rows.Clear(); } // sans ligne spéciale : Count = 0
 		public int AfterLineNumber { get => G<int>("AftLineNum"); set => P(value, "AftLineNum"); }
 		public string LineText { get => G<string>(); set => P(value); }
 	}
@@ -391,6 +402,7 @@ namespace SAPquadaTec
 		string DefaultBranch { get; set; }
 		string BankCountry { get; set; }
 		string DefaultAccount { get; set; }
+		EffectivePriceEnum EffectivePrice { get; set; }
 		BPAddresses Addresses { get; }
 		ContactEmployees ContactEmployees { get; }
 		BPBankAccounts BPBankAccounts { get; }
@@ -422,6 +434,7 @@ namespace SAPquadaTec
 		public string DefaultBranch { get => G<string>("DflBranch"); set => P(value, "DflBranch"); }
 		public string BankCountry { get => G<string>("BankCountr"); set => P(value, "BankCountr"); }
 		public string DefaultAccount { get => G<string>("DflAccount"); set => P(value, "DflAccount"); }
+		public EffectivePriceEnum EffectivePrice { get => G<EffectivePriceEnum>("EffecPrice"); set => P(value, "EffecPrice"); }
 		public BPAddresses Addresses { get; }
 		public ContactEmployees ContactEmployees { get; }
 		public BPBankAccounts BPBankAccounts { get; }
@@ -485,6 +498,7 @@ namespace SAPquadaTec
 	{
 		internal override string Tab => "OCRB";
 		internal override string[] Fk => new[] { "CardCode" };
+		internal override void Load() { base.Load(); if (Rows.Count == 1 && Empty(Rows[0])) Rows.Clear(); } // sans compte : Count = 0
 		public string BankCode { get => G<string>(); set => P(value); }
 		public string BPCode { get => G<string>("CardCode"); set => P(value, "CardCode"); }
 		public string Branch { get => G<string>(); set => P(value); }
@@ -506,6 +520,7 @@ namespace SAPquadaTec
 	{
 		internal override string Tab => "OSPG";
 		internal override string[] Fk => new[] { "CardCode" };
+		internal override void Load() { base.Load(); if (Rows.Count == 1 && Empty(Rows[0])) Rows.Clear(); } // sans groupe : Count = 0
 		public DiscountGroupBaseObjectEnum BaseObjectType { get => G<DiscountGroupBaseObjectEnum>("ObjType"); set => P(value, "ObjType"); }
 		public string ObjectEntry { get => G<string>("ObjKey"); set => P(value, "ObjKey"); }
 		public double DiscountPercentage { get => G<double>("Discount"); set => P(value, "Discount"); }
@@ -634,6 +649,7 @@ namespace SAPquadaTec
 		internal override string Tab => "CTR1";
 		internal override string[] Fk => new[] { "ContractID" };
 		internal override string Num => "Line";
+		internal override int First => 1; // les lignes de contrat sont numérotées à partir de 1
 		public string ItemCode { get => G<string>(); set => P(value); }
 		public int ItemGroup { get => G<int>(); set => P(value); }
 		public string InternalSerialNum { get => G<string>("InternalSN"); set => P(value, "InternalSN"); }

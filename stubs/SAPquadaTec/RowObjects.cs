@@ -37,6 +37,7 @@ namespace SAPquadaTec
 		internal BO Up;
 		internal abstract string[] Fk { get; }
 		internal virtual string Num => null;
+		internal virtual int First => 0;
 		internal virtual string Order => Num ?? "rowid";
 		internal bool Here => C.Cols(Tab).Count > 0;
 		public int Count => Rows.Count;
@@ -59,7 +60,7 @@ namespace SAPquadaTec
 			if (!Here) return;
 			var k = Keys;
 			C.Exec("DELETE FROM " + CompanyClass.Q(Tab) + CompanyClass.Where(Fk, 0), k);
-			long n = Num == null ? 0 : Rows.Where(r => Conv.V(r, Num) != null).Select(r => (long)Conv.To(typeof(long), r[Num])).DefaultIfEmpty(-1).Max() + 1;
+			long n = Num == null ? 0 : Rows.Where(r => Conv.V(r, Num) != null).Select(r => (long)Conv.To(typeof(long), r[Num])).DefaultIfEmpty(First - 1).Max() + 1;
 			foreach (var r in Rows.Where(r => !Empty(r)))
 			{
 				for (int i = 0; i < Fk.Length; i++) r[Fk[i]] = k[i];
