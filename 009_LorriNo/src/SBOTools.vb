@@ -14,10 +14,10 @@ Partial Public Class SBOTools
     Public Shared LogInFile As Boolean
     Public Shared LogLevel As Integer
 
-    Public Shared colBackupLinkServiceContract As Collection
+    Public Shared colBackupLinkServiceContract As New Collection
     Private Shared SAVcolBackupLinkServiceContract As Collection
     Public Shared InTransaction As Boolean
-    Public Shared colBackupLinkCustomerEquipmentCard As Collection
+    Public Shared colBackupLinkCustomerEquipmentCard As New Collection
     Private Shared SAVcolBackupLinkCustomerEquipmentCard As Collection
 
     Private Shared t As ADODB.Connection
