@@ -3,10 +3,11 @@ Imports B1_AutoPriceLists_Tools
 
 Public Class B1PriceListsTests
 
-    Private Shared Function NewCompanyWithParamsTable(pNom As String) As SAPquadaTec.Company
+    ''' <summary>Base de société neuve où la table et les champs de l'extension sont installés comme le fait le programme de configuration</summary>
+    Friend Shared Function NewCompanyWithParamsTable(pNom As String) As SAPquadaTec.Company
         Dim oCompany As SAPquadaTec.Company = NewDiCompany(pNom)
         LorriNo.SBOTools.SBOcomp = oCompany
-        LorriNo.SBOTools.SQLExec("CREATE TABLE ""@SYMETIX_B1APL_PARAMS"" (Code nvarchar(30), Name nvarchar(30), U_Params ntext, U_Instance int)")
+        Assert.True(LorriNo.SBOTools.CheckInstall(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "B1AutoPriceLists.o1umd"), False, False, False, False))
         Return oCompany
     End Function
 
@@ -64,7 +65,7 @@ Public Class B1PriceListsTests
 
     <Fact>
     Public Sub P3_ConfigurationProgramSavesTheRulesOfTheChosenCompany()
-        Dim oCompany = NewCompanyWithParamsTable("B1APL_P3")
+        Dim oCompany = NewDiCompany("B1APL_P3")
         ObsaTix.Objets.GlobalSaveSetting("B1AutoPriceLists", "ConfigGénérale", "Societes", "B1APL_P3")
         Try
             B1AutoPriceLists_Tools.Settings(True)
@@ -74,6 +75,7 @@ Public Class B1PriceListsTests
                 Dim cSociete As ComboBox = c("cSociete")
                 Assert.Equal({"B1APL_P3"}, cSociete.Items.Cast(Of String).ToArray())
                 cSociete.SelectedIndex = 0
+                Assert.Equal({"Standard"}, CType(c("cInstance"), ComboBox).Items.Cast(Of String).ToArray())
                 CType(c("chUpdateZU"), CheckBox).Checked = True
                 CType(c("bSaveSoc"), Button).PerformClick()
                 Assert.Contains("enregistrés", CType(c("tStatusText"), ToolStripStatusLabel).Text)

@@ -94,7 +94,7 @@ Partial Class B1PriceLists
                                     ' check catches it. A missing list aborts the whole run, not
                                     ' just this item.
                                     If oItem.PriceList.PriceList <> ListNum Then
-                                        addlogs("Mise à jour SQL : La liste de prix " & Me(c) & " est introuvable (Recherche liste de prix)", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Errors, pInfos, pMyApp)
+                                        addlogs("Mise à jour SQL : La liste de prix " & Me.SQL_ListName(c) & " est introuvable (Recherche liste de prix)", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Errors, pInfos, pMyApp)
                                         Return False
                                     End If
 

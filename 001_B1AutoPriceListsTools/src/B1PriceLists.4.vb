@@ -19,10 +19,6 @@ Partial Public Class B1PriceLists
 
 	Public Function DoZULotsUpdate(Optional ByRef pInfos As System.Windows.Forms.ToolStripStatusLabel = Nothing, Optional ByRef pProgressBar As System.Windows.Forms.ToolStripProgressBar = Nothing, Optional ByRef pMyApp As Object = Nothing) As Boolean
 
-		' The function value stays False. On normal completion, the final comparison False = 0
-		' therefore returns True.
-		DoZULotsUpdate = 0
-
 
 		Try
 
@@ -123,6 +119,7 @@ Partial Public Class B1PriceLists
 											' valid.
 											uptt &= ",""" & LibZuLot & """ = """ & LibZuLot & """"
 										End If
+										rslots.Close()
 									Next
 
 									' SysNumber identifies a lot or serial only within its item,
@@ -135,7 +132,6 @@ Partial Public Class B1PriceLists
 									' never exceeds Maximum.
 									If Not pProgressBar Is Nothing Then If pProgressBar.Maximum > pProgressBar.Value Then pProgressBar.Value += 1 : If Not pMyApp Is Nothing Then pMyApp.doEvents()
 									System.GC.Collect()
-									rslots.Close()
 									oRs.MoveNext()
 								Loop
 
@@ -164,7 +160,7 @@ Partial Public Class B1PriceLists
 			Return False
 		End Try
 
-		Return (DoZULotsUpdate = 0)
+		Return True
 
 	End Function
 

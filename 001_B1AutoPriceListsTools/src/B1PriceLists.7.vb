@@ -185,7 +185,7 @@ Partial Public Class B1PriceLists
                         Dim sqlcode As String = "SELECT itt.""Code"", p.""Price"", p.""Currency"", v.""SumQty"", v.""SumCoef"" " & _
                         "FROM OITT itt " & _
                         "INNER JOIN ITM1 p ON p.""ItemCode"" = itt.""Code"" AND p.""PriceList"" = " & ObsaTix.Objets.ValClean(ListId, False, True, True) & " " & _
-                        "INNER JOIN (SELECT itt.""Code"", SUM(itt1.""Quantity"") AS ""SumQty"", SUM(COALESCE(itt1.""U_OPT1_APL_Coef"", 0)) AS ""SumCoef""" & vbTab & _
+                        "INNER JOIN (SELECT itt.""Code"", SUM(itt1.""Quantity"") AS ""SumQty"", SUM(COALESCE(itt1.""U_SYMETIX_APL_Coef"", 0)) AS ""SumCoef""" & vbTab & _
                         "FROM OITT itt INNER JOIN ITT1 itt1 ON itt1.""Father"" = itt.""Code"" AND itt.""TreeType"" = 'P'" & vbTab & _
                         "GROUP BY itt.""Code"") v ON v.""Code"" = itt.""Code"" " & _
                         "WHERE itt.""TreeType"" = 'P'"
@@ -272,7 +272,7 @@ Partial Public Class B1PriceLists
         Dim sqlcode As String = "SELECT itt.""Code"", p.""Price"", p.""Currency"", v.""SumQty"", v.""SumCoef"" " & _
         "FROM OITT itt " & _
         "INNER JOIN ITM1 p ON p.""ItemCode"" = itt.""Code"" AND p.""PriceList"" = " & ObsaTix.Objets.ValClean(ListId, False, True, True) & " " & _
-        "INNER JOIN (SELECT itt.""Code"", SUM(itt1.""Quantity"") AS ""SumQty"", SUM(COALESCE(itt1.""U_OPT1_APL_Coef"", 0)) AS ""SumCoef""" & vbTab & _
+        "INNER JOIN (SELECT itt.""Code"", SUM(itt1.""Quantity"") AS ""SumQty"", SUM(COALESCE(itt1.""U_SYMETIX_APL_Coef"", 0)) AS ""SumCoef""" & vbTab & _
         "FROM OITT itt INNER JOIN ITT1 itt1 ON itt1.""Father"" = itt.""Code"" AND itt.""TreeType"" = 'P'" & vbTab & _
         "GROUP BY itt.""Code"") v ON v.""Code"" = itt.""Code"" " & _
         "WHERE itt.""TreeType"" = 'P' AND itt.""Code"" = '" & ObsaTix.Objets.StrClean(pItemCode, False) & "'"

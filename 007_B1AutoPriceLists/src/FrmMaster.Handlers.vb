@@ -114,6 +114,9 @@ Partial Class FrmMaster
         Me.Cursor = Cursors.WaitCursor
         Try
             Statut("Connexion à la société " & cSociete.Text & "…")
+            ' Table des paramètres et champs utilisateur de l'extension, créés s'ils manquent
+            LorriNo.SBOTools.SBOcomp = B1AutoPriceLists_Tools.GetConnection(cSociete.Text)
+            LorriNo.SBOTools.CheckInstall(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "B1AutoPriceLists.o1umd"), False, False, False, False)
             RemplirListes(cSociete.Text)
             For Each r As DataRow In B1PriceLists.LoadInstances(cSociete.Text).Rows
                 vInstances.Add(CInt(r("Code"))) : cInstance.Items.Add(r("Name").ToString)
