@@ -42,7 +42,9 @@ Partial Public Class SBOTools
             ' Any other mode installs nothing and returns False.
             Select Case modeInstal
                 Case clsEcotaxe.en_EcotaxeManagement.Ecotaxe_UDO
-                    tmp = tmp Or clsEcotaxe.CheckInstall(pForceInstall, False)
+                    ' pForceInstall force la réinstallation des FMS (pOverridesFMS) ; les FMS restent
+                    ' aussi réinstallées quand les métadonnées ont changé.
+                    tmp = tmp Or clsEcotaxe.CheckInstall(True, pForceInstall)
 
                 Case clsEcotaxe.en_EcotaxeManagement.DEEE_SORECOP_UDT
                     tmp = tmp Or ParamsStdO1.CheckInstallDEEE()

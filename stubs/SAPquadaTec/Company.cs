@@ -340,7 +340,7 @@ namespace SAPquadaTec
 		internal RecordsetClass Run(string pSql, params object[] pVals) { pos = 0; rows = C.Query(pSql, out var k, pVals); cols = k; sql = pSql; return this; }
 		public void MoveFirst() => pos = 0;
 		public void MoveNext() { if (pos < rows.Count) pos++; }
-		// <Recordset><Fields> holds one empty element per column, then one <Row> per row.
+		// <Recordset><Fields> holds one empty element per column (written <Name/>), then one <Row> per row.
 		public string GetAsXML()
 		{
 			var x = new XmlDocument();
@@ -353,7 +353,7 @@ namespace SAPquadaTec
 				var e = rs.AppendChild(x.CreateElement("Row"));
 				for (int i = 0; i < cols.Count; i++) e.AppendChild(x.CreateElement(XmlConvert.EncodeLocalName(cols[i].Name))).InnerText = Conv.Xml(Conv.Value(a[i], cols[i].Type));
 			}
-			return x.OuterXml;
+			return x.OuterXml.Replace(" />", "/>");
 		}
 	}
 

@@ -1,5 +1,6 @@
 // Stand-in for the SAP Business One DI API: the enums its callers name. [V] gives the value a member has in the company tables.
-// Object type numbers are those the company tables hold in ObjType (the project names 17 for oOrders, 190 for service contracts, 540000006 for purchase quotations).
+// Object type numbers are those the company tables hold in ObjType (the project names 17 for oOrders, 190 for service contracts, 540000006 for purchase quotations);
+// oUserObjectsMD is 206, the number a UDO definition's XML gives in /BOM/BO/AdmInfo/Object (GetBusinessObjectFromXML).
 using System;
 namespace SAPquadaTec
 {
@@ -10,7 +11,7 @@ namespace SAPquadaTec
 		oBusinessPartners = 2, oItems = 4, oInvoices = 13, oCreditNotes = 14, oDeliveryNotes = 15, oReturns = 16, oOrders = 17,
 		oPurchaseInvoices = 18, oPurchaseCreditNotes = 19, oPurchaseDeliveryNotes = 20, oPurchaseReturns = 21, oPurchaseOrders = 22,
 		oQuotations = 23, oInventoryGenEntry = 59, oInventoryGenExit = 60, oProductTrees = 66, oDrafts = 112, oPurchaseQuotations = 540000006,
-		BoRecordset = 1001, oRecordSet, BoBridge, oUserTables, oUserFields, oUserKeys, oUserObjectsMD, oUserPermissionTree,
+		BoRecordset = 1001, oRecordSet, BoBridge, oUserTables, oUserFields, oUserKeys, oUserObjectsMD = 206, oUserPermissionTree = 1008,
 		oQueryCategories, oUserQueries, oFormattedSearches, oCustomerEquipmentCards = 176, oServiceContracts = 190
 	}
 	public enum BoFieldTypes { [V("A")] db_Alpha, [V("M")] db_Memo, [V("N")] db_Numeric, [V("D")] db_Date, [V("B")] db_Float }
