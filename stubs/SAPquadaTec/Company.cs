@@ -356,7 +356,7 @@ namespace SAPquadaTec
 				var e = rs.AppendChild(x.CreateElement("Row"));
 				for (int i = 0; i < cols.Count; i++) e.AppendChild(x.CreateElement(XmlConvert.EncodeLocalName(cols[i].Name))).InnerText = Conv.Xml(Conv.Value(a[i], cols[i].Type));
 			}
-			return x.OuterXml;
+			return x.OuterXml.Replace(" />", "/>");
 		}
 	}
 
