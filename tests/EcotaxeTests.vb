@@ -81,16 +81,9 @@ Public Class EcotaxeTests
         SBOTools.SQLExec("INSERT INTO OEXD (ExpnsCode, ExpnsName, VatGroupI, VatGroupO) VALUES (1, 'DEEE', 'C1', 'D1'), (2, 'SORECOP', 'C1', 'D1'), (3, 'Transport', 'C2', 'D2')")
         SBOTools.SQLExec("INSERT INTO OCRY (Code, Name) VALUES ('FR', 'France'), ('BE', 'Belgique')")
         SBOTools.SQLExec("INSERT INTO OCRD (CardCode, CardName, CardType, VatStatus, ECVatGroup) VALUES ('C1', 'Client 1', 'C', 'Y', 'X0'), ('C2', 'Client 2', 'C', 'N', 'X1')")
-        ' La connexion ADO ouverte sur la base de la société (SBOTools.GetADOcnx passe par COM, que Mono n'a pas)
+        ' La connexion ADO sur la base de la société, telle que GetADOcnx la laisse (aucun identifiant SQL enregistré ici)
         SBOTools.ADO.ADOcnSBO = New ADODB.Connection With {.ConnectionString = "Provider=SQLNCLI11;Data Source=.;Initial Catalog=" & pNom}
         SBOTools.ADO.ADOcnSBO.Open()
-        ' My.Application.Info.DirectoryPath est le dossier de LorriNo.dll, que xunit copie ailleurs (shadow copy) sans
-        ' les fichiers livrés à côté : on les y remet, comme à côté du programme.
-        Dim dest As String = Path.GetDirectoryName(GetType(SBOTools).Assembly.Location)
-        For Each f As String In {"ParamsStdO1_DEEE.o1umd", "ParamsStdO1_SORECOP.o1umd", "ParamsStdO1_DEEE.csv", "ParamsStdO1_SORECOP.csv", "Ecotaxe/ParamsStdO1_DEEE.csv", "Ecotaxe/ParamsStdO1_SORECOP.csv"}
-            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(dest, f)))
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, f), Path.Combine(dest, f), True)
-        Next
     End Sub
 
     ''' <summary>Les ZUs OITM.U_OPT1_Ecotaxe1..3 comme les crée la 2e passe sur SQL Server (taille de "@OPT1_ECOTAXE".Code : 50).</summary>
