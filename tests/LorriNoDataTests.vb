@@ -150,6 +150,10 @@ Public Class LorriNoDataTests
         Assert.Equal(1, oCB.ValidValues.Count)
         SBOTools.ClearComboBox(oCB)
         Assert.Equal(0, oCB.ValidValues.Count)
+        ' Par un lot XML, sur la connexion ADO de la société (GetADOcnx)
+        SBOTools.SBOcomp.UseTrusted = True
+        SBOTools.UI.ComboBox.LoadValidValuesByXML(oForm.UniqueID, "cb", "SELECT WhsCode, WhsName FROM OWHS")
+        Assert.Equal({"01=Principal"}, oCB.ValidValues.Cast(Of SAPbouiCOM.ValidValue).Select(Function(v) v.Value & "=" & v.Description).ToArray)
 
         Dim oGrid As SAPbouiCOM.Grid = oForm.Items.Item("g").Specific
         oGrid.DataTable.ExecuteQuery("SELECT ItemCode FROM ITM1")
