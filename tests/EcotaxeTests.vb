@@ -12,6 +12,7 @@ Public Class EcotaxeTests
         Public ReadOnly Titres As New List(Of String)
         Public ReadOnly Erreurs As New List(Of String)
         Public Sub New(pRepond As Action(Of Form))
+            vues.UnionWith(Application.OpenForms.Cast(Of Form)) ' celles d'avant ne sont pas à lui
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                        If f.Visible AndAlso vues.Add(f) Then
