@@ -51,7 +51,7 @@ Public Class EcotaxeTests
         GetType(ComboBox).GetMethod("OnDropDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cb, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>L'utilisateur : confirme les métadonnées, ferme les messages, choisit la gestion pGestion (rien si Nothing)
+    ''' <summary>L'utilisateur : confirme les métadonnées, ferme les messages, choisit la gestion pGestion (ferme si Nothing)
     ''' et, dans le choix du fret, le fret de pFrets pour le titre de la fenêtre (rien s'il n'y est pas).</summary>
     Private Shared Sub Repond(f As Form, Optional pGestion As String = "Ecotaxe_UDO", Optional pFrets As Dictionary(Of String, String) = Nothing)
         Select Case f.GetType().Name
@@ -59,7 +59,8 @@ Public Class EcotaxeTests
             Case "frmEcotaxePromptManagement"
                 Dim cb As ComboBox = Ctrl(Of ComboBox)(f, "cb_EcotaxeManagement")
                 Ouvre(cb)
-                If pGestion IsNot Nothing Then cb.SelectedItem = pGestion
+                If pGestion Is Nothing Then f.Close() : Exit Sub
+                cb.SelectedItem = pGestion
                 Clique(f, "Valider")
             Case "frmEcotaxe_FretChoice"
                 Dim cb As ComboBox = Ctrl(Of ComboBox)(f, "ComboBox1")
@@ -155,7 +156,7 @@ Public Class EcotaxeTests
             Assert.Equal({"Saisie du fret SAP DEEE=DEEE,SORECOP", "Saisie du fret SAP SORECOP=DEEE,SORECOP"}, listes)
             Assert.Equal("DEEE01:Petits appareils:1:Fixe:0.02|DEEE02:Petits appareils:1:Fixe:0.1|DEEE03:Gros appareils:1:Unitaire:0.15",
                          Lignes("SELECT e.Code, e.U_Categorie, e.U_ExpnsCode, l.U_TypePrix, l.U_MontantS FROM ""@OPT1_ECOTAXE"" e JOIN ""@OPT1_ECOTAXEL"" l ON l.Code = e.Code ORDER BY e.Code"))
-            ' Pas de choix de gestion : None
+            ' Fenêtre de gestion fermée sans choix : None
             Assert.Equal(clsEcotaxe.en_EcotaxeManagement.None, clsEcotaxe.PromptEcotaxeManagement("ECO_DIALOG"))
             Assert.Empty(u.Erreurs)
         End Using

@@ -14,11 +14,8 @@ Public Class frmEcotaxePromptManagement
     End Property
 
     Private Sub bOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bOK.Click
-        ' Items are enum names, so the selected text parses back to its value. With nothing
-        ' selected, ReturnValue stays None.
-        If cb_EcotaxeManagement.SelectedItem IsNot Nothing Then
-            _ReturnValue = CType(CInt([Enum].Parse(GetType(clsEcotaxe.en_EcotaxeManagement), CStr(cb_EcotaxeManagement.SelectedItem))), clsEcotaxe.en_EcotaxeManagement)
-        End If
+        ' Items are enum names, so the selected text parses back to its value.
+        _ReturnValue = CType(CInt([Enum].Parse(GetType(clsEcotaxe.en_EcotaxeManagement), CStr(cb_EcotaxeManagement.SelectedItem))), clsEcotaxe.en_EcotaxeManagement)
         Me.Close()
     End Sub
 
