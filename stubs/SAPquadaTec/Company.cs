@@ -343,13 +343,13 @@ namespace SAPquadaTec
 		internal RecordsetClass Run(string pSql, params object[] pVals) { pos = 0; rows = C.Query(pSql, out var k, pVals); cols = k; sql = pSql; return this; }
 		public void MoveFirst() => pos = 0;
 		public void MoveNext() { if (pos < rows.Count) pos++; }
-		// <Recordset><Fields> holds one empty element per column (written <Name></Name>), then one <Row> per row.
+		// <Recordset><Fields> holds one empty element per column (written <Name/>), then one <Row> per row.
 		public string GetAsXML()
 		{
 			var x = new XmlDocument();
 			var r = x.AppendChild(x.CreateElement("Recordset"));
 			var f = r.AppendChild(x.CreateElement("Fields"));
-			foreach (var k in cols) ((XmlElement)f.AppendChild(x.CreateElement(XmlConvert.EncodeLocalName(k.Name)))).IsEmpty = false;
+			foreach (var k in cols) f.AppendChild(x.CreateElement(XmlConvert.EncodeLocalName(k.Name)));
 			var rs = r.AppendChild(x.CreateElement("Rows"));
 			foreach (var a in rows)
 			{
