@@ -47,10 +47,10 @@ namespace SAPquadaTec
 		internal override string Tab => "ITM1";
 		internal override string[] Fk => new[] { "ItemCode" };
 		internal override string Order => "PriceList";
+		internal override bool OneEmptyLine => false;
 		internal override void Load()
 		{
 			base.Load();
-			if (Rows.Count == 1 && Empty(Rows[0])) Rows.Clear();
 			foreach (var n in C.Rows("SELECT \"ListNum\" FROM \"OPLN\" ORDER BY \"ListNum\"").Select(r => r["ListNum"]))
 				if (!Rows.Any(r => Conv.Str(Conv.V(r, "PriceList")) == Conv.Str(n))) { var r = Conv.NewRow(); r["PriceList"] = n; Rows.Add(r); }
 			Rows = Rows.OrderBy(r => (long)Conv.To(typeof(long), r["PriceList"])).ToList();
@@ -232,7 +232,7 @@ namespace SAPquadaTec
 		internal override string Tab => ((DocumentsClass)Up).Code + "10";
 		internal override string[] Fk => new[] { "DocEntry" };
 		internal override string Num => "LineSeq";
-		internal override void Load() { base.Load(); if (Rows.Count == 1 && Empty(Rows[0])) Rows.Clear(); } // sans ligne spéciale : Count = 0
+		internal override bool OneEmptyLine => false; // sans ligne spéciale : Count = 0
 		public int AfterLineNumber { get => G<int>("AftLineNum"); set => P(value, "AftLineNum"); }
 		public string LineText { get => G<string>(); set => P(value); }
 	}
@@ -498,7 +498,7 @@ namespace SAPquadaTec
 	{
 		internal override string Tab => "OCRB";
 		internal override string[] Fk => new[] { "CardCode" };
-		internal override void Load() { base.Load(); if (Rows.Count == 1 && Empty(Rows[0])) Rows.Clear(); } // sans compte : Count = 0
+		internal override bool OneEmptyLine => false; // sans compte : Count = 0
 		public string BankCode { get => G<string>(); set => P(value); }
 		public string BPCode { get => G<string>("CardCode"); set => P(value, "CardCode"); }
 		public string Branch { get => G<string>(); set => P(value); }
@@ -520,7 +520,7 @@ namespace SAPquadaTec
 	{
 		internal override string Tab => "OSPG";
 		internal override string[] Fk => new[] { "CardCode" };
-		internal override void Load() { base.Load(); if (Rows.Count == 1 && Empty(Rows[0])) Rows.Clear(); } // sans groupe : Count = 0
+		internal override bool OneEmptyLine => false; // sans groupe : Count = 0
 		public DiscountGroupBaseObjectEnum BaseObjectType { get => G<DiscountGroupBaseObjectEnum>("ObjType"); set => P(value, "ObjType"); }
 		public string ObjectEntry { get => G<string>("ObjKey"); set => P(value, "ObjKey"); }
 		public double DiscountPercentage { get => G<double>("Discount"); set => P(value, "Discount"); }

@@ -38,6 +38,8 @@ namespace SAPquadaTec
 		internal abstract string[] Fk { get; }
 		internal virtual string Num => null;
 		internal virtual int First => 0;
+		// A collection read with no row holds one empty line to fill, unless it says otherwise.
+		internal virtual bool OneEmptyLine => true;
 		internal virtual string Order => Num ?? "rowid";
 		internal bool Here => C.Cols(Tab).Count > 0;
 		public int Count => Rows.Count;
@@ -53,7 +55,7 @@ namespace SAPquadaTec
 		{
 			Cur = 0;
 			Rows = Here ? C.Rows("SELECT * FROM " + CompanyClass.Q(Tab) + CompanyClass.Where(Fk, 0) + " ORDER BY " + CompanyClass.Q(Order), Keys) : new List<Dictionary<string, object>>();
-			if (Rows.Count == 0) Rows.Add(Conv.NewRow());
+			if (Rows.Count == 0 && OneEmptyLine) Rows.Add(Conv.NewRow());
 		}
 		internal virtual void Save()
 		{
