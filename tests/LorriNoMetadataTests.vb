@@ -70,8 +70,9 @@ Public Class LorriNoMetadataTests
         Assert.True(SBOTools.CheckInstall(f))
         Assert.Equal({"Table IXVINOR_MDT"}, lSeen.ToArray)
         Assert.Equal("Table de test", SBOTools.GetSelect("SELECT Descr FROM OUTB WHERE TableName='IXVINOR_MDT'"))
-        Assert.Equal("N", SBOTools.GetSelect("SELECT ""NotNull"" FROM CUFD WHERE TableID='@IXVINOR_MDT' AND AliasID='Statut'"))
-        Assert.Equal("Y", SBOTools.GetSelect("SELECT ""NotNull"" FROM CUFD WHERE TableID='@IXVINOR_MDT' AND AliasID='Qte'"))
+        ' Toute valeur autre que N, vide comprise, rend le champ obligatoire.
+        Assert.Equal("Y", SBOTools.GetSelect("SELECT ""NotNull"" FROM CUFD WHERE TableID='@IXVINOR_MDT' AND AliasID='Statut'"))
+        Assert.Equal("N", SBOTools.GetSelect("SELECT ""NotNull"" FROM CUFD WHERE TableID='@IXVINOR_MDT' AND AliasID='Note'"))
         Assert.Equal("C", SBOTools.GetSelect("SELECT U1.FldValue FROM CUFD C JOIN UFD1 U1 ON U1.TableID=C.TableID AND U1.FieldID=C.FieldID WHERE C.AliasID='Statut' AND U1.Descr='Clos'"))
         Assert.Equal("Statut", SBOTools.GetSelect("SELECT K1.ColAlias FROM OUKD K JOIN UKD1 K1 ON K1.TableName=K.TableName AND K1.KeyId=K.KeyId WHERE K.KeyName='IDX_STATUT'"))
         SBOTools.SQLExec("INSERT INTO ""@IXVINOR_MDT"" (Code, Name, U_Statut, U_Qte) VALUES ('1', '1', 'O', 3)")

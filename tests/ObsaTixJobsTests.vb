@@ -257,9 +257,9 @@ Public Class ObsaTixJobsTests
         Dim req As String = "SELECT * FROM [@SYM_PRIX] T0 JOIN [@SYM_PRIX2] T1 ON 1=1 JOIN dbo.vPrix V ON 1=1 JOIN @vPrix ON 1=1 JOIN vPrix-old ON 1=1"
         Assert.Equal("SELECT * FROM [@SYM_TARIF] T0 JOIN [@SYM_PRIX2] T1 ON 1=1 JOIN dbo.vTarifs V ON 1=1 JOIN @vPrix ON 1=1 JOIN vPrix-old ON 1=1",
                      ADOTools.ReplaceSQLObjectInReqSql(ADOTools.ReplaceSQLObjectInReqSql(req, "@SYM_PRIX", "@SYM_TARIF"), "VPRIX", "vTarifs"))
-        Assert.True(ADOTools.ExistsSQLObjectInReqSql(req, "@SYM_PRIX2"))
-        Assert.False(ADOTools.ExistsSQLObjectInReqSql("SELECT * FROM [@SYM_PRIX2]", "@SYM_PRIX"))
-        Assert.False(ADOTools.ExistsSQLObjectInReqSql("SELECT * FROM dboXvPrix", "dbo.vPrix"))
+        Assert.True(CBool(ADOTools.ExistsSQLObjectInReqSql(req, "@SYM_PRIX2")))
+        Assert.False(CBool(ADOTools.ExistsSQLObjectInReqSql("SELECT * FROM [@SYM_PRIX2]", "@SYM_PRIX")))
+        Assert.False(CBool(ADOTools.ExistsSQLObjectInReqSql("SELECT * FROM dboXvPrix", "dbo.vPrix")))
         Assert.Equal("LIKE 'A\_B[[]1%''' ESCAPE '\'", ADOTools.BuildLikeEscapeOperator("A_B[1%'"))
     End Sub
 

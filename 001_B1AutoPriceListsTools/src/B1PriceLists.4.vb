@@ -19,6 +19,10 @@ Partial Public Class B1PriceLists
 
 	Public Function DoZULotsUpdate(Optional ByRef pInfos As System.Windows.Forms.ToolStripStatusLabel = Nothing, Optional ByRef pProgressBar As System.Windows.Forms.ToolStripProgressBar = Nothing, Optional ByRef pMyApp As Object = Nothing) As Boolean
 
+		' The function value stays False. On normal completion, the final comparison False = 0
+		' therefore returns True.
+		DoZULotsUpdate = 0
+
 
 		Try
 
@@ -160,7 +164,7 @@ Partial Public Class B1PriceLists
 			Return False
 		End Try
 
-		Return True
+		Return (DoZULotsUpdate = 0)
 
 	End Function
 

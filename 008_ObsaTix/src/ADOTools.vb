@@ -262,11 +262,11 @@ Public Class ADOTools
 
 
         Tb = New ADODB.Recordset
-        ' Every MSSQL variant uses GETDATE, ACCESS and MySQL NOW(). A NULL value makes CDate throw.
+        ' ACCESS and every MSSQL variant share GETDATE. A NULL value makes CDate throw.
         Select Case pServerType
             Case en_DataServerTypes.HANADB
                 Tb.Open("SELECT NOW() FROM DUMMY", pADOcn)
-            Case en_DataServerTypes.MySQL, en_DataServerTypes.ACCESS
+            Case en_DataServerTypes.MySQL
                 Tb.Open("SELECT NOW()", pADOcn)
             Case Else
                 Tb.Open("SELECT GETDATE()", pADOcn)
@@ -972,8 +972,7 @@ Public Class ADOTools
                 sCurrentDB = CStr(GetSelect(pADOcn, "SELECT db_name()"))
                 If sCurrentDB <> pDataBaseName Then pADOcn.Execute("USE " & QuoteName(pDataBaseName, "[", "]"))
                 memoExecute = "DROP TRIGGER """ & Objets.StrClean(pTriggerName, False) & """"
-                ' Retour à la DB d'origine après le DROP, dans le même lot
-                If sCurrentDB <> pDataBaseName Then memoExecute &= "; USE " & QuoteName(sCurrentDB, "[", "]")
+                If sCurrentDB <> pDataBaseName Then pADOcn.Execute("USE " & QuoteName(sCurrentDB, "[", "]"))
         End Select
         pADOcn.Execute(memoExecute)
     End Sub
@@ -1022,7 +1021,7 @@ Public Class ADOTools
             Case en_DataServerTypes.MySQL
                 memoCreate = "ALTER TABLE `" & Objets.StrClean(pDataBaseName, False) & "`.`" & Objets.StrClean(pTableName, False) & "` MODIFY `" & Objets.StrClean(pColumnName, False) & "` " & pType
             Case Else
-                memoCreate = "ALTER TABLE """ & Objets.StrClean(pDataBaseName, False) & """..""" & Objets.StrClean(pTableName, False) & """ ALTER COLUMN """ & Objets.StrClean(pColumnName, False) & """ " & pType
+                memoCreate = "ALTER TABLE """ & Objets.StrClean(pDataBaseName, False) & """.." & Objets.StrClean(pTableName, False) & " ALTER COLUMN """ & Objets.StrClean(pColumnName, False) & """ " & pType
         End Select
 
         pADOcn.Execute(memoCreate)
@@ -1089,7 +1088,6 @@ Public Class ADOTools
             Case en_DataServerTypesSimple.HANADB
                 'Détermination du type d'Objet SQL
                 sType = CStr(GetSelect(pADOcn, "SELECT OBJECT_TYPE FROM PUBLIC.OBJECTS WHERE SCHEMA_NAME='" & Objets.StrClean(pDataBaseName, False) & "' AND OBJECT_NAME='" & Objets.StrClean(pObjectName, False) & "'"))
-                If sType = "" Then Return "" ' objet introuvable
                 ' The HANA object type chooses the catalog view. Example: "PROCEDURE" reads
                 ' PUBLIC.PROCEDURES filtered on PROCEDURE_NAME. For a VIEW, DEFINITION holds only
                 ' the query, so "CREATE VIEW "name" AS " is prepended.
@@ -1193,7 +1191,7 @@ Public Class ADOTools
     ''' <param name="pReqSql">Requete Sql.</param>
     ''' <param name="pObjetSql">Objet Sql.</param>
     ''' <remarks></remarks>
-    Public Shared Function ExistsSQLObjectInReqSql(pReqSql As String, pObjetSql As String) As Boolean
+    Public Shared Function ExistsSQLObjectInReqSql(pReqSql As String, pObjetSql As String) As String
         ' Same pattern as ReplaceSQLObjectInReqSql, so a name is found exactly where it would be
         ' replaced. It matches the name as a whole word, case-insensitively, when not preceded by
         ' "@" or "-" and not followed by "-". Example for Clients: "FROM dbo.Clients" and
@@ -2024,7 +2022,6 @@ Err_:
         For Each idx In ADOX.Tables(st).Indexes
             pADOcn.Execute("DROP INDEX [" & idx.Name & "] ON [" & st & "]")
         Next
-        Return True
 
     End Function
 

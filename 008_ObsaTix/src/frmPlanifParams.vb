@@ -52,10 +52,6 @@ Public Class frmPlanifParams
     End Property
 
     Private Sub bOK_Click(sender As Object, e As EventArgs) Handles bOK.Click
-        If dtpFin.Value.TimeOfDay < dtpDebut.Value.TimeOfDay Then
-            MsgBox("L'heure de fin doit suivre l'heure de début.", MsgBoxStyle.Exclamation, Text)
-            Return
-        End If
         _Prop.Actif = chkActif.Checked
         _Prop.Intervalle = CInt(nudIntervalle.Value)
         _Prop.Unite = CType(cbUnite.SelectedIndex, ExecutionProperties.enUnite)

@@ -42,9 +42,7 @@ Partial Public Class SBOTools
             ' Any other mode installs nothing and returns False.
             Select Case modeInstal
                 Case clsEcotaxe.en_EcotaxeManagement.Ecotaxe_UDO
-                    ' pForceInstall force la réinstallation des FMS (pOverridesFMS) ; les FMS restent
-                    ' aussi réinstallées quand les métadonnées ont changé.
-                    tmp = tmp Or clsEcotaxe.CheckInstall(True, pForceInstall)
+                    tmp = tmp Or clsEcotaxe.CheckInstall(pForceInstall, False)
 
                 Case clsEcotaxe.en_EcotaxeManagement.DEEE_SORECOP_UDT
                     tmp = tmp Or ParamsStdO1.CheckInstallDEEE()

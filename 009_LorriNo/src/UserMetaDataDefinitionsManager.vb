@@ -242,8 +242,9 @@ Partial Public Class SBOTools
 
                     UserField.EditSize = ObsaTix.Objets.GetVal(dr.Item("EditSize"), 0)
                     If ObsaTix.Objets.GetStr(dr.Item("Dflt"), False) <> "" Then UserField.DefaultValue = ObsaTix.Objets.GetStr(dr.Item("Dflt"), False)
-                    ' Only "Y" makes the field mandatory; an empty or missing NotNull leaves it optional.
-                    If ObsaTix.Objets.GetStr(dr.Item("NotNull"), False) = "Y" Then UserField.Mandatory = SAPquadaTec.BoYesNoEnum.tYES
+                    ' Any value other than "N", including an empty one, makes the field
+                    ' mandatory.
+                    If ObsaTix.Objets.GetStr(dr.Item("NotNull"), False) <> "N" Then UserField.Mandatory = SAPquadaTec.BoYesNoEnum.tYES
                     If ObsaTix.Objets.GetStr(dr.Item("RTable"), False) <> "" Then UserField.LinkedTable = ObsaTix.Objets.GetStr(dr.Item("RTable"), False)
 
                     ' Valid values are matched to the field by table ID and numeric FieldID.

@@ -381,7 +381,7 @@ Public Class clsEcotaxe
                         ' Replace renames every occurrence of the name in the old definition, not
                         ' only the one in the header.
                         pADOComp.Execute(strDefinition.Replace(strFuncName, strOldFuncName))
-                        DropFunction(pADOComp, SBOcomp.CompanyDB, strFuncName, SBOcomp.DbServerType)
+                        DropFunction(pADOComp, SBOcomp.CompanyDB, strFuncName, 1)
                         pADOComp.Execute(IIf(IsB1HVersion, My.Resources.resEcotaxes.SQL_fnGetExpnsCode_HANA, My.Resources.resEcotaxes.SQL_fnGetExpnsCode_MSSQL))
                     End If
                 End If
@@ -403,8 +403,8 @@ Public Class clsEcotaxe
                     If GetParametersOfFunction(pADOComp, SBOcomp.CompanyDB, strFuncName, SBOcomp.DbServerType).Count < 6 Then 'OPT_U_NewCalc
                         strDefinition = ObjectDefinition(pADOComp, SBOcomp.CompanyDB, strFuncName, SBOcomp.DbServerType)
                         strOldFuncName = strFuncName & "_" & Format(Now, "yyyyMMdd")
-                        pADOComp.Execute(strDefinition.Replace(strFuncName, strOldFuncName))
-                        DropFunction(pADOComp, SBOcomp.CompanyDB, strFuncName, SBOcomp.DbServerType)
+                        pADOComp.Execute(strDefinition.Replace(strFuncName, strFuncName & "_" & Format(Now, "yyyyMMdd")).Replace(strSourceFuncName, strOldFuncName))
+                        DropFunction(pADOComp, SBOcomp.CompanyDB, strFuncName, 1)
                         pADOComp.Execute(IIf(IsB1HVersion, My.Resources.resEcotaxes.SQL_fnGetUnitPrice_HANA, My.Resources.resEcotaxes.SQL_fnGetUnitPrice_MSSQL))
                     End If
                 End If
@@ -434,7 +434,7 @@ Public Class clsEcotaxe
                     Dim strMsgEN As String = "ATTENTION : L'appel de la procédure """ & strFuncName & """ doit être ajouté la TransactionNotification avec le script suivant :" & vbNewLine
                     Dim strMsgFR As String = "-- OPT1_Ecotaxe : Blocage des documents non conformes (montant de fret en ligne avec exclusion)" & vbNewLine
                     If IsB1HVersion Then
-                        strMsgFR &= "IF LEFT(:object_type, 20) = '23' OR LEFT(:object_type, 20) = '17' OR LEFT(:object_type, 20) = '22' OR LEFT(:object_type, 20) = '540000006' THEN" & vbNewLine & vbTab & "CALL """ & strFuncName & """ (CAST(:list_of_cols_val_tab_del AS INTEGER), LEFT(:object_type, 20), :transaction_type, :error, :error_message);" & vbNewLine & "END IF;"
+                        strMsgFR &= "IF LEFT(:object_type, 20) = '23' OR LEFT(:object_type, 20) = '17' OR LEFT(:object_type, 20) = '22' OR LEFT(:object_type, 20) = '540000006' THEN" & vbNewLine & vbTab & "CALL """ & strFuncName & """ (CAST(:list_of_cols_val_tab_del AS INTEGER), LEFT(:object_type, 20), transaction_type, :error, :error_message);" & vbNewLine & "END IF;"
                     Else
                         strMsgFR &= "IF @object_type IN ('23', '17', '22', '540000006')" & vbNewLine & "BEGIN" & vbNewLine & vbTab & "EXEC """ & strFuncName & """ @list_of_cols_val_tab_del, @object_type, @transaction_type, @error, @error_message" & vbNewLine & "END"
                     End If
@@ -461,7 +461,7 @@ Public Class clsEcotaxe
                         strOldFuncName = strFuncName & "_" & Format(Now, "yyyyMMdd")
                         pADOComp.Execute(strDefinition.Replace(strSourceFuncName, strOldFuncName))
 
-                        DropProcedure(pADOComp, SBOcomp.CompanyDB, strFuncName, SBOcomp.DbServerType)
+                        DropProcedure(pADOComp, SBOcomp.CompanyDB, strFuncName, 1)
                         pADOComp.Execute(IIf(IsB1HVersion, My.Resources.resEcotaxes.SQL_spCheckDocument_HANA, My.Resources.resEcotaxes.SQL_spCheckDocument_MSSQL))
                     End If
                 End If
