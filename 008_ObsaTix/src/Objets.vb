@@ -336,7 +336,8 @@ Public Module Objets
             End Using
         Catch ex As Exception ' registre illisible : valeur par défaut
         End Try
-        Return GetStr(pDefaut)
+        ' Un défaut énuméré rend son numéro, comme CStr (ToString rendrait son nom)
+        Return If(TypeOf pDefaut Is [Enum], CStr(pDefaut), GetStr(pDefaut))
     End Function
 
     Private Sub EcrireParam(pRacine As RegistryKey, pAppName As String, pSection As String, pCle As String, pValeur As Object)

@@ -243,7 +243,7 @@ Partial Public Class SBOTools
         If pLoadFromGlobal Then
             ' A missing state defaults to fs_Restore. Any other stored state maximizes the form
             ' and skips position and size.
-            If Objets.GlobalGetSetting(pAppName, "FormsStates", KeyName, CInt(SAPbouiCOM.BoFormStateEnum.fs_Restore), Nothing) <> SAPbouiCOM.BoFormStateEnum.fs_Restore Then
+            If Objets.GlobalGetSetting(pAppName, "FormsStates", KeyName, SAPbouiCOM.BoFormStateEnum.fs_Restore, Nothing) <> SAPbouiCOM.BoFormStateEnum.fs_Restore Then
                 FRM.State = SAPbouiCOM.BoFormStateEnum.fs_Maximized
             Else
                 If pCenterByDefault Then
@@ -259,7 +259,7 @@ Partial Public Class SBOTools
                 End If
             End If
         Else
-            If Objets.LocalGetSetting(pAppName, "FormsStates", KeyName, CInt(SAPbouiCOM.BoFormStateEnum.fs_Restore)) <> SAPbouiCOM.BoFormStateEnum.fs_Restore Then
+            If Objets.LocalGetSetting(pAppName, "FormsStates", KeyName, SAPbouiCOM.BoFormStateEnum.fs_Restore) <> SAPbouiCOM.BoFormStateEnum.fs_Restore Then
                 FRM.State = SAPbouiCOM.BoFormStateEnum.fs_Maximized
             Else
                 If pCenterByDefault Then
