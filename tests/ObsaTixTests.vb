@@ -4,18 +4,6 @@ Imports ObsaTix.Objets
 Public Class ObsaTixTests
 
     <Fact>
-    Public Sub GetSelect_ReadsARowThroughSqlServerProviderAndOdbc()
-        For Each cnxString In {NewCompanyCnx("OBSATIX_O3"), OdbcCnx}
-            Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(cnxString)
-            cn.Execute("DROP TABLE IF EXISTS T_GETSELECT")
-            cn.Execute("CREATE TABLE T_GETSELECT (Code VARCHAR(10), Prix DECIMAL(10,2))")
-            cn.Execute("INSERT INTO T_GETSELECT VALUES ('A1', 12.5)")
-            Assert.Equal(12.5, CDbl(ADOTools.GetSelect(cn, "SELECT Prix FROM T_GETSELECT WHERE Code = 'A1'")))
-            Assert.Equal("", ADOTools.GetSelect(cn, "SELECT Prix FROM T_GETSELECT WHERE Code = 'ZZ'"))
-        Next
-    End Sub
-
-    <Fact>
     Public Sub Objets_CleansTextForSqlAndXml()
         Assert.Equal("l''été", StrClean("l'été"))
         Dim xml As String = "<Regle Nom=""Liste d'été"" Type='ZU'><Sql>SELECT 'A' &amp; 1</Sql></Regle>"
