@@ -54,23 +54,47 @@ Public Class ConfigurationProgramTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub ChoosingACompanyListsItsCurrencies()
-        Dim oCompany = NewDiCompany("CFG_DEV")
-        Dim oRs As SAPquadaTec.Recordset = oCompany.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
-        oRs.DoQuery("INSERT INTO OCRN (CurrCode, CurrName) VALUES ('EUR', 'Euro'), ('USD', 'Dollar')")
-        ObsaTix.Objets.GlobalSaveSetting("B1AutoPriceLists", "ConfigGénérale", "Societes", "CFG_DEV")
+    ' Ouvre le programme avec la seule société pNom, la choisit, puis pAction ; les paramètres généraux sont remis après.
+    Private Shared Sub AvecSociete(pNom As String, pAction As Action(Of Form))
+        ObsaTix.Objets.GlobalSaveSetting("B1AutoPriceLists", "ConfigGénérale", "Societes", pNom)
         Try
             Settings(True)
             Using f As New B1_AutoPriceLists.FrmMaster
                 f.Show()
                 CType(Membre(f, "cSociete"), ComboBox).SelectedIndex = 0
-                Assert.Equal({"EUR", "USD"}, CType(Membre(f, "cZuCurrency"), DataGridViewComboBoxColumn).Items.Cast(Of String).ToArray())
+                pAction(f)
                 f.Close()
             End Using
         Finally
             ObsaTix.Objets.GlobalDropSetting("B1AutoPriceLists", "ConfigGénérale", "Societes")
             Settings(True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingACompanyListsItsCurrencies()
+        Dim oCompany = NewDiCompany("CFG_DEV")
+        Dim oRs As SAPquadaTec.Recordset = oCompany.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
+        oRs.DoQuery("INSERT INTO OCRN (CurrCode, CurrName) VALUES ('EUR', 'Euro'), ('USD', 'Dollar')")
+        AvecSociete("CFG_DEV", Sub(f) Assert.Equal({"EUR", "USD"}, CType(Membre(f, "cZuCurrency"), DataGridViewComboBoxColumn).Items.Cast(Of String).ToArray()))
+    End Sub
+
+    <Fact>
+    Public Sub DefineStandard_SaysSoOnlyWhenTheStandardRowWasSwapped()
+        NewDiCompany("CFG_STD").Disconnect()
+        AvecSociete("CFG_STD", Sub(f)
+                                   Dim ChargeInstances = Sub() f.GetType().GetMethod("ChargeInstances", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {1})
+                                   Dim tStatut As ToolStripStatusLabel = Membre(f, "tStatusText")
+                                   LorriNo.SBOTools.SQLExec("INSERT INTO ""@SYMETIX_B1APL_PARAMS"" (Code, Name, U_Instance) VALUES ('1', '1', 1)")
+                                   ChargeInstances()
+                                   ' Pas de ligne Standard : rien n'est échangé, et rien ne le prétend.
+                                   CType(Membre(f, "bDefineStandard"), Button).PerformClick()
+                                   Assert.NotEqual("L'instance est devenue l'instance Standard", tStatut.Text)
+                                   LorriNo.SBOTools.SQLExec("INSERT INTO ""@SYMETIX_B1APL_PARAMS"" (Code, Name, U_Instance) VALUES ('0', '0', 0)")
+                                   ChargeInstances()
+                                   CType(Membre(f, "bDefineStandard"), Button).PerformClick()
+                                   Assert.Equal("L'instance est devenue l'instance Standard", tStatut.Text)
+                                   Assert.Equal("0", LorriNo.SBOTools.GetSelect("SELECT U_Instance FROM ""@SYMETIX_B1APL_PARAMS"" WHERE Code = '1'"))
+                               End Sub)
     End Sub
 End Class

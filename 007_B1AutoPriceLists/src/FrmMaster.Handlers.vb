@@ -184,8 +184,7 @@ Partial Class FrmMaster
     Private Sub bDefineStandard_Click(sender As Object, e As EventArgs) Handles bDefineStandard.Click
         If Not SocieteChoisie() OrElse InstanceCourante = 0 Then Return
         Try
-            If B1PriceLists.SetStandardInstance(cSociete.Text, InstanceCourante) Then ChargeInstances(0)
-            Statut("L'instance est devenue l'instance Standard")
+            If B1PriceLists.SetStandardInstance(cSociete.Text, InstanceCourante) Then ChargeInstances(0) : Statut("L'instance est devenue l'instance Standard")
         Catch ex As Exception
             Statut("Changement de l'instance Standard impossible : " & ex.Message)
         End Try
