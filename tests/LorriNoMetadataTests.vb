@@ -144,6 +144,10 @@ Public Class LorriNoMetadataTests
         Assert.Equal(0, SBOTools.CreateIndex("@IXVINOR_MDT", "IDX_SQ", "Statut, Qte", True))
         Assert.Equal("Statut,Qte", SBOTools.GetSelect("SELECT GROUP_CONCAT(ColAlias) FROM UKD1 WHERE TableName='@IXVINOR_MDT' AND KeyId=(SELECT KeyId FROM OUKD WHERE KeyName='IDX_SQ')"))
         Assert.True(SBOTools.IndexExists("IXVINOR_MDT", "IDX_SQ"))
+        ' Un champ que la table n'a pas : l'index est refusé et l'erreur le nomme
+        Assert.NotEqual(0, SBOTools.CreateIndex("@IXVINOR_MDT", "IDX_ABS", "Absent"))
+        Assert.Contains("U_Absent", SBOTools.SBOcomp.GetLastErrorDescription())
+        Assert.False(SBOTools.IndexExists("IXVINOR_MDT", "IDX_ABS"))
 
         Assert.Equal(0, SBOTools.RenameUDT("IXVINOR_MDT", "Table renommée"))
         Assert.Equal("Table renommée", SBOTools.GetUDTDescription("IXVINOR_MDT"))

@@ -157,8 +157,10 @@ namespace SAPquadaTec
 			if (KeyName == "" || C.Scalar("SELECT 1 FROM \"OUKD\" WHERE \"TableName\"=@p0 AND \"KeyName\"=@p1", TableName, KeyName) != null) throw new InvalidOperationException("Index invalide ou déjà existant : " + KeyName);
 			P(C.Next(Tab, "KeyId", " WHERE \"TableName\"=@p0", TableName), "KeyId");
 			if (G<string>("UniqueKey") == "") Unique = BoYesNoEnum.tNO;
-			var c = ((Lines)Elements).Rows.Where(r => !Empty(r)).Select(r => Conv.Str(r["ColAlias"])).Select(a => Q(a.StartsWith("U_", StringComparison.OrdinalIgnoreCase) ? a : "U_" + a));
-			C.Exec("CREATE " + (Unique == BoYesNoEnum.tYES ? "UNIQUE " : "") + "INDEX " + Q(t + "_" + KeyName) + " ON " + Q(t) + " (" + string.Join(",", c) + ")");
+			var c = ((Lines)Elements).Rows.Where(r => !Empty(r)).Select(r => Conv.Str(r["ColAlias"])).Select(a => a.StartsWith("U_", StringComparison.OrdinalIgnoreCase) ? a : "U_" + a).ToList();
+			var x = c.FirstOrDefault(a => !C.Cols(t).Any(k => string.Equals(k.Name, a, StringComparison.OrdinalIgnoreCase)));
+			if (x != null) throw new InvalidOperationException("Champ introuvable : " + t + "." + x);
+			C.Exec("CREATE " + (Unique == BoYesNoEnum.tYES ? "UNIQUE " : "") + "INDEX " + Q(t + "_" + KeyName) + " ON " + Q(t) + " (" + string.Join(",", c.Select(a => Q(a))) + ")");
 		}
 	}
 	public interface IUserKeysMD_Elements
