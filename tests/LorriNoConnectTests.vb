@@ -85,38 +85,25 @@ Public Class LorriNoConnectTests
         Assert.Contains("CNX_ABSENTE", SBOTools.LastErrorString)
     End Sub
 
-    ''' <summary>Table des connexions alternatives, comme l'installation de l'extension la crée (métadonnées DI).</summary>
-    Private Shared Sub CreeTableAlt()
-        Dim oTable As SAPquadaTec.UserTablesMD = SBOTools.SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserTables)
-        oTable.TableName = "IXVINOR_SBOTALTCNXPRM" : oTable.TableDescription = "Connexions alternatives"
-        Assert.Equal(0, oTable.Add())
-        For Each sChamp As String In {"UserSAP", "PassSAP"}
-            Dim oChamp As SAPquadaTec.UserFieldsMD = SBOTools.SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserFields)
-            oChamp.TableName = "IXVINOR_SBOTALTCNXPRM" : oChamp.Name = sChamp : oChamp.Description = sChamp
-            oChamp.Type = SAPquadaTec.BoFieldTypes.db_Alpha : oChamp.EditSize = 254
-            Assert.Equal(0, oChamp.Add())
-        Next
-    End Sub
-
     <Fact>
     Public Sub ConnectSboAlt_AsksOnceThenLogsInWithTheStoredCredentials()
         ConnectAddOn("CNX_ALT")
         SBOTools.SQLSaveMode = SBOTools.enSQLSaveMode.Database
         SBOTools.SQLLogin = "sa" : SBOTools.SQLPassword = "mdpsql"
-        CreeTableAlt()
-        Dim champAlt = GetType(SBOTools).GetField("_SBOcomp_Alt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
 
+        ' Société neuve : la table des connexions alternatives est créée au premier appel
         Dim vues = AvecDialogues(Sub() SBOTools.ConnectSboAlt("CNX"), Sub(f) Saisit(f, "alt", "secret"))
         Assert.Equal({"Connexion alternative pour CNX"}, vues)
-        Dim oAlt As SAPquadaTec.Company = champAlt.GetValue(Nothing)
+        Dim oAlt As SAPquadaTec.Company = SBOTools.SBOcomp_Alt
         Assert.True(oAlt.Connected)
         Assert.Equal({"CNX_ALT", "alt", "secret", "sa", "mdpsql"}, {oAlt.CompanyDB, oAlt.UserName, oAlt.Password, oAlt.DbUserName, oAlt.DbPassword})
         Dim sStocke As String = SBOTools.GetSelect("SELECT ""U_PassSAP"" FROM ""@IXVINOR_SBOTALTCNXPRM"" WHERE ""Code""='CNX'")
         Assert.NotEqual("", sStocke) : Assert.NotEqual("secret", sStocke)
 
-        champAlt.SetValue(Nothing, Nothing)
         Assert.Empty(AvecDialogues(Sub() SBOTools.ConnectSboAlt("CNX"), Sub(f) f.Close()))
-        Assert.Equal("alt", CType(champAlt.GetValue(Nothing), SAPquadaTec.Company).UserName)
+        Assert.NotSame(oAlt, SBOTools.SBOcomp_Alt)
+        Assert.True(SBOTools.SBOcomp_Alt.Connected)
+        Assert.Equal("alt", SBOTools.SBOcomp_Alt.UserName)
     End Sub
 
     <Fact>

@@ -10,6 +10,12 @@ Imports System.Windows.Forms
 Partial Public Class SBOTools
 
 	Private Shared _SBOcomp_Alt As SAPquadaTec.Company
+	''' <summary>Société connectée par ConnectSboAlt ; Nothing tant qu'aucune connexion alternative n'a abouti.</summary>
+	Public Shared ReadOnly Property SBOcomp_Alt As SAPquadaTec.Company
+		Get
+			Return _SBOcomp_Alt
+		End Get
+	End Property
 
 	Public Shared SBOforms As SAPbouiCOM.Forms
 
@@ -146,6 +152,9 @@ Partial Public Class SBOTools
 
 	Public Shared Sub ConnectSboAlt(Optional pAppName As String = "")
 		CheckSQLInfo()
+		If InitIXVINOR_SBOTALTCNXPRM() = False Then
+			Throw New Exception("Echec de la création de la table IXVINOR_SBOTALTCNXPRM : " & SBOcomp.GetLastErrorDescription)
+		End If
 		Dim rs As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(BoObjectTypes.BoRecordset)
 		Dim pkey = pAppName
 		If pkey = "" Then pkey = My.Application.Info.ProductName

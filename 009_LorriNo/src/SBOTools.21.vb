@@ -72,6 +72,34 @@
     End Function
 
     ''' <summary>
+    ''' Crée la table IXVINOR_SBOTALTCNXPRM (U_UserSAP, U_PassSAP) des connexions alternatives de
+    ''' ConnectSboAlt si elle n'existe pas. False si une création échoue (voir SBOcomp.GetLastErrorDescription).
+    ''' </summary>
+    Public Shared Function InitIXVINOR_SBOTALTCNXPRM() As Boolean
+        Const sTableName As String = "IXVINOR_SBOTALTCNXPRM"
+        If UDTExists(sTableName) Then Return True
+
+        Dim oUserTablesMD As SAPquadaTec.UserTablesMD = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserTables)
+        oUserTablesMD.TableName = sTableName
+        oUserTablesMD.TableDescription = "Connexions alternatives"
+        oUserTablesMD.TableType = SAPquadaTec.BoUTBTableType.bott_NoObject
+        Dim eRetour As Integer = oUserTablesMD.Add()
+        If eRetour <> 0 Then Return False
+
+        For Each sChamp As String() In {New String() {"UserSAP", "Utilisateur SAP"}, New String() {"PassSAP", "Mot de passe SAP"}}
+            Dim oUserFieldsMD As SAPquadaTec.UserFieldsMD = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserFields)
+            oUserFieldsMD.TableName = sTableName
+            oUserFieldsMD.Name = sChamp(0)
+            oUserFieldsMD.Description = sChamp(1)
+            oUserFieldsMD.Type = SAPquadaTec.BoFieldTypes.db_Alpha
+            oUserFieldsMD.EditSize = 254
+            eRetour = oUserFieldsMD.Add()
+            If eRetour <> 0 Then Return False
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Copie la ressource intégrée pFileName (frmSelect.srf, resObjectTypesNames.txt...) dans %TEMP%
     ''' et renvoie le chemin du fichier.
     ''' </summary>
