@@ -377,4 +377,57 @@ Public Class LorriNoFormsTests
             Registry.CurrentUser.DeleteSubKeyTree("Software\" & Produit & "-CFLFRM22", False)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub S22_SearchDialogSelectsTheNextMatchingRowAndRemembersItsChoice()
+        ConnectAddOn("FRM_S22R")
+        Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
+        SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName, ManBtchNum) VALUES ('A1', 'Vis', 'Y'), ('B2', 'Raccord droit', 'N'), ('C3', 'Raccord coude', 'Y')")
+        ' Grille de l'extension : 3 lignes, ManBtchNum en liste de valeurs
+        Dim oGrid As SAPbouiCOM.Grid = oApp.Forms.Add("PARENT_S22R").Items.Add("g", SAPbouiCOM.BoFormItemTypes.it_GRID).Specific
+        oGrid.DataTable.ExecuteQuery("SELECT ItemCode, ItemName, ManBtchNum FROM OITM ORDER BY ItemCode")
+        oGrid.Columns.Item("ManBtchNum").Type = SAPbouiCOM.BoGridColumnType.gct_ComboBox
+        CType(oGrid.Columns.Item("ManBtchNum"), SAPbouiCOM.ComboBoxColumn).ValidValues.Add("Y", "Oui")
+        CType(oGrid.Columns.Item("ManBtchNum"), SAPbouiCOM.ComboBoxColumn).ValidValues.Add("N", "Non")
+        Dim Choisie = Function() If(oGrid.Rows.SelectedRows.Count = 1, oGrid.Rows.SelectedRows.Item(0, SAPbouiCOM.BoOrderType.ot_RowOrder), -1)
+        Try
+            frmSearch.NewSearch("PARENT_S22R", "g", frmSearch.en_TypeGrid.Grid)
+            Dim oSearch As SAPbouiCOM.Form = oApp.Forms.Cast(Of SAPbouiCOM.Form)().Last(Function(f) f.TypeEx = "IXVINOR_Search")
+            ' L'utilisateur choisit dans une liste : valeur posée, puis COMBO_SELECT
+            Dim Choisit = Sub(pItem As String, pValeur As String)
+                              CType(oSearch.Items.Item(pItem).Specific, SAPbouiCOM.ComboBox).Select(pValeur)
+                              oApp.RaiseItemEvent(oSearch.UniqueID, SAPbouiCOM.BoEventTypes.et_COMBO_SELECT, pItem, False)
+                          End Sub
+
+            ' Egale sur la colonne en liste : la valeur se choisit dans cVal parmi celles de la colonne
+            Choisit("cColUid", "ManBtchNum")
+            Assert.Equal({"Y", "N"}, CType(oSearch.Items.Item("cVal").Specific, SAPbouiCOM.ComboBox).ValidValues.Cast(Of SAPbouiCOM.ValidValue)().Select(Function(v) v.Value).ToArray())
+            Choisit("cVal", "N")
+            oSearch.Items.Item("1").Click()
+            Assert.Equal(1, Choisie())
+
+            ' Contient "rac" dans une autre colonne : depuis le haut, ligne 1 puis ligne 2 ; ensuite plus rien, et l'on repart du haut
+            Choisit("cColUid", "ItemName")
+            Choisit("cMethode", "Like")
+            SBOTools.SetValEditText(oSearch.UniqueID, "tVal", "rac")
+            oSearch.Items.Item("1").Click()
+            Assert.Equal(1, Choisie())
+            oSearch.Items.Item("1").Click()
+            Assert.Equal(2, Choisie())
+            oSearch.Items.Item("1").Click()
+            Assert.Equal("Recherche : aucune autre ligne trouvée", oApp.StatusBar.LastText)
+            oSearch.Items.Item("1").Click()
+            Assert.Equal(1, Choisie())
+            Assert.True(SBOTools.FormExists(oSearch.UniqueID))
+
+            ' Fermée par "2" ; rouverte, elle reprend la colonne et la méthode enregistrées
+            oSearch.Items.Item("2").Click()
+            Assert.False(SBOTools.FormExists(oSearch.UniqueID))
+            frmSearch.NewSearch("PARENT_S22R", "g", frmSearch.en_TypeGrid.Grid)
+            oSearch = oApp.Forms.Cast(Of SAPbouiCOM.Form)().Last(Function(f) f.TypeEx = "IXVINOR_Search")
+            Assert.Equal({"ItemName", "Like"}, {SBOTools.GetValComboBox(oSearch.UniqueID, "cColUid"), SBOTools.GetValComboBox(oSearch.UniqueID, "cMethode")})
+        Finally
+            Registry.CurrentUser.DeleteSubKeyTree("Software\" & Produit & "\Search", False)
+        End Try
+    End Sub
 End Class

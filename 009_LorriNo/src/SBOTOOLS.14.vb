@@ -337,13 +337,17 @@ Partial Public Class SBOTools
     End Class
 
     ''' <summary>
-    ''' License form events go to LicenseLib and stop there. Exceptions are shown in a message box
-    ''' instead of propagating into the UI API event call.
+    ''' License form events go to LicenseLib and search dialog events to frmSearch, and stop there.
+    ''' Exceptions are shown in a message box instead of propagating into the UI API event call.
     ''' </summary>
     Private Shared Sub SBOapp_ItemEvent(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean) Handles _SBOapp.ItemEvent
         Try
             If pVal.FormTypeEx = "IXVINOR_Licence" Then
                 LicenseLib.FrmLicense_ItemEvent(FormUID, pVal, BubbleEvent)
+                Exit Sub
+            End If
+            If pVal.FormTypeEx = "IXVINOR_Search" Then
+                frmSearch.ItemEvents(FormUID, pVal, BubbleEvent)
                 Exit Sub
             End If
 

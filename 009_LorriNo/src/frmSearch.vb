@@ -32,8 +32,9 @@ Public Class frmSearch
     Public Shared Sub NewSearch(pFormUID As String, pItemUID As String, pType As en_TypeGrid)
         Dim NewForm = New frmSearch(pFormUID, pItemUID, pType)
 
-        ' The shared collection keeps each instance reachable after NewSearch returns.
-        Forms.Add(NewForm)
+        ' The shared collection keeps each instance reachable after NewSearch returns, under the UID of
+        ' its dialog for ItemEvents.
+        Forms.Add(NewForm, NewForm.FormUid)
     End Sub
 
     ''' <summary>
@@ -111,7 +112,76 @@ Public Class frmSearch
     #End Region
 
     #Region "Gestion du Formulaire"
+    ''' <summary>
+    ''' Événements des fenêtres de recherche (type IXVINOR_Search), reçus de SBOTools.SBOapp_ItemEvent et
+    ''' passés à l'instance de la fenêtre.
+    ''' </summary>
+    Public Shared Sub ItemEvents(ByVal pFormUID As String, ByRef pEvent As SAPbouiCOM.ItemEvent, ByRef pBubbleEvent As Boolean)
+        Try
+            If Forms.Contains(pFormUID) Then DirectCast(Forms(pFormUID), frmSearch).ItemEvent(pEvent, pBubbleEvent)
+        Catch ex As Exception
+            SBOTools.SetStatusBarMessage("Recherche : " & ex.Message, BoMessageTime.bmt_Short, True)
+        End Try
+    End Sub
 
+    Private Sub ItemEvent(ByRef pEvent As SAPbouiCOM.ItemEvent, ByRef pBubbleEvent As Boolean)
+        If pEvent.BeforeAction AndAlso pEvent.EventType = BoEventTypes.et_ITEM_PRESSED Then
+            ' Les deux boutons sont traités ici : "1" ne valide pas la fenêtre, "2" la ferme.
+            If pEvent.ItemUID = "1" Then Rechercher() : pBubbleEvent = False
+            If pEvent.ItemUID = "2" Then Form.Close() : pBubbleEvent = False
+        End If
+
+        ' Colonne choisie : valeur saisie dans tVal (texte) ou choisie dans cVal parmi les valeurs de la colonne (liste).
+        If Not pEvent.BeforeAction AndAlso pEvent.EventType = BoEventTypes.et_COMBO_SELECT AndAlso pEvent.ItemUID = "cColUid" Then
+            Dim ColUid As String = SBOTools.GetValComboBox(FormUid, "cColUid")
+            Dim EstListe As Boolean = (CInt(ColUids(ColUid)) = BoGridColumnType.gct_ComboBox)
+            Form.Items.Item("tVal").Visible = Not EstListe
+            Form.Items.Item("cVal").Visible = EstListe
+            With DirectCast(Form.Items.Item("cVal").Specific, SAPbouiCOM.ComboBox).ValidValues
+                While .Count > 0
+                    .Remove(0, BoSearchKey.psk_Index)
+                End While
+                If EstListe Then
+                    For Each oValeur As SAPbouiCOM.ValidValue In DirectCast(parentGrid.Columns.Item(ColUid), SAPbouiCOM.ComboBoxColumn).ValidValues
+                        .Add(oValeur.Value, oValeur.Description)
+                    Next
+                End If
+            End With
+        End If
+
+        If Not pEvent.BeforeAction AndAlso pEvent.EventType = BoEventTypes.et_FORM_CLOSE Then
+            Forms.Remove(FormUid)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Sélectionne dans parentGrid la première ligne, après LastPosition (depuis le haut si la colonne a changé),
+    ''' dont la valeur égale ou contient (sans tenir compte de la casse) la valeur cherchée ; sans autre ligne, un
+    ''' message, et la recherche suivante repart du haut.
+    ''' </summary>
+    Private Sub Rechercher()
+        Dim ColUid As String = SBOTools.GetValComboBox(FormUid, "cColUid")
+        Dim Methode As String = SBOTools.GetValComboBox(FormUid, "cMethode")
+        Dim Valeur As String = If(CInt(ColUids(ColUid)) = BoGridColumnType.gct_ComboBox, SBOTools.GetValComboBox(FormUid, "cVal"), SBOTools.GetValEditText(FormUid, "tVal")).ToUpper
+
+        LocalSaveSetting(My.Application.Info.ProductName, "Search", "LastMet", Methode)
+        LocalSaveSetting(My.Application.Info.ProductName, "Search", "LastCol", ColUid)
+
+        If ColUid <> LastColUid Then LastPosition = -1
+        For Row As Integer = LastPosition + 1 To parentGrid.Rows.Count - 1
+            Dim ValLigne As String = parentGrid.DataTable.GetValue(ColUid, parentGrid.GetDataTableRowIndex(Row)).ToString.ToUpper
+            If If(Methode = "Like", ValLigne.Contains(Valeur), ValLigne = Valeur) Then
+                parentGrid.Rows.SelectedRows.Clear()
+                parentGrid.Rows.SelectedRows.Add(Row)
+                LastColUid = ColUid
+                LastPosition = Row
+                Exit Sub
+            End If
+        Next
+
+        LastColUid = ""
+        SBOTools.SetStatusBarMessage("Recherche : aucune autre ligne trouvée", BoMessageTime.bmt_Short, True)
+    End Sub
     #End Region
 
 End Class
