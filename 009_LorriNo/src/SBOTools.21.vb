@@ -48,27 +48,7 @@
     ''' False si une création échoue (voir SBOcomp.GetLastErrorDescription).
     ''' </summary>
     Public Shared Function InitIXVINOR_SBOTSQL() As Boolean
-        Const sTableName As String = "IXVINOR_SBOTSQL"
-        If UDTExists(sTableName) Then Return True
-
-        Dim oUserTablesMD As SAPquadaTec.UserTablesMD = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserTables)
-        oUserTablesMD.TableName = sTableName
-        oUserTablesMD.TableDescription = "Connexion SQL"
-        oUserTablesMD.TableType = SAPquadaTec.BoUTBTableType.bott_NoObject
-        Dim eRetour As Integer = oUserTablesMD.Add()
-        If eRetour <> 0 Then Return False
-
-        For Each sChamp As String() In {New String() {"SQLLogin", "Login SQL"}, New String() {"SQLPass", "Mot de passe SQL"}}
-            Dim oUserFieldsMD As SAPquadaTec.UserFieldsMD = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserFields)
-            oUserFieldsMD.TableName = sTableName
-            oUserFieldsMD.Name = sChamp(0)
-            oUserFieldsMD.Description = sChamp(1)
-            oUserFieldsMD.Type = SAPquadaTec.BoFieldTypes.db_Alpha
-            oUserFieldsMD.EditSize = 254
-            eRetour = oUserFieldsMD.Add()
-            If eRetour <> 0 Then Return False
-        Next
-        Return True
+        Return InitTableAlpha("IXVINOR_SBOTSQL", "Connexion SQL", {"SQLLogin", "Login SQL"}, {"SQLPass", "Mot de passe SQL"})
     End Function
 
     ''' <summary>
@@ -76,19 +56,23 @@
     ''' ConnectSboAlt si elle n'existe pas. False si une création échoue (voir SBOcomp.GetLastErrorDescription).
     ''' </summary>
     Public Shared Function InitIXVINOR_SBOTALTCNXPRM() As Boolean
-        Const sTableName As String = "IXVINOR_SBOTALTCNXPRM"
-        If UDTExists(sTableName) Then Return True
+        Return InitTableAlpha("IXVINOR_SBOTALTCNXPRM", "Connexions alternatives", {"UserSAP", "Utilisateur SAP"}, {"PassSAP", "Mot de passe SAP"})
+    End Function
+
+    ''' <summary>Crée la table pTableName sans objet et ses champs alphanumériques (nom, description) si elle n'existe pas.</summary>
+    Private Shared Function InitTableAlpha(pTableName As String, pDescription As String, ParamArray pChamps As String()()) As Boolean
+        If UDTExists(pTableName) Then Return True
 
         Dim oUserTablesMD As SAPquadaTec.UserTablesMD = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserTables)
-        oUserTablesMD.TableName = sTableName
-        oUserTablesMD.TableDescription = "Connexions alternatives"
+        oUserTablesMD.TableName = pTableName
+        oUserTablesMD.TableDescription = pDescription
         oUserTablesMD.TableType = SAPquadaTec.BoUTBTableType.bott_NoObject
         Dim eRetour As Integer = oUserTablesMD.Add()
         If eRetour <> 0 Then Return False
 
-        For Each sChamp As String() In {New String() {"UserSAP", "Utilisateur SAP"}, New String() {"PassSAP", "Mot de passe SAP"}}
+        For Each sChamp As String() In pChamps
             Dim oUserFieldsMD As SAPquadaTec.UserFieldsMD = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserFields)
-            oUserFieldsMD.TableName = sTableName
+            oUserFieldsMD.TableName = pTableName
             oUserFieldsMD.Name = sChamp(0)
             oUserFieldsMD.Description = sChamp(1)
             oUserFieldsMD.Type = SAPquadaTec.BoFieldTypes.db_Alpha
