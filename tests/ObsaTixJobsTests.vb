@@ -264,6 +264,18 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
+    Public Sub O10_DiffTables_ListeLesEcarts()
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O10D"))
+        cn.Execute("CREATE TABLE REF (ItemCode VARCHAR(10), ItemName VARCHAR(20), Price REAL)")
+        cn.Execute("INSERT INTO REF VALUES ('A1', 'Vis', 10), ('B2', 'Écrou', 4), ('C3', 'Clou', 2)")
+        cn.Execute("CREATE TABLE CTRL (ItemCode VARCHAR(10), ItemName VARCHAR(20), Price REAL)")
+        cn.Execute("INSERT INTO CTRL VALUES ('A1', 'Vis', 12), ('C3', 'Clou', 2), ('D4', 'Rondelle', 1)")
+        Assert.Equal({"Vis (A1) : Price 10 → 12", "Écrou (B2) : absente de la table à contrôler", "Rondelle (D4) : absente de la table de ref"},
+                     ADOTools.DiffTables(cn, cn, "SELECT * FROM REF", "SELECT * FROM CTRL", "ItemCode", "T0.ItemCode", "ItemName").Split({vbCrLf}, StringSplitOptions.None))
+        Assert.Equal("False", ADOTools.DiffTables(cn, cn, "SELECT * FROM REF", "SELECT * FROM REF", "ItemCode", "T0.ItemCode", "ItemName"))
+    End Sub
+
+    <Fact>
     Public Sub O11_ListesEtGrilles_WinForms()
         Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O11"))
         cn.Execute("CREATE TABLE OWHS (WhsCode VARCHAR(8), WhsName VARCHAR(50))")

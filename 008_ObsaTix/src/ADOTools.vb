@@ -1957,6 +1957,27 @@ Err_:
         'ADOcn1 : Table de ref
         'ADOcn2 : Table à Contrôler
         Dim sResult As String = CStr(False)
+        Dim dtRef As DataTable = QueryToDataTable(ReqSql1, ADOcn1)
+        Dim dtCtrl As DataTable = QueryToDataTable(ReqSql2, ADOcn2)
+        Dim sLignes As New List(Of String)
+        ' Les lignes à contrôler sont rangées par clé ; celles qui restent après le parcours de la table de ref en sont absentes.
+        Dim LignesCtrl As New Dictionary(Of String, DataRow)
+        For Each r As DataRow In dtCtrl.Rows : LignesCtrl(r(ChampCle).ToString) = r : Next
+        For Each r As DataRow In dtRef.Rows
+            Dim sCle As String = r(ChampCle).ToString
+            If Not LignesCtrl.ContainsKey(sCle) Then
+                sLignes.Add(r(ChampTitre).ToString & " (" & sCle & ") : absente de la table à contrôler")
+            Else
+                For Each c As DataColumn In dtRef.Columns
+                    If r(c).ToString <> LignesCtrl(sCle)(c.ColumnName).ToString Then sLignes.Add(r(ChampTitre).ToString & " (" & sCle & ") : " & c.ColumnName & " " & r(c).ToString & " → " & LignesCtrl(sCle)(c.ColumnName).ToString)
+                Next
+                LignesCtrl.Remove(sCle)
+            End If
+        Next
+        For Each r As DataRow In LignesCtrl.Values
+            sLignes.Add(r(ChampTitre).ToString & " (" & r(ChampCle).ToString & ") : absente de la table de ref")
+        Next
+        If sLignes.Count > 0 Then sResult = String.Join(vbCrLf, sLignes)
 
         Return sResult
     End Function
