@@ -107,6 +107,20 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
+    Public Sub O4_BackgroundExecuteOdbc_SurMariaDB()
+        Using cn = OdbcOuverte()
+            ADONETTools.SqlExecute(cn, "DROP TABLE IF EXISTS BGX_O4")
+            ADONETTools.SqlExecute(cn, "CREATE TABLE BGX_O4 (Code VARCHAR(10))")
+            ADONETTools.Background_Execute(cn, "INSERT INTO BGX_O4 VALUES ('A')")
+            Assert.Equal(ADONETTools.enBackground_Execute_Return.Ok, ADONETTools.Background_Execute_Return)
+            Assert.Equal("A", ADONETTools.GetSelect(cn, "SELECT Code FROM BGX_O4"))
+            ADONETTools.Background_Execute(cn, "INSERT INTO BGX_ABSENTE VALUES ('A')")
+            Assert.Equal(ADONETTools.enBackground_Execute_Return.Failed, ADONETTools.Background_Execute_Return)
+            Assert.Contains("BGX_ABSENTE", ADONETTools.LastErrorString)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub O5_CatalogueMySQL_SurMariaDB()
         Dim cn As ADODB.Connection = Maria()
         CreeObjetsMySQL(cn, "O5")

@@ -676,8 +676,8 @@ Err_CopieToADONET:
 			End Try
 		End SyncLock
 	End Sub
-	Public Shared Sub Background_Execute(ByRef ADOdestination As ADODB.Connection, ReqSql As String)
-		Proc_Background_Execute(CObj(ADOdestination), ReqSql)
+	Public Shared Sub Background_Execute(ByRef ADONETdestination As Odbc.OdbcConnection, ReqSql As String)
+		Proc_Background_Execute(ADONETdestination, ReqSql)
 	End Sub
 
 
