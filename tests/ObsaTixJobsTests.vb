@@ -228,6 +228,22 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
+    Public Sub O8_DataSetToDB_AvanceLaBarreGlobaleParTable()
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8DS"))
+        Dim ds As New DataSet
+        For Each nom In {"OWHS", "OCRD"}
+            cn.Execute("CREATE TABLE " & nom & " (Code VARCHAR(10))")
+            ds.Tables.Add(nom).Columns.Add("Code", GetType(String))
+            ds.Tables(nom).Rows.Add("A")
+        Next
+        Using globale As New ProgressBar, etape As New ProgressBar
+            ADOTools.DataSetToDB(ds, cn, False, globale, etape)
+            Assert.Equal("2/2", globale.Value & "/" & globale.Maximum)
+        End Using
+        Assert.Equal(1L, ADOTools.GetSelect(cn, "SELECT COUNT(*) FROM OCRD"))
+    End Sub
+
+    <Fact>
     Public Sub O8_CopyTableOdbc_SurMariaDB()
         Using cn = OdbcOuverte()
             For Each req In {"SET SESSION sql_mode = CONCAT(@@sql_mode, ',ANSI_QUOTES')", "DROP TABLE IF EXISTS T_O8_SRC", "DROP TABLE IF EXISTS T_O8_DST",

@@ -2084,6 +2084,7 @@ Err_:
                 DataTableToDB(pDS.Tables(i), pADOcn, pDeleteBefore, , , , , pPrgBarGlobal, False)
             Else
                 DataTableToDB(pDS.Tables(i), pADOcn, pDeleteBefore, , , , , pPrgBarEtape, True)
+                If pPrgBarGlobal IsNot Nothing Then pPrgBarGlobal.Value += 1
             End If
         Next
     End Sub
