@@ -342,6 +342,31 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
+    Public Sub O11_InsertBeforeSelectedRow_CollerDuPressePapier()
+        Dim refus As Integer = 0
+        Using g As New DataGridView, t As New Timer With {.Interval = 100}
+            ' Chaque boîte de message (refus du collage) est comptée et fermée
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                       refus += 1 : f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            g.Columns.Add("Code", "Code") : g.Columns.Add("Qte", "Quantité")
+            g.Rows.Add("Z", "9")
+            g.Rows(0).Cells(0).Selected = True
+            Clipboard.SetText("1" & vbTab & "A" & vbTab & "1" & vbCrLf & "2" & vbTab & "B" & vbTab & "2")
+            DataGridViewTools.ClipBoardTools.InsertBeforeSelectedRow(g)
+            Assert.Equal(0, refus)
+            Assert.Equal("A1|B2|Z9", String.Join("|", g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value & r.Cells(1).Value)))
+            Clipboard.SetText("3" & vbTab & "C" & vbTab & "3" & vbTab & "X")
+            DataGridViewTools.ClipBoardTools.InsertBeforeSelectedRow(g)
+            Assert.Equal(1, refus)
+            Assert.Equal(4, g.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub O12_Planification_ParLeRegistre()
         Dim app As String = "B1APL_Tests_" & Guid.NewGuid().ToString("N")
         Objets.GlobalSaveSetting(app, "Planif", "MAJ", New ExecutionProperties With {.Actif = True, .Intervalle = 1}.ToXML)

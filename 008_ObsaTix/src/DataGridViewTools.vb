@@ -170,7 +170,7 @@ Public Class DataGridViewTools
                 rowsplits = str.Substring(str.IndexOf(vbTab) + 1).Split(CType(vbTab, Char()), StringSplitOptions.None)
                 ' The field count must equal the visible column count. On a mismatch the paste
                 ' stops, and rows already inserted stay.
-                If rowsplits.Length <> pDataGridView.Columns.GetColumnCount(DataGridViewElementStates.Visible) Then
+                If rowsplits.Length <> pDataGridView.Columns.Cast(Of DataGridViewColumn).Count(Function(oCol) oCol.Visible) Then
                     MsgBox("Impossible de coller les données du presse papier. Nombre de colones incorrectes", MsgBoxStyle.Exclamation, "Coller")
                     Exit For
                 End If
