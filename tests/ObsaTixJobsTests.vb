@@ -107,6 +107,20 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
+    Public Sub O4_BackgroundExecuteOdbc_SurMariaDB()
+        Using cn = OdbcOuverte()
+            ADONETTools.SqlExecute(cn, "DROP TABLE IF EXISTS BGX_O4")
+            ADONETTools.SqlExecute(cn, "CREATE TABLE BGX_O4 (Code VARCHAR(10))")
+            ADONETTools.Background_Execute(cn, "INSERT INTO BGX_O4 VALUES ('A')")
+            Assert.Equal(ADONETTools.enBackground_Execute_Return.Ok, ADONETTools.Background_Execute_Return)
+            Assert.Equal("A", ADONETTools.GetSelect(cn, "SELECT Code FROM BGX_O4"))
+            ADONETTools.Background_Execute(cn, "INSERT INTO BGX_ABSENTE VALUES ('A')")
+            Assert.Equal(ADONETTools.enBackground_Execute_Return.Failed, ADONETTools.Background_Execute_Return)
+            Assert.Contains("BGX_ABSENTE", ADONETTools.LastErrorString)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub O5_CatalogueMySQL_SurMariaDB()
         Dim cn As ADODB.Connection = Maria()
         CreeObjetsMySQL(cn, "O5")
@@ -214,6 +228,22 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
+    Public Sub O8_DataSetToDB_AvanceLaBarreGlobaleParTable()
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8DS"))
+        Dim ds As New DataSet
+        For Each nom In {"OWHS", "OCRD"}
+            cn.Execute("CREATE TABLE " & nom & " (Code VARCHAR(10))")
+            ds.Tables.Add(nom).Columns.Add("Code", GetType(String))
+            ds.Tables(nom).Rows.Add("A")
+        Next
+        Using globale As New ProgressBar, etape As New ProgressBar
+            ADOTools.DataSetToDB(ds, cn, False, globale, etape)
+            Assert.Equal("2/2", globale.Value & "/" & globale.Maximum)
+        End Using
+        Assert.Equal(1L, ADOTools.GetSelect(cn, "SELECT COUNT(*) FROM OCRD"))
+    End Sub
+
+    <Fact>
     Public Sub O8_CopyTableOdbc_SurMariaDB()
         Using cn = OdbcOuverte()
             For Each req In {"SET SESSION sql_mode = CONCAT(@@sql_mode, ',ANSI_QUOTES')", "DROP TABLE IF EXISTS T_O8_SRC", "DROP TABLE IF EXISTS T_O8_DST",
@@ -264,6 +294,18 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
+    Public Sub O10_DiffTables_ListeLesEcarts()
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O10D"))
+        cn.Execute("CREATE TABLE REF (ItemCode VARCHAR(10), ItemName VARCHAR(20), Price REAL)")
+        cn.Execute("INSERT INTO REF VALUES ('A1', 'Vis', 10), ('B2', 'Écrou', 4), ('C3', 'Clou', 2)")
+        cn.Execute("CREATE TABLE CTRL (ItemCode VARCHAR(10), ItemName VARCHAR(20), Price REAL)")
+        cn.Execute("INSERT INTO CTRL VALUES ('A1', 'Vis', 12), ('C3', 'Clou', 2), ('D4', 'Rondelle', 1)")
+        Assert.Equal({"Vis (A1) : Price 10 → 12", "Écrou (B2) : absente de la table à contrôler", "Rondelle (D4) : absente de la table de ref"},
+                     ADOTools.DiffTables(cn, cn, "SELECT * FROM REF", "SELECT * FROM CTRL", "ItemCode", "T0.ItemCode", "ItemName").Split({vbCrLf}, StringSplitOptions.None))
+        Assert.Equal("False", ADOTools.DiffTables(cn, cn, "SELECT * FROM REF", "SELECT * FROM REF", "ItemCode", "T0.ItemCode", "ItemName"))
+    End Sub
+
+    <Fact>
     Public Sub O11_ListesEtGrilles_WinForms()
         Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O11"))
         cn.Execute("CREATE TABLE OWHS (WhsCode VARCHAR(8), WhsName VARCHAR(50))")
@@ -296,6 +338,31 @@ Public Class ObsaTixJobsTests
             Dim dt As DataTable = DataGridViewTools.DGVToDataTable(g)
             Assert.Equal(";0,00|C;5", String.Join("|", dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ";" & r(1))))
             Assert.Equal("Quantité", dt.Columns("Qte").Caption)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub O11_InsertBeforeSelectedRow_CollerDuPressePapier()
+        Dim refus As Integer = 0
+        Using g As New DataGridView, t As New Timer With {.Interval = 100}
+            ' Chaque boîte de message (refus du collage) est comptée et fermée
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                       refus += 1 : f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            g.Columns.Add("Code", "Code") : g.Columns.Add("Qte", "Quantité")
+            g.Rows.Add("Z", "9")
+            g.Rows(0).Cells(0).Selected = True
+            Clipboard.SetText("1" & vbTab & "A" & vbTab & "1" & vbCrLf & "2" & vbTab & "B" & vbTab & "2")
+            DataGridViewTools.ClipBoardTools.InsertBeforeSelectedRow(g)
+            Assert.Equal(0, refus)
+            Assert.Equal("A1|B2|Z9", String.Join("|", g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value & r.Cells(1).Value)))
+            Clipboard.SetText("3" & vbTab & "C" & vbTab & "3" & vbTab & "X")
+            DataGridViewTools.ClipBoardTools.InsertBeforeSelectedRow(g)
+            Assert.Equal(1, refus)
+            Assert.Equal(4, g.Rows.Count)
         End Using
     End Sub
 
