@@ -19,6 +19,7 @@ Public Class B1PriceListsTests
         rules.AddPriceList_FromZU("Prix d'été", "U_PrixEte", "USD")
         Assert.Throws(Of Exception)(Sub() rules.AddPriceList_FromZU("", "U_X", "EUR"))
 
+        Assert.DoesNotContain(CStr(ChrW(0)), rules.ToXML())
         Dim copie As B1PriceLists = B1PriceLists.FromXML(rules.ToXML())
         Assert.Equal(2, copie.ZU_ListCount)
         Assert.Equal("Prix d'été", copie.ZU_ListName(1))

@@ -228,7 +228,7 @@ Partial Public Class B1PriceLists : Implements System.Runtime.Serialization.ISer
         Dim formatter As New System.Runtime.Serialization.Formatters.Soap.SoapFormatter
 
         formatter.Serialize(str, Me)
-        Return System.Text.Encoding.UTF8.GetString(str.GetBuffer())
+        Return System.Text.Encoding.UTF8.GetString(str.ToArray())
 
     End Function
 
