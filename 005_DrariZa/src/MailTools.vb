@@ -172,6 +172,7 @@ Public Class MailTools
             If pAutoDispose Then
                 message.Dispose()
                 message = Nothing
+                server.Dispose()
             End If
 
             Return True
@@ -179,7 +180,10 @@ Public Class MailTools
             LastErrorSource = ex.Source
             LastErrorString = ex.Message
             LastErrorCode = -1
-            If pAutoDispose Then message.Dispose()
+            If pAutoDispose Then
+                message.Dispose()
+                server.Dispose()
+            End If
             Return False
         End Try
     End Function
@@ -197,5 +201,6 @@ Public Class MailTools
             message.Dispose()
             message = Nothing
         End If
+        If server IsNot Nothing Then server.Dispose()
     End Sub
 End Class
