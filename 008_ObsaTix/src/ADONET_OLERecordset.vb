@@ -38,6 +38,7 @@ Public Class ADONET_OLERecordset
     ''' </summary>
     Public Function Open(ByVal pReqSql As String, ByVal pCnx As OleDbConnection) As Boolean
         Try
+            If Tb IsNot Nothing AndAlso Not Tb.IsClosed Then Tb.Close()
             Dim pCmd As New OleDbCommand(pReqSql, pCnx)
             Tb = pCmd.ExecuteReader()
             _EOF = If(Tb.Read(), False, True)
@@ -50,6 +51,7 @@ Public Class ADONET_OLERecordset
     End Function
     Public Function Open(ByVal pCmd As OleDbCommand) As Boolean
         Try
+            If Tb IsNot Nothing AndAlso Not Tb.IsClosed Then Tb.Close()
             Tb = pCmd.ExecuteReader()
             _EOF = If(Tb.Read(), False, True)
             Fields.SetTb(Tb)
