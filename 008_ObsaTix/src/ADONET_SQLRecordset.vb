@@ -57,6 +57,7 @@ Public Class ADONET_SQLRecordset
         Else
             pCmd = New SqlClient.SqlCommand(pReqSql, pCnx)
         End If
+        If Tb IsNot Nothing AndAlso Not Tb.IsClosed Then Tb.Close()
         Tb = pCmd.ExecuteReader()
         If Tb.HasRows Then
             _EOF = False
