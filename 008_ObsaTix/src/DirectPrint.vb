@@ -1,6 +1,7 @@
 Imports System
 Imports System.IO
 Imports Microsoft.Win32
+Imports Microsoft.Win32.SafeHandles
 ''' <summary>
 ''' Sends text unformatted to a printer port or path. Call StartWrite, then Write, then EndWrite, in
 ''' that order.
@@ -42,8 +43,13 @@ Public Class DirectPrint
         Dim sa As SECURITY_ATTRIBUTES
         ' OPEN_EXISTING means the target must already exist; no file is created.
         _hPort = CreateFile(printerPath, GENERIC_WRITE, FILE_SHARE_WRITE, sa, OPEN_EXISTING, 0, 0)
+        If _hPort = -1 Then
+            Dim openError As New System.ComponentModel.Win32Exception()
+            _hPort = 0
+            Throw New IOException("Impossible d'ouvrir le port d'impression " & printerPath & ".", openError)
+        End If
         Dim fHandle As New IntPtr(_hPort)
-        _outFile = New FileStream(fHandle, FileAccess.Write)
+        _outFile = New FileStream(New SafeFileHandle(fHandle, False), FileAccess.Write)
         ' StreamWriter built on a stream writes UTF-8 without a byte order mark.
         _fileWriter = New StreamWriter(_outFile)
     End Sub
