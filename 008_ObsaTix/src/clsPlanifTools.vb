@@ -89,15 +89,16 @@ Public Class clsPlanifTools
 
     Public Function ShowParamsWindows() As Boolean
         getObjectProperties()
-        Dim vfrm As New frmPlanifParams
-        vfrm.Prop = execProp
-        If vfrm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            execProp = vfrm.Prop
-            SaveObjectProperties()
-            Return True
-        Else
-            Return False
-        End If
+        Using vfrm As New frmPlanifParams
+            vfrm.Prop = execProp
+            If vfrm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                execProp = vfrm.Prop
+                SaveObjectProperties()
+                Return True
+            Else
+                Return False
+            End If
+        End Using
     End Function
 
     Public Function IsExecutable() As Boolean
