@@ -88,6 +88,7 @@ Partial Public Class SBOTools
             ' Each non-comment root child needs Name and Tables, and each table needs Name and
             ' Fields. A missing one makes SelectSingleNode return Nothing, and InnerText or
             ' ChildNodes then throws. Comment nodes are skipped at every level.
+            Try
             For Each xNode In xDoc.DocumentElement.ChildNodes
                 If xNode.NodeType <> XmlNodeType.Comment Then
                     xNodeName = xNode.SelectSingleNode("./Name").InnerText
@@ -202,8 +203,11 @@ Partial Public Class SBOTools
                     End If
                 End If
             Next
-            'retour BD en cours
-            ADOcnSBO.Execute(IIf(SBOcomp.DbServerType <> 9, "USE [" & SBOcomp.CompanyDB & "];" & vbCrLf, "SET SCHEMA """ & SBOcomp.CompanyDB & """"))
+            Finally
+                If rs1.State <> ADODB.ObjectStateEnum.adStateClosed Then rs1.Close()
+                'retour BD en cours
+                ADOcnSBO.Execute(IIf(SBOcomp.DbServerType <> 9, "USE [" & SBOcomp.CompanyDB & "];" & vbCrLf, "SET SCHEMA """ & SBOcomp.CompanyDB & """"))
+            End Try
         End Sub
 
         ''' -------------------------------------------------------------------------------
@@ -256,6 +260,7 @@ Partial Public Class SBOTools
             xDoc.Load(My.Application.Info.DirectoryPath & "\RenameSQLObjectScope.xml")
             Dim xNode As XmlNode
             Dim xNodeName As String, xCurrentCompanyDB As String, xTableName As String
+            Try
             For Each xNode In xDoc.DocumentElement.ChildNodes
                 If xNode.NodeType <> XmlNodeType.Comment Then
                     xNodeName = xNode.SelectSingleNode("./Name").InnerText
@@ -339,8 +344,11 @@ Partial Public Class SBOTools
                     End If
                 End If
             Next
-            'retour BD en cours
-            ADOcnSBO.Execute(IIf(SBOcomp.DbServerType <> 9, "USE [" & SBOcomp.CompanyDB & "];" & vbCrLf, "SET SCHEMA """ & SBOcomp.CompanyDB & """"))
+            Finally
+                If rs1.State <> ADODB.ObjectStateEnum.adStateClosed Then rs1.Close()
+                'retour BD en cours
+                ADOcnSBO.Execute(IIf(SBOcomp.DbServerType <> 9, "USE [" & SBOcomp.CompanyDB & "];" & vbCrLf, "SET SCHEMA """ & SBOcomp.CompanyDB & """"))
+            End Try
         End Sub
 
     End Class

@@ -1,5 +1,6 @@
 // Stand-in for ADO (ADODB): Connection, Recordset, Command, Fields, Parameters, Stream over ADO.NET.
 // An SQL Server provider opens <SAPQUADATEC_DATA>/<Initial Catalog>.sqlite; DRIVER=/DSN= goes to ODBC.
+// Bridge: "USE [<that catalog>];", which switches back to the company database, does nothing on SQLite.
 using System;
 using System.Collections.Generic;
 using System.Data.Common;
@@ -16,6 +17,7 @@ namespace ADODB
     {
         internal DbConnection Db;
         DbTransaction tx;
+        string catalog;
         public string ConnectionString { get; set; } = "";
         public int CommandTimeout { get; set; } = 30;
         public CursorLocationEnum CursorLocation { get; set; } = CursorLocationEnum.adUseServer;
@@ -39,6 +41,7 @@ namespace ADODB
                 string f = Path.Combine(dir, cat + ".sqlite");
                 if (cat == "" || !File.Exists(f)) throw new InvalidOperationException("Base introuvable : " + f);
                 Db = new SqliteConnection("Data Source=" + f + ";Version=3");
+                catalog = cat;
             }
             else throw new NotSupportedException("Fournisseur non géré : " + V("Provider"));
             try { Db.Open(); } catch { Db = null; throw; }
@@ -66,6 +69,7 @@ namespace ADODB
 
         public Recordset Execute(string CommandText, object RecordsAffected = null, int Options = -1)
         {
+            if (IsSqlite && System.Text.RegularExpressions.Regex.Match(CommandText, @"^\s*USE \[(.*)\];?\s*$").Groups[1].Value == catalog) return new Recordset();
             using (var c = NewCommand(CommandText, CommandTimeout))
                 return Run(c, Options != -1 && (Options & (int)ExecuteOptionEnum.adExecuteNoRecords) != 0);
         }
@@ -134,6 +138,7 @@ namespace ADODB
         }
         public bool EOF => pos >= Rows.Count;
         public int RecordCount => Rows.Count;
+        public int State => (int)(rows == null ? ObjectStateEnum.adStateClosed : ObjectStateEnum.adStateOpen);
         public Fields Fields { get { _ = Rows; return fields; } }
         public Field this[object Index] => Fields[Index];
         public void MoveNext() { if (EOF) throw new InvalidOperationException("EOF est égal à True."); pos++; }

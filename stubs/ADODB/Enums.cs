@@ -16,6 +16,7 @@ namespace ADODB
     public enum CommandTypeEnum { adCmdText = 1, adCmdStoredProc = 4, adCmdUnknown = 8 }
     public enum ExecuteOptionEnum { adExecuteNoRecords = 128 }
     public enum StreamTypeEnum { adTypeBinary = 1, adTypeText = 2 }
+    public enum ObjectStateEnum { adStateClosed = 0, adStateOpen = 1 }
     public enum SaveOptionsEnum { adSaveCreateNotExist = 1, adSaveCreateOverWrite = 2 }
 
     [DefaultMember("Description")]
