@@ -194,7 +194,10 @@ Partial Public Class SBOTools
             If vRec.EoF Then vRec.DoQuery("SELECT ""Code"", ""Name"", ""AddrFormat"" FROM OCRY WHERE ""Name""='" & StrClean(Pays, False) & "'")
             If vRec.EoF Then vRec.DoQuery("SELECT ""Code"", ""Name"", ""AddrFormat"" FROM OCRY WHERE ""Code""='" & StrClean(Pays, False) & "'")
             If vRec.EoF Then vRec.DoQuery("SELECT ""Code"", ""Name"", ""AddrFormat"" FROM OCRY WHERE ""Name""='" & StrClean(CodePays, False) & "'")
-            If vRec.EoF Then Throw New Exception("Country not found.")
+            If vRec.EoF Then
+                If System.Runtime.InteropServices.Marshal.IsComObject(vRec) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(vRec)
+                Throw New Exception("Country not found.")
+            End If
 
             ' The format and the country values are read before vRec is reused for the state
             ' queries, which replace its rows.
@@ -296,6 +299,7 @@ Partial Public Class SBOTools
             Dim oEventFilters As New EventFiltersClass
 
             Dim oReader As System.IO.StreamReader = New System.IO.StreamReader(pFileName)
+            Try
             While Not oReader.EndOfStream
                 vLine = oReader.ReadLine
                 ' A line starting with "Events" opens a new filter. The event number is the third
@@ -311,7 +315,9 @@ Partial Public Class SBOTools
             End While
             ' This replaces the application's whole filter set with the one read from the file.
             oSboApp.SetFilter(oEventFilters)
+            Finally
             oReader.Close()
+            End Try
         End Sub
 
         'Adds the event filter (and the form type) if the SBO Application does not have it yet.
