@@ -154,6 +154,10 @@ Public Class LorriNoDataTests
         SBOTools.SBOcomp.UseTrusted = True
         SBOTools.UI.ComboBox.LoadValidValuesByXML(oForm.UniqueID, "cb", "SELECT WhsCode, WhsName FROM OWHS")
         Assert.Equal({"01=Principal"}, oCB.ValidValues.Cast(Of SAPbouiCOM.ValidValue).Select(Function(v) v.Value & "=" & v.Description).ToArray)
+        ' Une ZU sans valeurs valides : la jointure rend une ligne vide, chargée sans erreur
+        Sql("INSERT INTO CUFD (TableID, FieldID, AliasID, Descr) VALUES ('OITM', 1, 'Libre', 'Libre')")
+        SBOTools.UI.ComboBox.LoadUDFValidValuesByXML(oForm.UniqueID, "cb", "OITM", "Libre")
+        Assert.Equal({"="}, oCB.ValidValues.Cast(Of SAPbouiCOM.ValidValue).Select(Function(v) v.Value & "=" & v.Description).ToArray)
 
         Dim oGrid As SAPbouiCOM.Grid = oForm.Items.Item("g").Specific
         oGrid.DataTable.ExecuteQuery("SELECT ItemCode FROM ITM1")

@@ -56,6 +56,7 @@ Partial Public Class SBOTools
                     bcCompanyDB = SBOcomp.CompanyDB
                 End If
                 Dim brs As ADODB.Recordset = bc.Execute(pReqSql)
+                Try
                 ' When the query returns a single column, that column serves as both value and
                 ' description.
                 bHas2Fields = (brs.Fields.Count > 1)
@@ -74,7 +75,7 @@ Partial Public Class SBOTools
                 bXMLBatch.Append("<specific><ValidValues><action type=""add"">")
 
                 While Not brs.EOF
-                    bVal1 = brs.Fields(0).Value
+                    bVal1 = GetStr(brs.Fields(0).Value, False)
                     If bHas2Fields Then
                         bVal2 = GetStr(brs.Fields(1).Value, False)
                     Else
@@ -104,6 +105,9 @@ Partial Public Class SBOTools
                     FileWrite(My.Computer.FileSystem.SpecialDirectories.Temp & "\dbg_LoadValidValues_" & CleanNomChamp(pItemUID) & ".xml", bXMLBatch.ToString, False, False, Nothing)
                     Throw New Exception("Une erreur s'est produite lors du chargement des valeurs de la combobox " & pItemUID & vbNewLine & vbNewLine & "Détails : " & vbNewLine & bRetour)
                 End If
+                Finally
+                    If (brs.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then brs.Close()
+                End Try
             End Sub
             ''' <summary>
             ''' Charge les valeurs d'une combobox UDF
@@ -130,6 +134,7 @@ Partial Public Class SBOTools
                 ' Unlike the XML variant, this one reads through a DI API recordset and adds each
                 ' value with its own UI call.
                 Dim brs As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
+                Try
                 Dim bHas2Fields As Boolean = False
 
                 brs.DoQuery(pReqSql)
@@ -147,6 +152,9 @@ Partial Public Class SBOTools
                     pCB.ValidValues.Add(bVal1, bVal2)
                     brs.MoveNext()
                 End While
+                Finally
+                    If Marshal.IsComObject(brs) Then Marshal.ReleaseComObject(brs)
+                End Try
             End Sub
             ''' <summary>
             ''' Charge les valeurs d'une combobox UDF
@@ -173,6 +181,7 @@ Partial Public Class SBOTools
             Public Overloads Shared Sub LoadValidValuesByInLine(ByVal pCB As SAPbouiCOM.ComboBoxColumn, ByVal pReqSql As String, Optional ByVal pAppend As Boolean = False)
                 Dim bVal1, bVal2 As String
                 Dim brs As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
+                Try
                 Dim bHas2Fields As Boolean = False
 
                 brs.DoQuery(pReqSql)
@@ -191,6 +200,9 @@ Partial Public Class SBOTools
                     pCB.ValidValues.Add(bVal1, bVal2)
                     brs.MoveNext()
                 End While
+                Finally
+                    If Marshal.IsComObject(brs) Then Marshal.ReleaseComObject(brs)
+                End Try
             End Sub
             ''' <summary>
             ''' Charge les valeurs d'une colonne de type combobox UDF depuis le resultat d'une requete  
@@ -378,7 +390,7 @@ Partial Public Class SBOTools
                             Case GetType(Decimal).ToString, GetType(Double).ToString, GetType(Single).ToString
                                 bColFormat.Add(bColumn.ColumnName, SAPbouiCOM.BoFieldsType.ft_Float)
                                 bXMLBatch.Append("<Column Uid=""" & StrCleanXML(bColumn.ColumnName) & """ Type=""" & CInt(SAPbouiCOM.BoFieldsType.ft_Float).ToString & """ MaxLength=""0""/>")
-                            Case GetType(Integer).ToString, GetType(Short).ToString, GetType(Integer).ToString, GetType(Int64).ToString, GetType(UInt16).ToString, GetType(UInteger).ToString, GetType(UInteger).ToString, GetType(UInteger).ToString
+                            Case GetType(Integer).ToString, GetType(Short).ToString, GetType(Byte).ToString, GetType(Int64).ToString, GetType(UInt16).ToString, GetType(UInteger).ToString, GetType(ULong).ToString, GetType(UInteger).ToString
                                 bColFormat.Add(bColumn.ColumnName, SAPbouiCOM.BoFieldsType.ft_Integer)
                                 bXMLBatch.Append("<Column Uid=""" & StrCleanXML(bColumn.ColumnName) & """ Type=""" & CInt(SAPbouiCOM.BoFieldsType.ft_Integer).ToString & """ MaxLength=""0""/>")
                             Case Else
