@@ -397,6 +397,7 @@ Partial Public Class SBOTools
                 Dim DMap As Hashtable = Nothing
                 Dim drow As DataRow
                 Dim dtable As DataTable
+                Try
                 While st.EndOfStream = False
                     l = st.ReadLine()
                     ' Every line is logged at level 6 before it is parsed.
@@ -485,7 +486,9 @@ Partial Public Class SBOTools
                         End Select
                     End If
                 End While
+                Finally
                 st.Close()
+                End Try
 
             End Sub
         End Class
