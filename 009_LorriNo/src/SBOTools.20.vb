@@ -22,6 +22,8 @@ Partial Public Class SBOTools
         Partial Public Class UserTables
             Partial Public Class InsertManager
 
+                Private RunQuery_SboComp As SAPquadaTec.Company
+
                 ''' <summary>
                 ''' Both dictionaries take the same key, which is the current count.
                 ''' ReplaceInValues relies on keys running 0..Count-1 with no gaps, and Clear is
@@ -62,16 +64,25 @@ Partial Public Class SBOTools
                     Else
                         RunQuery_ADOTb.Open(pReqSql, RunQuery_ADOcnSBO)
                         If RunQuery_ADOTb.EOF Then Return ""
+                        If IsDBNull(RunQuery_ADOTb.Fields(CInt(0)).Value) Then Return ""
                         Return RunQuery_ADOTb.Fields(CInt(0)).Value
                     End If
                 End Function
 
                 Private Sub RunQueries()
                     If SBOTools.IsB1HVersion Then
+                        Dim StartedTrans As Boolean = False
                         Try
                             ' On this path the exclusive lock keeps other writers out between
                             ' reading MAX("Code") and the inserts, so the numbered codes
-                            ' cannot collide.
+                            ' cannot collide. The lock lasts until the transaction ends.
+                            If RunQuery_ADOcnSBO IsNot Nothing Then
+                                RunQuery_ADOcnSBO.BeginTrans()
+                                StartedTrans = True
+                            ElseIf Not RunQuery_SboComp.InTransaction Then
+                                RunQuery_SboComp.StartTransaction()
+                                StartedTrans = True
+                            End If
                             RunQuery("LOCK TABLE ""@" & Me.TableName & """ IN EXCLUSIVE MODE")
                             Dim MaxCode As String = Me.GetSelect("SELECT MAX(cast(""Code"" as Integer)) FROM ""@" & Me.TableName & """")
                             ' Codes are consecutive from the current maximum. For example, a
@@ -84,7 +95,14 @@ Partial Public Class SBOTools
                                 Req = "INSERT INTO ""@" & Me.TableName & """ (""Code"", ""Name"", " & Me.InsertListColPart(u) & ")VALUES ('" & sCode & "', '" & sCode & "', " & Me.InsertValuesPart(u) & ")"
                                 Me.RunQuery(Req)
                             Next
+                            If StartedTrans Then
+                                StartedTrans = False
+                                If RunQuery_ADOcnSBO Is Nothing Then RunQuery_SboComp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_Commit) Else RunQuery_ADOcnSBO.CommitTrans()
+                            End If
                         Catch ex As Exception
+                            If StartedTrans Then
+                                If RunQuery_ADOcnSBO Is Nothing Then RunQuery_SboComp.EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack) Else RunQuery_ADOcnSBO.RollbackTrans()
+                            End If
                             Throw
                         End Try
                     Else
@@ -95,6 +113,7 @@ Partial Public Class SBOTools
                 Public Sub Flush(Optional ByVal pSboComp As SAPquadaTec.Company = Nothing)
                     Dim UsedSboComp As SAPquadaTec.Company = CType(IIf(pSboComp Is Nothing, SBOTools.SBOcomp, pSboComp), SAPquadaTec.Company)
                     RunQuery_Tb = UsedSboComp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
+                    RunQuery_SboComp = UsedSboComp
                     ' Clearing the ADO connection makes RunQuery and GetSelect use the DI
                     ' recordset just created from the chosen company.
                     RunQuery_ADOcnSBO = Nothing
@@ -164,7 +183,12 @@ Partial Public Class SBOTools
 
                 ' CUFD is searched by the alias without its U_ prefix; the prefix only appears
                 ' in the messages.
-                If Not mUDF.GetByKey(pTableID, CInt(SBOTools.GetSelect("SELECT ""FieldID"" FROM ""CUFD"" WHERE ""TableID"" = '" & StrClean(pTableID, False) & "' AND ""AliasID"" = '" & StrClean(pZUName, False) & "'"))) Then Throw New Exception("La ZU " & pTableID & ".U_" & pZUName & " n'est pas accessible pour sa suppression")
+                Try
+                    If Not mUDF.GetByKey(pTableID, CInt(SBOTools.GetSelect("SELECT ""FieldID"" FROM ""CUFD"" WHERE ""TableID"" = '" & StrClean(pTableID, False) & "' AND ""AliasID"" = '" & StrClean(pZUName, False) & "'"))) Then Throw New Exception("La ZU " & pTableID & ".U_" & pZUName & " n'est pas accessible pour sa suppression")
+                Catch
+                    If System.Runtime.InteropServices.Marshal.IsComObject(mUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
+                    Throw
+                End Try
 
                 If mUDF.Remove <> 0 Then
                     ' The metadata object is released before throwing so that it does not stay
@@ -187,7 +211,12 @@ Partial Public Class SBOTools
                 Dim i As Integer
                 Dim Found As Boolean
 
-                If Not mUDF.GetByKey(pTableID, CInt(SBOTools.GetSelect("SELECT ""FieldID"" FROM ""CUFD"" WHERE ""TableID"" = '" & StrClean(pTableID, False) & "' AND ""AliasID"" = '" & StrClean(pZUName, False) & "'"))) Then Throw New Exception("La ZU " & pTableID & ".U_" & pZUName & " n'est pas accessible pour l'ajout d'une ValidValue")
+                Try
+                    If Not mUDF.GetByKey(pTableID, CInt(SBOTools.GetSelect("SELECT ""FieldID"" FROM ""CUFD"" WHERE ""TableID"" = '" & StrClean(pTableID, False) & "' AND ""AliasID"" = '" & StrClean(pZUName, False) & "'"))) Then Throw New Exception("La ZU " & pTableID & ".U_" & pZUName & " n'est pas accessible pour l'ajout d'une ValidValue")
+                Catch
+                    If System.Runtime.InteropServices.Marshal.IsComObject(mUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
+                    Throw
+                End Try
 
                 Found = False
                 lp = mUDF.ValidValues
@@ -202,7 +231,10 @@ Partial Public Class SBOTools
                     lp.Add()
                     lp.Value = pValidValue
                     lp.Description = pDescription
-                    If mUDF.Update <> 0 Then Throw New Exception("L'élément '" & pValidValue & "' n'a pas pu être ajouté dans la ZU " & pTableID & ".U_" & pZUName)
+                    If mUDF.Update <> 0 Then
+                        If System.Runtime.InteropServices.Marshal.IsComObject(mUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
+                        Throw New Exception("L'élément '" & pValidValue & "' n'a pas pu être ajouté dans la ZU " & pTableID & ".U_" & pZUName)
+                    End If
                     ' A modal message is shown only after a successful add.
                     MsgBox("Ajout dans la ZU " & pTableID & ".U_" & pZUName & " de l'élément '" & pValidValue & "'", MsgBoxStyle.Information)
                     If System.Runtime.InteropServices.Marshal.IsComObject(mUDF) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mUDF)
