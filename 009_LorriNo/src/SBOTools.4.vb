@@ -235,6 +235,7 @@ Partial Public Class SBOTools
         Dim Rs As SAPquadaTec.Recordset
         oSBObob = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)
         Rs = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
 
         Rs = oSBObob.GetItemPrice(pCardCode, pItemCode, pQte, pDateTransaction)
 
@@ -256,6 +257,7 @@ Partial Public Class SBOTools
         Dim Rs As SAPquadaTec.Recordset
         oSBObob = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)
         Rs = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
 
         Rs = oSBObob.GetItemPrice(pCardCode, pItemCode, pQte, pDateTransaction)
 
@@ -315,10 +317,12 @@ Partial Public Class SBOTools
         Rs.DoQuery("SELECT " & pRequestField & " FROM " & pTable & " WHERE " & pKeyField & "=" & pValueKey)
 
         If Rs.EoF Then
-            Return ""
+            GetSelectFromWhere = ""
         Else
-            Return Rs.Fields.Item(0).Value.ToString
+            GetSelectFromWhere = Rs.Fields.Item(0).Value.ToString
         End If
+
+        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
 
     End Function
 
