@@ -67,7 +67,7 @@ Partial Public Class SBOTools
                     ' Reset for each sub-object so that a value left over from an earlier step
                     ' does not block this save.
                     LastErrorNum = 0
-                    ' Any exception in this block is swallowed. The save below still runs unless
+                    ' Any exception in this block sets LastErrorNum. The save below still runs unless
                     ' LastErrorNum is no longer 0.
                     Try
                         ' The name is recorded before copying, so the final parent copy skips this
@@ -154,6 +154,8 @@ Partial Public Class SBOTools
                         End Select
 
                     Catch errObjEx As Exception
+                        LastErrorNum = -1
+                        LastErrorString = "Echec de la copie du sous objet " & subObject.Name & " : " & errObjEx.Message
                     End Try
 
 
