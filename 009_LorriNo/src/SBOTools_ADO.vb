@@ -121,7 +121,7 @@ Partial Public Class SBOTools
                 sqlTableTypeInfos &= " and Object_type ='TABLE' "
 
             Else
-                sqlTableTypeInfos = sqlTableTypeInfos & "sys.objects where name = '" & SqlLit(pTableTypeName) & "' " & _
+                sqlTableTypeInfos = sqlTableTypeInfos & "sys.objects where object_id in (select type_table_object_id from sys.table_types where name = '" & SqlLit(pTableTypeName) & "') " & _
                                 " "
                 ' TT is the sys.objects type code for user-defined table types.
                 sqlTableTypeInfos &= " and  type ='TT' "
