@@ -188,6 +188,31 @@ Public Class LorriNoDocsTests
         Assert.Equal(0, oMaj.Update())
         Assert.Equal("5", SBOTools.GetSelect("SELECT Quantity FROM QUT1 WHERE DocEntry = " & iEntry))
     End Sub
+
+    <Fact>
+    Public Sub S16_5d_XMLHelperKeepsHeaderTextAndRowWritesAfterMoveAndDelete()
+        Societe("DOC_XMLLIGNES")
+        Dim oXml As New XMLHelper.clsDocument(BoObjectTypes.oQuotations)
+        Assert.NotNull(oXml.Lines.GlobalBatchNumbers)
+        oXml.SetProp("Comments", "R&amp;D")
+        Assert.Equal("R&amp;D", oXml.GetProp("Comments"))
+        Assert.Equal("", oXml.GetProp("HandWritten"))
+        For Each sArticle As String In {"A", "B", "C"}
+            oXml.Lines.Add() : oXml.Lines.SetProp("ItemCode", sArticle)
+        Next
+        Dim Articles = Function() String.Join(",", Enumerable.Range(0, oXml.Lines.Count()).Select(Function(i)
+                                                                                                     oXml.Lines.SetCurrentLine(i)
+                                                                                                     Return oXml.Lines.GetProp("ItemCode")
+                                                                                                 End Function))
+        ' La première ligne passe au rang 2, la dernière
+        oXml.Lines.SetCurrentLine(0) : oXml.Lines.MoveCurrentLineToIndex(2)
+        Assert.Equal("B,C,A", Articles())
+        ' Après suppression de C, l'écriture suivante va à la ligne qui la remplace (A)
+        oXml.Lines.SetCurrentLine(1) : oXml.Lines.Delete()
+        oXml.Lines.SetProp("Quantity", "4")
+        Assert.Equal("B,A", Articles())
+        Assert.Equal("4", oXml.Lines.GetProp("Quantity"))
+    End Sub
     ' Règles et chemins d'erreur
 
     <Fact>

@@ -75,6 +75,7 @@ Public Class XMLHelper
             TaxExtension = New clsTaxExtension(Me)
             If XMLDoc.SelectSingleNode("/BOM/BO/BatchNumbers") Is Nothing Then Me.XMLDoc.SelectSingleNode("/BOM/BO").AppendChild(XMLDoc.CreateNode(Xml.XmlNodeType.Element, "BatchNumbers", ""))
             Lines_BatchNumbers = New clsGlobalBatchNumbers(Me)
+            Lines.GlobalBatchNumbers = Lines_BatchNumbers
         End Sub
         ''' <summary>
         ''' Releases only the object opened by GetByKey. Setting it to Nothing makes a second
@@ -117,7 +118,7 @@ Public Class XMLHelper
                             ValStr = SBOTools.Date2Str(CDate(ValStr))
                         End If
                     End If
-                ElseIf pTranslateEnum AndAlso Me.IDoc.GetProperty(pProperty).PropertyType.Name.EndsWith("Enum") Then
+                ElseIf pTranslateEnum AndAlso Not pProperty.StartsWith("U_") AndAlso Me.IDoc.GetProperty(pProperty).PropertyType.Name.EndsWith("Enum") Then
                     ' The interop assembly must resolve as Interop.SAPquadaTec; otherwise the type
                     ' is Nothing and Enum.GetName throws.
                     Dim DocProptey_ValidEnumType As Type = Type.GetType("SAPquadaTec." & IDoc.GetProperty(pProperty).PropertyType.Name & ",Interop.SAPquadaTec", False, True)
@@ -181,14 +182,14 @@ Public Class XMLHelper
             If n Is Nothing Then
                 GetProp = ""
             Else
-                ' InnerText is already XML-decoded, so HtmlDecode decodes entity sequences a
-                ' second time. Row-level GetProp does not do this.
-                GetProp = System.Web.HttpUtility.HtmlDecode(n.InnerText)
+                ' InnerText is already XML-decoded, so it is returned as stored, as row-level
+                ' GetProp does.
+                GetProp = n.InnerText
             End If
             ' Enum.Parse returns an enum value that is converted to String on assignment, so the
             ' numeric value is returned as text. For example, a node holding tYES yields "1". A
-            ' missing or empty enum node makes Enum.Parse throw.
-            If pTranslateEnum AndAlso Not pProperty.StartsWith("U_") AndAlso Me.IDoc.GetProperty(pProperty).PropertyType.Name.EndsWith("Enum") Then
+            ' missing or empty enum node returns an empty string.
+            If pTranslateEnum AndAlso GetProp <> "" AndAlso Not pProperty.StartsWith("U_") AndAlso Me.IDoc.GetProperty(pProperty).PropertyType.Name.EndsWith("Enum") Then
                 'convertion des champs enum directement par la plateforme VB.net. attention à ce qu'il n'y ai pas des soucis lors des décalages de version. "EXCEPTION D'EXECUTION LA NUIT"
                 Dim DocProptey_ValidEnumType As Type = Type.GetType("SAPquadaTec." & IDoc.GetProperty(pProperty).PropertyType.Name & ",Interop.SAPquadaTec", False, True)
 
@@ -269,9 +270,11 @@ Public Class XMLHelper
                     ' This runs only after the document is already saved, so a failure here throws
                     ' while the first save stands.
                     If .Update <> 0 Then
+                        Dim ErrDesc As String = SBOTools.SBOcomp.GetLastErrorDescription
+                        If System.Runtime.InteropServices.Marshal.IsComObject(BrowseDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(BrowseDoc)
                         Throw New Exception("Document enregistré, mais adresses ou quantités incorrectes et la correction automatique a échouée !" & vbCrLf &
                                             "Veuillez corriger manuellement l'adresse dans SAP Business One." & vbCrLf & vbCrLf &
-                                            "Détail=" & SBOTools.SBOcomp.GetLastErrorDescription)
+                                            "Détail=" & ErrDesc)
                     End If
                 End If
             End With
@@ -357,11 +360,11 @@ Public Class XMLHelper
                                         If DocDiscountPercentStr <> "" Then .DiscountPercent = xVal(DocDiscountPercentStr)
                                         ' Price is the net price after discount. For example,
                                         ' LineTotal 90, Quantity 2 and 10 % give Price 45 and
-                                        ' UnitPrice 45 / 0.9 = 50. A 100 % discount divides by
-                                        ' zero.
+                                        ' UnitPrice 45 / 0.9 = 50. With a 100 % discount the
+                                        ' UnitPrice is kept.
                                         .Price = .LineTotal / .Quantity
                                         If DocUnitPriceStr = "" Then
-                                            .UnitPrice = .LineTotal / .Quantity / (1 - .DiscountPercent / 100)
+                                            If .DiscountPercent <> 100 Then .UnitPrice = .LineTotal / .Quantity / (1 - .DiscountPercent / 100)
                                         Else
                                             .UnitPrice = xVal(DocUnitPriceStr)
                                             ' The discount is derived from the given UnitPrice.
@@ -467,6 +470,7 @@ Public Class XMLHelper
         Public Function GetByKey(ByVal pDocEntry As Integer) As Boolean
 
             ' The opened object is kept so that Cancel acts on it.
+            Me.Dispose()
             oDoc = SBOTools.SBOcomp.GetBusinessObject(Me.DocType)
             GetByKey = oDoc.GetByKey(pDocEntry)
             If GetByKey Then
@@ -482,7 +486,7 @@ Public Class XMLHelper
                 Me._DocEntry = pDocEntry
                 InitObjetsFromXML()
             Else
-                Me.oDoc = Nothing
+                Me.Dispose()
             End If
 
         End Function
@@ -528,6 +532,7 @@ Public Class XMLHelper
 
                     ' This fallback sends the full XML, including empty elements, even in two-pass
                     ' mode.
+                    If System.Runtime.InteropServices.Marshal.IsComObject(NewDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(NewDoc)
                     NewDoc = SBOTools.SBOcomp.GetBusinessObjectFromXML(StrCleanInnerXMLForDIAPI(Me.ToString), 0)
 
                     tmpVal = NewDoc.Add
@@ -540,6 +545,7 @@ Public Class XMLHelper
                 AndAlso tmpVal = 0 _
                 AndAlso NewDoc.GetByKey(SBOTools.SBOcomp.GetNewObjectKey) Then _
                     NewDoc.Browser.ReadXml(StrCleanInnerXMLForDIAPI(Me.ToString), 0) : tmpVal = NewDoc.Update : If tmpVal <> 0 Then SBOTools.AddLog(My.Application.Info.ProductName & " : XMLHelper.clsDocument.Update failed : " & SBOTools.SBOcomp.GetLastErrorDescription, 1)
+            If System.Runtime.InteropServices.Marshal.IsComObject(NewDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(NewDoc)
             Return tmpVal
         End Function
         Private _colCleanException As New Microsoft.VisualBasic.Collection
@@ -674,6 +680,7 @@ NewPass:
             If Err <> 0 Then
                 If SBOTools.SBOcomp.GetLastErrorDescription = "" OrElse SBOTools.SBOcomp.GetLastErrorDescription.Contains("Erreur interne") Then
                     SBOTools.AddLog(My.Application.Info.ProductName & " : XMLHelper.clsDocument.Update : Echec d'enregistrement avec NewDoc.UpdateFromXML sans message d'erreur en retour. -> Tentative avec NewDoc.Browser.ReadXML+Update", 2)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(NewDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(NewDoc)
                     NewDoc = SBOTools.SBOcomp.GetBusinessObject(Me.DocType)
                     SBOTools.SBOcomp.XMLAsString = True
                     NewDoc.Browser.ReadXml(StrCleanInnerXMLForDIAPI(tmpDoc.InnerXml.Replace(clsDocument.RelevantAttributeName & "=""TRUE""", "")), 0)
@@ -693,6 +700,7 @@ NewPass:
                     If Err <> 0 Then
                         If SBOTools.SBOcomp.GetLastErrorDescription = "" OrElse SBOTools.SBOcomp.GetLastErrorDescription.Contains("Erreur interne") Then
                             SBOTools.AddLog(My.Application.Info.ProductName & " : XMLHelper.clsDocument.Update : Echec d'enregistrement (2ème passe) avec NewDoc.UpdateFromXML sans message d'erreur en retour. -> Tentative avec NewDoc.Browser.ReadXML+Update", 2)
+                            If System.Runtime.InteropServices.Marshal.IsComObject(NewDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(NewDoc)
                             NewDoc = SBOTools.SBOcomp.GetBusinessObject(Me.DocType)
                             SBOTools.SBOcomp.XMLAsString = True
                             NewDoc.Browser.ReadXml(StrCleanInnerXMLForDIAPI(Me.ToString), 0)
@@ -706,6 +714,7 @@ NewPass:
                 ' this call may throw.
                 If Err = 0 Then VerifUpdate()
             End If
+            If System.Runtime.InteropServices.Marshal.IsComObject(NewDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(NewDoc)
             Update = Err
         End Function
         Public Function GetAsXML() As String
@@ -881,6 +890,7 @@ NewPass:
             Me._Rows.RemoveChild(Me._Row)
             ' Deleting the last row moves the index to the new last row.
             Me.CurrentLine = Min(Me._CurrentLine, Count() - 1)
+            Me._Row = Me._Rows.SelectNodes("row").Item(Me._CurrentLine)
         End Sub
         Public Overridable Function Count() As Integer
             Count = Me._Rows.SelectNodes("row").Count
@@ -958,7 +968,7 @@ NewPass:
             ' Indexes here count every child node, while Count counts only row elements, so both
             ' agree only when the container holds nothing but rows. For example, moving row 3 to
             ' index 1 places it before the row now at 1.
-            Me._Rows.InsertBefore(Me._Rows.ChildNodes.Item(Me._CurrentLine), Me._Rows.ChildNodes.Item(pIndex))
+            Me._Rows.InsertBefore(Me._Rows.ChildNodes.Item(Me._CurrentLine), Me._Rows.ChildNodes.Item(If(pIndex > Me._CurrentLine, pIndex + 1, pIndex)))
             Me.CurrentLine = pIndex
         End Sub
         Public Overridable Sub InsertToIndex(ByVal pIndex As Integer)
