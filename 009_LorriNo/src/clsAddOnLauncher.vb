@@ -148,11 +148,16 @@ Public Class clsAddOnLauncher
         Dim sp As Shell32.Folder = ac.NameSpace(repSrc.Replace("/", "\"))
         Dim dp As Shell32.Folder = ac.NameSpace(FileDest.Replace("/", "\"))
         Dim li As Shell32.FolderItems = sp.Items
+        ' Items that the archive replaces are already counted, so only the others are added to src.
+        Dim dst As Integer = dp.Items.Count
+        For Each it As Shell32.FolderItem In li
+            If dp.ParseName(it.Name) IsNot Nothing Then dst -= 1
+        Next
         dp.CopyHere(li, 20)
 
         Dim src As Integer = sp.Items.Count
 
-        Do Until dp.Items.Count >= src
+        Do Until dp.Items.Count >= dst + src
             System.Threading.Thread.Sleep(1000)
         Loop
     End Sub

@@ -39,6 +39,13 @@ namespace Shell32
             return new FolderItems(l);
         }
 
+        // The item of that name in this folder, or null.
+        public FolderItem ParseName(string bName)
+        {
+            string p = Path.Combine(path, bName);
+            return File.Exists(p) || Directory.Exists(p) ? new FolderItem(null, p) : null;
+        }
+
         // Copies the items (FolderItems, FolderItem or a path) into this folder, replacing files that exist.
         // The options (no progress, yes to all…) change nothing here.
         public void CopyHere(object vItem, object vOptions = null)
