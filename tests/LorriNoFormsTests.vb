@@ -277,6 +277,18 @@ Public Class LorriNoFormsTests
             oApp.Forms.Item("Q2").Close()
             Assert.Equal("1", SBOTools.GetSelect("SELECT GROUP_CONCAT(Code) FROM ""@IXVINOR_DocOuverts"""))
 
+            ' Bloqué par une autre session SAP : la fermeture laisse la ligne de celle-ci, comme l'effacement
+            ' des lignes de ce processus laisse celles d'un autre poste
+            clsDocMonitor.ActionOuvertureSAP_DevisDejaOuvertDansSAP = clsDocMonitor.en_TypeAction.Bloque
+            LigneOuverte("3", "SAP", iVivant)
+            Assert.Contains("dans SAP", Charge("Q4"))
+            Assert.False(oApp.Forms.Item("Q4").Items.Item("1").Enabled)
+            oApp.Forms.Item("Q4").Close()
+            Assert.Equal("1,3", SBOTools.GetSelect("SELECT GROUP_CONCAT(Code) FROM ""@IXVINOR_DocOuverts"""))
+            SBOTools.SQLExec("UPDATE ""@IXVINOR_DocOuverts"" SET U_HostName = 'AUTRE-POSTE' WHERE Code = '3'")
+            clsDocMonitor.ClearForMyProcess("SAP")
+            Assert.Equal("1,3", SBOTools.GetSelect("SELECT GROUP_CONCAT(Code) FROM ""@IXVINOR_DocOuverts"""))
+
             ' Moniteur désactivé : plus de contrôle, même en blocage
             clsDocMonitor.ActionOuvertureSAP_DevisDejaOuvertDansAutre = clsDocMonitor.en_TypeAction.Bloque
             clsDocMonitor.Enabled = False

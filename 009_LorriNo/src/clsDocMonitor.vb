@@ -214,7 +214,7 @@ Public Class clsDocMonitor
         ' receive the same value.
         mstrSQL = "begin tran" & vbCrLf &
             "declare @NextCode as varchar(8) ;" & vbCrLf &
-            "select @NextCode=cast(coalesce(Max(cast(Code as int)),0)+1 as varchar(8)) FROM [@IXVINOR_DocOuverts] updlock ; " & vbCrLf &
+            "select @NextCode=cast(coalesce(Max(cast(Code as int)),0)+1 as varchar(8)) FROM [@IXVINOR_DocOuverts] WITH (UPDLOCK, HOLDLOCK) ; " & vbCrLf &
             "select @NextCode=stuff('00000000',9-len(@NextCode),len(@NextCode),@NextCode) ; " & vbCrLf &
             "insert into [@IXVINOR_DocOuverts] (Code,Name, U_AppName, U_HostName,U_ProcessID, U_LoginWin, U_LoginSBO, U_Series, U_DocNum, U_FirstSeen, U_LastSeen) VALUES (@NextCode, @NextCode, '" & StrClean(pAppName, False) & "', '" & StrClean(System.Environment.MachineName, False) & "', '" & System.Diagnostics.Process.GetCurrentProcess.Id.ToString & "', '" & StrClean(System.Environment.UserName, False) & "', '" & StrClean(SBOcomp.UserName, False) & "', '" & pSeries.ToString & "', '" & pDocNum.ToString & "', '" & StrClean(Format(Date.Now, "yyyy-MM-dd HH:mm:ss"), False) & "', '" & StrClean(Format(Date.Now, "yyyy-MM-dd HH:mm:ss"), False) & "' ) ;" & vbCrLf &
             "commit"
@@ -278,8 +278,8 @@ Public Class clsDocMonitor
         Dim mstrSQL As String
         If Enabled = False Then Exit Sub
 
-        ' Rows match on U_ProcessID alone, plus U_AppName when given.
-        mstrSQL = "DELETE FROM ""@IXVINOR_DOCOUVERTS"" WHERE ""U_ProcessID""='" & pID.ToString & "'"
+        ' Rows match on U_ProcessID and this machine's U_HostName, plus U_AppName when given.
+        mstrSQL = "DELETE FROM ""@IXVINOR_DOCOUVERTS"" WHERE ""U_ProcessID""='" & pID.ToString & "' AND ""U_HostName""='" & StrClean(System.Environment.MachineName, False) & "'"
         If pOnlyAppName <> "" Then mstrSQL = mstrSQL & " AND ""U_AppName""='" & StrClean(pOnlyAppName, False) & "'"
 
 
@@ -421,7 +421,7 @@ Public Class clsDocMonitor
 
                 If SboForm.TypeEx = "149" Then
                     'Rafraichir UDT
-                    If SboForm.Mode = SAPbouiCOM.BoFormMode.fm_OK_MODE OrElse SboForm.Mode = SAPbouiCOM.BoFormMode.fm_EDIT_MODE OrElse SboForm.Mode = SAPbouiCOM.BoFormMode.fm_UPDATE_MODE Then
+                    If SboForm.Items.Item("1").Enabled AndAlso (SboForm.Mode = SAPbouiCOM.BoFormMode.fm_OK_MODE OrElse SboForm.Mode = SAPbouiCOM.BoFormMode.fm_EDIT_MODE OrElse SboForm.Mode = SAPbouiCOM.BoFormMode.fm_UPDATE_MODE) Then
                         clsDocMonitor.WriteOpen("SAP", CType(SboForm.Items.Item("88").Specific, SAPbouiCOM.ComboBox).Value, CType(SboForm.Items.Item("8").Specific, SAPbouiCOM.EditText).Value)
                     End If
                 End If
@@ -514,20 +514,22 @@ Public Class clsDocMonitor
             myRS.Open(mstrSQL, ADOcnx)
 
             If myRS.EOF Then
-                Return ""
+                GetOpenState = ""
             Else
-                Return "Ce document est déjà ouvert par '" + myRS.Fields("U_LoginWin").Value + "' dans " + myRS.Fields("U_AppName").Value + " avec le login '" + myRS.Fields("U_LoginSBO").Value + "' sur le poste '" + myRS.Fields("U_HostName").Value + "'"
+                GetOpenState = "Ce document est déjà ouvert par '" + myRS.Fields("U_LoginWin").Value + "' dans " + myRS.Fields("U_AppName").Value + " avec le login '" + myRS.Fields("U_LoginSBO").Value + "' sur le poste '" + myRS.Fields("U_HostName").Value + "'"
             End If
+            myRS.Close()
 
         Else
             Dim mrecTmp As SAPquadaTec.Recordset = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
             mrecTmp.DoQuery(mstrSQL)
 
             If mrecTmp.EoF Then
-                Return ""
+                GetOpenState = ""
             Else
-                Return "Ce document est déjà ouvert par '" + mrecTmp.Fields.Item("U_LoginWin").Value + "' dans " + mrecTmp.Fields.Item("U_AppName").Value + " avec le login '" + mrecTmp.Fields.Item("U_LoginSBO").Value + "' sur le poste '" + mrecTmp.Fields.Item("U_HostName").Value + "'"
+                GetOpenState = "Ce document est déjà ouvert par '" + mrecTmp.Fields.Item("U_LoginWin").Value + "' dans " + mrecTmp.Fields.Item("U_AppName").Value + " avec le login '" + mrecTmp.Fields.Item("U_LoginSBO").Value + "' sur le poste '" + mrecTmp.Fields.Item("U_HostName").Value + "'"
             End If
+            If Runtime.InteropServices.Marshal.IsComObject(mrecTmp) Then Runtime.InteropServices.Marshal.ReleaseComObject(mrecTmp)
         End If
 
     End Function
@@ -607,7 +609,7 @@ Public Class clsDocMonitor
                         SBOform = clsDocMonitor.SBOapp.Forms.Item(pVal.FormUID)
                         ' Find and Add modes, and an empty number, never produced a row, so
                         ' nothing is removed for them.
-                        If SBOform.Mode <> SAPbouiCOM.BoFormMode.fm_FIND_MODE AndAlso SBOform.Mode <> SAPbouiCOM.BoFormMode.fm_ADD_MODE AndAlso Not CType(SBOform.Items.Item("8").Specific, SAPbouiCOM.EditText).Value Is Nothing AndAlso CType(SBOform.Items.Item("8").Specific, SAPbouiCOM.EditText).Value <> "" Then
+                        If SBOform.Items.Item("1").Enabled AndAlso SBOform.Mode <> SAPbouiCOM.BoFormMode.fm_FIND_MODE AndAlso SBOform.Mode <> SAPbouiCOM.BoFormMode.fm_ADD_MODE AndAlso Not CType(SBOform.Items.Item("8").Specific, SAPbouiCOM.EditText).Value Is Nothing AndAlso CType(SBOform.Items.Item("8").Specific, SAPbouiCOM.EditText).Value <> "" Then
                             'SAP Form Closed
                             clsDocMonitor.WriteClose(CType(SBOform.Items.Item("88").Specific, SAPbouiCOM.ComboBox).Value, CType(SBOform.Items.Item("8").Specific, SAPbouiCOM.EditText).Value, "SAP")
                         End If
@@ -635,12 +637,12 @@ Public Class clsDocMonitor
 
                 If pVal.BeforeAction Then
                     ' Before either menu acts on the active form, the row for the document it
-                    ' shows is removed.
+                    ' shows is removed when that form wrote it (item "1" enabled).
                     If pVal.MenuUID = "1282" OrElse pVal.MenuUID = "1281" Then
                         SboForms = clsDocMonitor.SBOapp.Forms
                         If Not SBOTools.SboActiveForm Is Nothing AndAlso SBOTools.SboActiveForm.TypeEx = "149" AndAlso SBOTools.SboActiveForm.Mode <> SAPbouiCOM.BoFormMode.fm_FIND_MODE AndAlso SBOTools.SboActiveForm.Mode <> SAPbouiCOM.BoFormMode.fm_ADD_MODE Then
                             SBOform = SBOTools.SboActiveForm
-                            clsDocMonitor.WriteClose(CType(SBOform.Items.Item("88").Specific, SAPbouiCOM.ComboBox).Value, CType(SBOform.Items.Item("8").Specific, SAPbouiCOM.EditText).Value, "SAP")
+                            If SBOform.Items.Item("1").Enabled Then clsDocMonitor.WriteClose(CType(SBOform.Items.Item("88").Specific, SAPbouiCOM.ComboBox).Value, CType(SBOform.Items.Item("8").Specific, SAPbouiCOM.EditText).Value, "SAP")
                         End If
                     End If
 
