@@ -167,6 +167,7 @@ Public Class clsEcotaxe
                     xDoc.InnerXml = My.Resources.resEcotaxes.XML_UDO_v9_0
                 End If
 
+                If System.Runtime.InteropServices.Marshal.IsComObject(oUDOMD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oUDOMD)
                 oUDOMD = SBOcomp.GetBusinessObjectFromXML(xDoc.InnerXml, 0)
                 If oUDOMD.Add <> 0 Then Throw New Exception("Impossible de créer l'UDO OPT1_ECOTAXE : " & SBOcomp.GetLastErrorDescription)
                 blnOutput = True
@@ -403,7 +404,7 @@ Public Class clsEcotaxe
                     If GetParametersOfFunction(pADOComp, SBOcomp.CompanyDB, strFuncName, SBOcomp.DbServerType).Count < 6 Then 'OPT_U_NewCalc
                         strDefinition = ObjectDefinition(pADOComp, SBOcomp.CompanyDB, strFuncName, SBOcomp.DbServerType)
                         strOldFuncName = strFuncName & "_" & Format(Now, "yyyyMMdd")
-                        pADOComp.Execute(strDefinition.Replace(strFuncName, strFuncName & "_" & Format(Now, "yyyyMMdd")).Replace(strSourceFuncName, strOldFuncName))
+                        pADOComp.Execute(strDefinition.Replace(strSourceFuncName, strOldFuncName))
                         DropFunction(pADOComp, SBOcomp.CompanyDB, strFuncName, 1)
                         pADOComp.Execute(IIf(IsB1HVersion, My.Resources.resEcotaxes.SQL_fnGetUnitPrice_HANA, My.Resources.resEcotaxes.SQL_fnGetUnitPrice_MSSQL))
                     End If
@@ -811,7 +812,7 @@ Public Class clsEcotaxe
 
     Public Shared Function GetEcotaxeManagementInCompany(ByRef pComp As SAPquadaTec.Company) As en_EcotaxeManagement
         AddLog("Vérification du système d'Ecotaxe ZalteRen embarqué dans la base", 6)
-        Dim oUMD As SAPquadaTec.UserObjectsMD = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserObjectsMD)
+        Dim oUMD As SAPquadaTec.UserObjectsMD = pComp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserObjectsMD)
 
         AddLog("Vérification par présence de l'UDO ""OPT1_ECOTAXE""", 6)
         ' If the UDO exists, it takes precedence. The DEEE table is checked only when the UDO is
