@@ -79,6 +79,7 @@ Public MustInherit Class clsSBOForms
             Dim tUsrFields As SAPquadaTec.Fields = tTable.UserFields.Fields
             Dim tTransInProgress As Boolean = SBOcomp.InTransaction
             If Not tTransInProgress Then StartTransaction("")
+            Try
 
             LastErrorString = ""
             LastErrorSource = "clsAutoManage.Save"
@@ -100,7 +101,7 @@ Public MustInherit Class clsSBOForms
                     End If
                 End If
             Else
-                Dim tCode As String = GetSelect("SELECT Code FROM [@" & UserTable & "] WHERE [U_" & KeyField & "]='" & StrClean(tUserDataSources.Item(KeyField).ValueEx, False) & "'")
+                Dim tCode As String = GetSelect("SELECT Code FROM [@" & UserTable & "] WHERE [" & If(KeyField = "Name", "Name", "U_" & KeyField) & "]='" & StrClean(tUserDataSources.Item(KeyField).ValueEx, False) & "'")
                 If tCode <> "" Then tExists = tTable.GetByKey(tCode) Else tExists = False
                 If Not tExists Then
                     tCode = Format(CInt(GetSelect("SELECT ISNULL(MAX(CAST(Code AS INT)),0)+1  FROM [@" & UserTable & "]")), "00000000")
@@ -135,6 +136,10 @@ Public MustInherit Class clsSBOForms
             If tExists Then ret = tTable.Update() Else ret = tTable.Add()
 
             If Not tTransInProgress Then EndTransaction(SAPquadaTec.BoWfTransOpt.wf_Commit, True, 3, False, "Opération annulée")
+            Catch ex As Exception
+                If Not tTransInProgress AndAlso SBOcomp.InTransaction Then EndTransaction(SAPquadaTec.BoWfTransOpt.wf_RollBack, True, 3, False, "Opération annulée")
+                Throw
+            End Try
 
 
             Return ret
@@ -168,7 +173,7 @@ Public MustInherit Class clsSBOForms
             Dim tKeyVal As String = pKeyVal
             If tKeyVal = "" Then tKeyVal = tUserDataSources.Item(KeyField).ValueEx
             If KeyField <> "Code" Then
-                tKeyVal = GetSelect("SELECT Code FROM [@" & UserTable & "] WHERE [U_" & KeyField & "]='" & StrClean(tKeyVal, False) & "'")
+                tKeyVal = GetSelect("SELECT Code FROM [@" & UserTable & "] WHERE [" & If(KeyField = "Name", "Name", "U_" & KeyField) & "]='" & StrClean(tKeyVal, False) & "'")
             End If
 
             If Not tTable.GetByKey(tKeyVal) Then
