@@ -15,7 +15,9 @@ Public Class frmEcotaxePromptManagement
 
     Private Sub bOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bOK.Click
         ' Items are enum names, so the selected text parses back to its value.
-        _ReturnValue = CType(CInt([Enum].Parse(GetType(clsEcotaxe.en_EcotaxeManagement), CStr(cb_EcotaxeManagement.SelectedItem))), clsEcotaxe.en_EcotaxeManagement)
+        Dim sel As String = CStr(cb_EcotaxeManagement.SelectedItem)
+        If sel Is Nothing OrElse Not [Enum].IsDefined(GetType(clsEcotaxe.en_EcotaxeManagement), sel) Then Exit Sub
+        _ReturnValue = CType(CInt([Enum].Parse(GetType(clsEcotaxe.en_EcotaxeManagement), sel)), clsEcotaxe.en_EcotaxeManagement)
         Me.Close()
     End Sub
 
