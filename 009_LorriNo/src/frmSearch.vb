@@ -88,7 +88,7 @@ Public Class frmSearch
             .Add("Egale", "Egale")
             .Add("Like", "Contient")
         End With
-        DirectCast(Form.Items.Item("cMethode").Specific, SAPbouiCOM.ComboBox).Select(LocalGetSetting(My.Application.Info.ProductName, "Search", "LastMet", "Egale"), SAPbouiCOM.BoSearchKey.psk_Index)
+        DirectCast(Form.Items.Item("cMethode").Specific, SAPbouiCOM.ComboBox).Select(LocalGetSetting(My.Application.Info.ProductName, "Search", "LastMet", "Egale"), SAPbouiCOM.BoSearchKey.psk_ByValue)
 
         ' An empty default means no column is preselected.
         Dim Last As String = LocalGetSetting(My.Application.Info.ProductName, "Search", "LastCol", "")
@@ -104,7 +104,7 @@ Public Class frmSearch
                 If parentGrid.Columns.Item(I).Type = SAPbouiCOM.BoGridColumnType.gct_EditText OrElse parentGrid.Columns.Item(I).Type = SAPbouiCOM.BoGridColumnType.gct_ComboBox Then
                     ColUids.Add(parentGrid.Columns.Item(I).UniqueID, parentGrid.Columns.Item(I).Type)
                     DirectCast(Form.Items.Item("cColUid").Specific, SAPbouiCOM.ComboBox).ValidValues.Add(parentGrid.Columns.Item(I).UniqueID, parentGrid.Columns.Item(I).TitleObject.Caption)
-                    If Last = parentGrid.Columns.Item(I).UniqueID Then DirectCast(Form.Items.Item("cColUid").Specific, SAPbouiCOM.ComboBox).Select(parentGrid.Columns.Item(I).UniqueID, SAPbouiCOM.BoSearchKey.psk_Index)
+                    If Last = parentGrid.Columns.Item(I).UniqueID Then DirectCast(Form.Items.Item("cColUid").Specific, SAPbouiCOM.ComboBox).Select(parentGrid.Columns.Item(I).UniqueID, SAPbouiCOM.BoSearchKey.psk_ByValue)
                 End If
             End If
         Next

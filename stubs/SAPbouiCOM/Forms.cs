@@ -260,7 +260,7 @@ namespace SAPbouiCOM
         internal int Find(object key, BoSearchKey k)
         {
             string s = Convert.ToString(key);
-            int i = k == BoSearchKey.psk_Index && int.TryParse(s, out int n) ? n
+            int i = k == BoSearchKey.psk_Index ? (int.TryParse(s, out int n) ? n : -1)
                 : List.FindIndex(v => k == BoSearchKey.psk_ByDescription ? v.Description == s : v.Value == s);
             if (i < 0 || i >= List.Count) throw new ArgumentException("ValidValues - valeur introuvable : " + s);
             return i;
@@ -284,12 +284,10 @@ namespace SAPbouiCOM
         public BoExpandType ExpandType { get; set; }
         public string Value => Val;
         public ValidValue Selected => ValidValues.List.FirstOrDefault(v => v.Value == Val);
-        // psk_Index with a text that is not a number looks the text up as a value.
         public void Select(object Value, BoSearchKey SearchKey = BoSearchKey.psk_ByValue)
         {
             var vv = ValidValues;
-            int i = SearchKey == BoSearchKey.psk_Index && !int.TryParse(Convert.ToString(Value), out _) ? vv.Find(Value, BoSearchKey.psk_ByValue) : vv.Find(Value, SearchKey);
-            Val = vv.List[i].Value;
+            Val = vv.List[vv.Find(Value, SearchKey)].Value;
         }
     }
 
