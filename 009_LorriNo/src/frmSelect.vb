@@ -274,6 +274,7 @@ Public Class frmSelect
                         If pevent.EventType = BoEventTypes.et_CLICK AndAlso pevent.ColUID <> "RowsHeader" Then
                             If pevent.Modifiers = 4096 Then Exit Sub 'sortie si control-clic
                             objfrmSelect.sboform.Freeze(True)
+                            Try
                             ' Clicking the same header again flips the direction; a new column
                             ' starts ascending.
                             If objfrmSelect.lastorderby = pevent.ColUID Then
@@ -316,6 +317,10 @@ Public Class frmSelect
                                     Col.Editable = False
                                 End If
                             Next
+                            Catch
+                                objfrmSelect.sboform.Freeze(False)
+                                Throw
+                            End Try
                         End If
                         objfrmSelect.sboform.Freeze(False)
                         ' Default grid handling of header events is always stopped.
