@@ -1,6 +1,6 @@
 using System.Runtime.InteropServices;
 
-// Types 006's files name but none declares; 006 needs no member of them (CS0684: CoClass without ComImport, no GUIDs known).
+// Types this folder's files name but none declares; they need no member of them (CS0684: CoClass without ComImport, no GUIDs known).
 #pragma warning disable CS0684
 namespace SAPquadaTec
 {

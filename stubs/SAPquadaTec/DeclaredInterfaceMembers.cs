@@ -1,4 +1,4 @@
-// Stand-in for the SAP Business One DI API: the members the callers use on three interfaces 006 declares (the 006 COM classes
+// Stand-in for the SAP Business One DI API: the members the callers use on three interfaces SAPquadaTec/src declares (the COM classes
 // implementing them declare the same members; FormattedSearchesRow and BPBankAccountsRows are the managed classes).
 using System.Runtime.InteropServices;
 namespace SAPquadaTec

@@ -265,7 +265,7 @@ namespace SAPquadaTec
 		public bool GetByKey(int InternalKey, int QueryCategory) => Load(InternalKey, QueryCategory);
 		internal override void Before(bool pAdd) { if (pAdd) P(C.Next(Tab, "IntrnalKey"), "IntrnalKey"); }
 	}
-	// FormattedSearches is declared by 006 (its COM class FormattedSearchesClass can't run here); this is the managed one.
+	// FormattedSearches is declared in SAPquadaTec/src (its COM class FormattedSearchesClass can't run here); this is the managed one.
 	public class FormattedSearchesRow : BO, FormattedSearches
 	{
 		internal override string Tab => "CSHS";

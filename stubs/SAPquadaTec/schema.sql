@@ -1,4 +1,4 @@
--- Stand-in for the SAP Business One company database: the tables and columns that the jobs (001, 009) and the DI stand-in read or
+-- Stand-in for the SAP Business One company database: the tables and columns that B1AutoPriceListsTools, LorriNo and the DI stand-in read or
 -- write, for SQLite (file <SAPQUADATEC_DATA>/<CompanyDB>.sqlite). Dates are ISO text ('yyyy-MM-dd'); Y/N flags are 'Y'/'N'.
 -- The add-on's own user tables and fields are not here: the project creates them through the DI metadata objects.
 CREATE TABLE OADM (CompnyName nvarchar(100), MainCurncy nvarchar(3), SysCurrncy nvarchar(3), DirectRate char(1), PriceDec int, DecSep nvarchar(1), ThousSep nvarchar(1), TreePricOn char(1));
