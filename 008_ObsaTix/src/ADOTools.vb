@@ -1851,7 +1851,7 @@ Public Class ADOTools
             SQLInsert.Append(")")
 
             If pForceMonoThread Then
-                ADOdestination.Execute(SQLInsert.ToString, , 129)
+                ADOdestination.Execute(SQLInsert.ToString, , ADODB.CommandTypeEnum.adCmdText Or ADODB.ExecuteOptionEnum.adExecuteNoRecords)
             Else
                 ' The loop does not wait for this statement. A failure in it never reaches Err_:
                 ' it only sets Background_Execute_Return to Failed and fills LastErrorString, so

@@ -206,7 +206,7 @@ Partial Public Class SBOTools
             Finally
                 If rs1.State <> ADODB.ObjectStateEnum.adStateClosed Then rs1.Close()
                 'retour BD en cours
-                ADOcnSBO.Execute(IIf(SBOcomp.DbServerType <> 9, "USE [" & SBOcomp.CompanyDB & "];" & vbCrLf, "SET SCHEMA """ & SBOcomp.CompanyDB & """"))
+                ADOcnSBO.Execute(IIf(SBOcomp.DbServerType <> BoDataServerTypes.dst_HANADB, "USE [" & SBOcomp.CompanyDB & "];" & vbCrLf, "SET SCHEMA """ & SBOcomp.CompanyDB & """"))
             End Try
         End Sub
 
@@ -347,7 +347,7 @@ Partial Public Class SBOTools
             Finally
                 If rs1.State <> ADODB.ObjectStateEnum.adStateClosed Then rs1.Close()
                 'retour BD en cours
-                ADOcnSBO.Execute(IIf(SBOcomp.DbServerType <> 9, "USE [" & SBOcomp.CompanyDB & "];" & vbCrLf, "SET SCHEMA """ & SBOcomp.CompanyDB & """"))
+                ADOcnSBO.Execute(IIf(SBOcomp.DbServerType <> BoDataServerTypes.dst_HANADB, "USE [" & SBOcomp.CompanyDB & "];" & vbCrLf, "SET SCHEMA """ & SBOcomp.CompanyDB & """"))
             End Try
         End Sub
 

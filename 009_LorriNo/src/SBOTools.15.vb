@@ -329,7 +329,7 @@ Partial Public Class SBOTools
                 'SI LE FILTRE ACTUEL EST VIDE: 
                 '	GetFilter renvoie via BoEventTypes.et_ALL_EVENTS le et_FORM_VIS_RESIZE présent par défaut pour que B1 rafraichisse correctement l'affichage du Form.
                 '   Pour contourner ca on vérifie que ce nombre.
-                If vEvfs Is Nothing OrElse vEvfs.Count = 0 OrElse (vEvfs.Count = 1 AndAlso vEvfs.Item(0).EventType = 0 AndAlso vEvfs.Item(0).Count = 1 AndAlso vEvfs.Item(0).Item(0).StringValue = "ALL_FORMS") Then
+                If vEvfs Is Nothing OrElse vEvfs.Count = 0 OrElse (vEvfs.Count = 1 AndAlso vEvfs.Item(0).EventType = SAPbouiCOM.BoEventTypes.et_ALL_EVENTS AndAlso vEvfs.Item(0).Count = 1 AndAlso vEvfs.Item(0).Item(0).StringValue = "ALL_FORMS") Then
                     ' A set holding only the default all-forms entry is treated as empty. That
                     ' way, adding one filter does not keep every event for every form.
                     vEvfs = New EventFilters 'Réinitialiser le eventfilter pour remove the et_FORM_VISIBLE event that Bo adds automatically
