@@ -75,8 +75,8 @@ Partial Class B1PriceLists
                     If oRec.EoF = False Then
                         ' Binding the recordset to the item's Browser loads each selected row as
                         ' the current item. MoveNext then moves to the next item.
-                        CType(oITem, SAPquadaTec.IItems).Browser.Recordset = oRec
-                        Do While CType(oITem, SAPquadaTec.IItems).Browser.EoF = False
+                        oItem.Browser.Recordset = oRec
+                        Do While oItem.Browser.EoF = False
                             Try
                                 Dim mNow As DateTime = Now
                                 For c As Integer = 0 To Me.SQL_ListCount - 1
@@ -122,15 +122,15 @@ Partial Class B1PriceLists
                                 ' The flag is reset even when the source query returned no row.
                                 ' The flag and the new prices are saved by the same Update, so a
                                 ' failed Update leaves the flag at 'Y'.
-                                CType(oITem, SAPquadaTec.IItems).UserFields.Fields.Item(SQLSpecificLoard).Value = "N"
-                                If CType(oITem,SAPquadaTec.IItems).Update <> 0 Then
-                                    addlogs("Mise à jour SQL : La mise à jour de l'article " & CType(oITem,SAPquadaTec.IItems).ItemCode & " à échouée : " & oComp.GetLastErrorDescription & " (oItem.Update())", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Warnings, pInfos, pMyApp)
+                                oItem.UserFields.Fields.Item(SQLSpecificLoard).Value = "N"
+                                If oItem.Update <> 0 Then
+                                    addlogs("Mise à jour SQL : La mise à jour de l'article " & oItem.ItemCode & " à échouée : " & oComp.GetLastErrorDescription & " (oItem.Update())", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Warnings, pInfos, pMyApp)
                                     ErrCount += 1
                                 Else
-                                    addlogs("Mise à jour SQL : La mise à jour de l'article " & CType(oITem,SAPquadaTec.IItems).ItemCode & " effectuée ", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Minimal, pInfos, pMyApp)
+                                    addlogs("Mise à jour SQL : La mise à jour de l'article " & oItem.ItemCode & " effectuée ", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Minimal, pInfos, pMyApp)
                                 End If
                             Catch ex As Exception
-                                addlogs("Mise à jour SQL : La mise à jour de l'article " & CType(oITem,SAPquadaTec.IItems).ItemCode & " à échouée : " & ex.Message & ex.StackTrace, IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Warnings, pInfos, pMyApp)
+                                addlogs("Mise à jour SQL : La mise à jour de l'article " & oItem.ItemCode & " à échouée : " & ex.Message & ex.StackTrace, IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Warnings, pInfos, pMyApp)
                                 ErrCount += 1
                             End Try
 
@@ -138,7 +138,7 @@ Partial Class B1PriceLists
                             ' it within range. doEvents runs only when a progress bar was given.
                             If pProgressBar IsNot Nothing AndAlso pProgressBar.Maximum > pProgressBar.Value Then pProgressBar.value += 1 : If pMyApp IsNot Nothing Then pMyApp.doEvents()
                             GC.collect()
-                            CType(oITem, SAPquadaTec.IItems).Browser.MoveNext()
+                            oItem.Browser.MoveNext()
 
 
                         Loop
@@ -198,8 +198,8 @@ Partial Class B1PriceLists
                         Dim cCH As New clsChrono(True, False)
 
                         If oRec.EoF = False Then
-                            CType(oITem2, SAPquadaTec.IItems).Browser.Recordset = oRec
-                            Do While CType(oITem2, SAPquadaTec.IItems).Browser.EoF = False
+                            oItem2.Browser.Recordset = oRec
+                            Do While oItem2.Browser.EoF = False
                                 Dim mNow As DateTime = Now
                                 addlogs("Mise à jour depuis ZU : Mise à jour de l'article " & oItem2.ItemCode, IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Minimal, pInfos, pMyApp)
 
@@ -237,7 +237,7 @@ Partial Class B1PriceLists
 
                                 If pProgressBar IsNot Nothing AndAlso pProgressBar.Maximum > pProgressBar.Value Then pProgressBar.value += 1 : If pMyApp IsNot Nothing Then pMyApp.doEvents()
                                 GC.Collect()
-                                CType(oITem2, SAPquadaTec.IItems).Browser.MoveNext()
+                                oItem2.Browser.MoveNext()
                             Loop
                             addlogs("Mise à jour de la liste de prix " & Me(ListN) & " effectué a partir de la ZU " & Me.ZU_Src(ListN) & " sur " & Me.dbname & ".", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Traces, pInfos, pMyApp)
                         Else

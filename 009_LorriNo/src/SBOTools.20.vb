@@ -60,12 +60,12 @@ Partial Public Class SBOTools
                         ' An empty result gives "". Otherwise only the first column of the
                         ' first row is returned.
                         If RunQuery_Tb.EoF Then Return ""
-                        Return RunQuery_Tb.Fields.Item(CInt(0)).Value
+                        Return RunQuery_Tb.Fields.Item(0).Value
                     Else
                         RunQuery_ADOTb.Open(pReqSql, RunQuery_ADOcnSBO)
                         If RunQuery_ADOTb.EOF Then Return ""
-                        If IsDBNull(RunQuery_ADOTb.Fields(CInt(0)).Value) Then Return ""
-                        Return RunQuery_ADOTb.Fields(CInt(0)).Value
+                        If IsDBNull(RunQuery_ADOTb.Fields(0).Value) Then Return ""
+                        Return RunQuery_ADOTb.Fields(0).Value
                     End If
                 End Function
 
@@ -254,7 +254,7 @@ Partial Public Class SBOTools
                     rsZU.DoQuery("SELECT T2.""FldValue"" ,T2.""Descr"" FROM CUFD T1 LEFT JOIN UFD1 T2 ON T1.""TableID""=T2.""TableID"" AND T1.""FieldID""=T2.""FieldID"" WHERE T1.""TableID""='" & StrClean(pTableID, False) & "' AND T1.""AliasID""='" & StrClean(pZUName, False) & "'")
                     GetValidValues = New Hashtable
                     While Not rsZU.EoF
-                        GetValidValues.Add(rsZU.Fields.Item(CInt(0)).Value, rsZU.Fields.Item(CInt(1)).Value)
+                        GetValidValues.Add(rsZU.Fields.Item(0).Value, rsZU.Fields.Item(1).Value)
                         rsZU.MoveNext()
                     End While
                 End Using

@@ -413,7 +413,7 @@ Partial Public Class SBOTools
                 Return
             End If
             ' pRowUID is passed to Cells.Item as it is.
-            CType(CType(CType(SBOforms.Item(pFormUID).Items.Item(pItemUID).Specific, SAPbouiCOM.Matrix).Columns.Item(pColUID).Cells.Item(pRowUID), SAPbouiCOM.Cell).Specific, SAPbouiCOM.EditText).Value = pStr
+            CType(CType(SBOforms.Item(pFormUID).Items.Item(pItemUID).Specific, SAPbouiCOM.Matrix).Columns.Item(pColUID).Cells.Item(pRowUID).Specific, SAPbouiCOM.EditText).Value = pStr
         Catch ex As Exception
             StatusBarSetText(ex.Message,
             SAPbouiCOM.BoMessageTime.bmt_Short, SAPbouiCOM.BoStatusBarMessageType.smt_Error)

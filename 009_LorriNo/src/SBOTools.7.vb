@@ -195,14 +195,14 @@ Partial Public Class SBOTools
             If exclusions Is Nothing OrElse Not exclusions.Contains("BPBankAccounts") Then
                 'debut du bloc
 
-                For i As Integer = 1 To CType(pBP1.BPBankAccounts, SAPquadaTec.IBPBankAccounts).Count
+                For i As Integer = 1 To pBP1.BPBankAccounts.Count
                     UpdateSboObjectFromAnother(pBP1.BPBankAccounts, pBP2.BPBankAccounts, "BPBankAccounts", exclusions, ofileLog, True, linkedObjectListSource, linkedObjectListDest)
-                    pBP2.DefaultBankCode = CType(pBP2.BPBankAccounts, SAPquadaTec.IBPBankAccounts).BankCode
+                    pBP2.DefaultBankCode = pBP2.BPBankAccounts.BankCode
                     ' The bank line is tied to the target's CardCode, not the source's.
-                    CType(pBP2.BPBankAccounts, SAPquadaTec.IBPBankAccounts).BPCode = pBP2.CardCode
-                    pBP2.DefaultBranch = CType(pBP2.BPBankAccounts, SAPquadaTec.IBPBankAccounts).Branch
-                    pBP2.BankCountry = CType(pBP2.BPBankAccounts, SAPquadaTec.IBPBankAccounts).Country
-                    pBP2.DefaultAccount = CType(pBP2.BPBankAccounts, SAPquadaTec.IBPBankAccounts).AccountNo
+                    pBP2.BPBankAccounts.BPCode = pBP2.CardCode
+                    pBP2.DefaultBranch = pBP2.BPBankAccounts.Branch
+                    pBP2.BankCountry = pBP2.BPBankAccounts.Country
+                    pBP2.DefaultAccount = pBP2.BPBankAccounts.AccountNo
 
                     'fin du bloc
 

@@ -17,7 +17,7 @@ Public Class frmEcotaxePromptManagement
         ' Items are enum names, so the selected text parses back to its value.
         Dim sel As String = CStr(cb_EcotaxeManagement.SelectedItem)
         If sel Is Nothing OrElse Not [Enum].IsDefined(GetType(clsEcotaxe.en_EcotaxeManagement), sel) Then Exit Sub
-        _ReturnValue = CType(CInt([Enum].Parse(GetType(clsEcotaxe.en_EcotaxeManagement), sel)), clsEcotaxe.en_EcotaxeManagement)
+        _ReturnValue = CType([Enum].Parse(GetType(clsEcotaxe.en_EcotaxeManagement), sel), clsEcotaxe.en_EcotaxeManagement)
         Me.Close()
     End Sub
 
