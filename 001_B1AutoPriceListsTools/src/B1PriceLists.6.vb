@@ -222,8 +222,7 @@ Partial Public Class B1PriceLists
             ' Currency, and only the first row is used.
             Dim rs As ADODB.Recordset = B1AutoPriceLists_Tools.ExecuteRead(Query, DBName)
             If Not rs.EOF Then
-                Dim PriceList As String = rs.Fields("Price").Value.ToString & "-" & rs.Fields("Currency").Value.ToString
-                Return PriceList
+                Return rs.Fields("Price").Value.ToString & "-" & rs.Fields("Currency").Value.ToString
             End If
             Return "-1"
         End If

@@ -134,8 +134,7 @@ Public Class ADONETTools
 		' Always passes MSSQL2012, so an ODBC connection made here uses Native Client 11.0 unless
 		' the server string matches the HANA pattern.
 		Dim lCnxStr As String = GetConnectionStringFromParameters(pCnxType, pServer, pLogin, pPassword, pAuthWin, pDB, en_DataServerTypes.MSSQL2012)
-		Dim lCnx As System.Data.IDBConnection = CreateADONETCnx(pCnxType, lCnxStr)
-		Return lCnx
+		Return CreateADONETCnx(pCnxType, lCnxStr)
 	End Function
 
 	''' <summary>
@@ -316,8 +315,7 @@ Public Class ADONETTools
 		Dim lCmd As New System.Data.Odbc.OdbcCommand(pReqSql, pCnx)
 		' KeyInfo makes the schema table include key column information.
 		Dim RDR As System.Data.Odbc.OdbcDataReader = lCmd.ExecuteReader(CommandBehavior.KeyInfo)
-		Dim lDTSchema As System.Data.DataTable = RDR.GetSchemaTable()
-		Return lDTSchema
+		Return RDR.GetSchemaTable()
 	End Function
 
 	Public Shared Function QueryToDataTable(ByVal pReqSql As String, ByVal pCnx As OleDb.OleDbConnection, Optional pTableName As String = "", Optional pFillSchema As Boolean = False) As DataTable

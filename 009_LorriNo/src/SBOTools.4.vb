@@ -368,9 +368,7 @@ Partial Public Class SBOTools
     End Function
 
     Public Shared Function TStr2Time(pStr As String) As Date
-        Dim dDate As Date
-        dDate = CDate(pStr)
-        Return dDate
+        Return CDate(pStr)
     End Function
 
     Public Shared Function Int2StrTime(pTime As Integer) As String
