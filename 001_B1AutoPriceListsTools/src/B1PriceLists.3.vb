@@ -195,7 +195,6 @@ Partial Class B1PriceLists
                         Dim Treat As Integer = 0
 
                         Dim Gtime As Double = 0
-                        Dim cCH As New clsChrono(True, False)
 
                         If oRec.EoF = False Then
                             oItem2.Browser.Recordset = oRec
