@@ -17,10 +17,10 @@ Partial Class B1PriceLists
             Dim oComp As SAPquadaTec.Company = B1AutoPriceLists_Tools.GetConnection(Me.DBName, Nothing)
             SBOTools.SBOcomp = oComp
 
-            Using oBJ1 As New SBOTools.DI.BusinessObjectManager(Nothing)
-                Dim oRec As SAPquadaTec.Recordset = oBJ1.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
+            Using oManager As New SBOTools.DI.BusinessObjectManager(Nothing)
+                Dim oRec As SAPquadaTec.Recordset = oManager.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
 
-                Dim oSBOB As SAPquadaTec.SBObob = oBJ1.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)
+                Dim oSBOB As SAPquadaTec.SBObob = oManager.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)
 
                 Dim PriceListIDs As new Hashtable
                 oRec.DoQuery("Select ""ListName"",  ""ListNum"" from OPLN ")
@@ -55,13 +55,13 @@ Partial Class B1PriceLists
                     ' When SQL_LoadItemSpecificZUMode is False, the fixed field
                     ' U_IXVINOR_B1APL_TOUPD marks the items to update. Only items with 'Y' in that
                     ' field are selected.
-                    Dim SQLSpecificLoard as string = IIf(Me.SQL_LoadItemSpecificZUMode, Me.SQL_LoadItemSpecificZU, "U_IXVINOR_B1APL_TOUPD")
+                    Dim ItemSelectionField as string = IIf(Me.SQL_LoadItemSpecificZUMode, Me.SQL_LoadItemSpecificZU, "U_IXVINOR_B1APL_TOUPD")
 
                     ' SQL_LoadItemComplement is appended as an extra AND condition, but only when
                     ' it is not blank.
-                    oRec.DoQuery("Select ""ItemCode"" from OITM where """ & SQLSpecificLoard & """='Y'" + IIf(Me.SQL_LoadItemComplement.Trim<>"", " and " & Me.SQL_LoadItemComplement, ""))
+                    oRec.DoQuery("Select ""ItemCode"" from OITM where """ & ItemSelectionField & """='Y'" + IIf(Me.SQL_LoadItemComplement.Trim<>"", " and " & Me.SQL_LoadItemComplement, ""))
 
-                    Dim oItem As SAPquadaTec.Items = oBJ1.GetBusinessObject(SAPquadaTec.BoObjectTypes.oItems)
+                    Dim oItem As SAPquadaTec.Items = oManager.GetBusinessObject(SAPquadaTec.BoObjectTypes.oItems)
 
                     If pProgressBar IsNot Nothing Then
                         ' The bar range is the number of selected items, and it is reset again for
@@ -122,7 +122,7 @@ Partial Class B1PriceLists
                                 ' The flag is reset even when the source query returned no row.
                                 ' The flag and the new prices are saved by the same Update, so a
                                 ' failed Update leaves the flag at 'Y'.
-                                oItem.UserFields.Fields.Item(SQLSpecificLoard).Value = "N"
+                                oItem.UserFields.Fields.Item(ItemSelectionField).Value = "N"
                                 If oItem.Update <> 0 Then
                                     addlogs("Mise à jour SQL : La mise à jour de l'article " & oItem.ItemCode & " à échouée : " & oComp.GetLastErrorDescription & " (oItem.Update())", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Warnings, pInfos, pMyApp)
                                     ErrCount += 1
@@ -170,7 +170,7 @@ Partial Class B1PriceLists
                         End If
                         Dim ListNum As Integer = CType(oRec.Fields.Item(0).Value, Integer)
 
-                        Dim oItem2 As SAPquadaTec.Items = oBJ1.GetBusinessObject(SAPquadaTec.BoObjectTypes.oItems)
+                        Dim oItem2 As SAPquadaTec.Items = oManager.GetBusinessObject(SAPquadaTec.BoObjectTypes.oItems)
                         addlogs("Mise à jour depuis ZU : Selection des articles à mettre à jour", IXVINOR_GeneralServiceSettings.clsGeneralSetting.Logger.En_LogDetail.Minimal, pInfos, pMyApp)
                         Dim lPrecalcul As String
                         ' Selects only items whose price in this list differs from the user field,
