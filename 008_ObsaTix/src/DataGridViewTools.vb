@@ -181,16 +181,16 @@ Public Class DataGridViewTools
                 If Not (CallEventEventDefaultValueNeeded Is Nothing) Then
                     CallEventEventDefaultValueNeeded(pDataGridView.Rows(vRowInserted))
                 End If
-                Dim i2 As Integer = 0
+                Dim vIdxField As Integer = 0
                 For Each oCell As DataGridViewCell In pDataGridView.Rows(vRowInserted).Cells
                     ' Fields map to visible cells in column collection order. Hidden cells are
                     ' skipped and keep their defaults.
-                    If i2 < rowsplits.Length AndAlso oCell.Visible Then
+                    If vIdxField < rowsplits.Length AndAlso oCell.Visible Then
                         If oCell.OwningColumn.CellType Is GetType(DataGridViewComboBoxCell) Then
                             Dim oCB As DataGridViewComboBoxCell = oCell
                             Dim vNbItems As Integer = oCB.Items.Count
                             Dim vIdxItem As Integer = 0
-                            Dim vToFind As String = rowsplits(i2)
+                            Dim vToFind As String = rowsplits(vIdxField)
                             ' For data-bound items the text may match any of the first four item
                             ' columns. The cell value is always taken from column 0.
                             If vNbItems > 0 AndAlso oCB.Items(0).GetType Is GetType(DataRowView) Then
@@ -211,9 +211,9 @@ Public Class DataGridViewTools
                                 End If
                             End If
                         Else
-                            oCell.Value = rowsplits(i2)
+                            oCell.Value = rowsplits(vIdxField)
                         End If
-                        i2 += 1
+                        vIdxField += 1
                     End If
                 Next
                 If Not (CallEventModifiedRow Is Nothing) Then
