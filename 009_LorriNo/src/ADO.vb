@@ -156,9 +156,9 @@ Partial Public Class SBOTools
                                                 'lecture de la fomatedsearch
                                                 rs1.Open("SELECT " & xFieldPK & ",""" & sImport & """  from """ & xTableName & """  WHERE  NULLIF (CAST(""" & sImport & """ as NVARCHAR(4000)),'') is not null " + IIf(xFilter = "", "", " AND " & xFilter), ADOcnSBO, ADODB.CursorTypeEnum.adOpenUnspecified)
                                                 Do While Not rs1.EOF
-                                                    Dim t1 As String = rs1.Fields(sImport).Value
-                                                    If ADOTools.ExistsSQLObjectInReqSql(t1, pAncienNom) Then
-                                                        TableOK = ADOTools.ReplaceSQLObjectInReqSql(t1, pAncienNom, pNouveauNom)
+                                                    Dim sFieldText As String = rs1.Fields(sImport).Value
+                                                    If ADOTools.ExistsSQLObjectInReqSql(sFieldText, pAncienNom) Then
+                                                        TableOK = ADOTools.ReplaceSQLObjectInReqSql(sFieldText, pAncienNom, pNouveauNom)
                                                         ' ChampComp labels the row in the script, for
                                                         ' example "Code = 5 / LineId = 1". Condit matches
                                                         ' the same row with the same casts used in the
@@ -175,7 +175,7 @@ Partial Public Class SBOTools
                                                             Condit += "Cast(""" & sSqlPK(x).Trim & """ as nvarchar(200)) = '" + ObsaTix.Objets.StrClean(rs1.Fields(ChampPKx).Value.ToString, False) & "'"
                                                         Next
                                                         If pFichierSauvegardeObjetsAutres <> "" Then
-                                                            Call Objets.FileWrite(pFichierSauvegardeObjetsAutres, "--" & ChampComp & vbCrLf & t1 & vbCrLf, True)
+                                                            Call Objets.FileWrite(pFichierSauvegardeObjetsAutres, "--" & ChampComp & vbCrLf & sFieldText & vbCrLf, True)
                                                         End If
                                                         ' The replaced text is put in quotes after StrClean.
                                                         ' The UPDATE is written to the destination script
@@ -311,9 +311,9 @@ Partial Public Class SBOTools
                                                 'lecture de la fomatedsearch
                                                 rs1.Open("SELECT " & xFieldPK & ",""" & sImport & """  from """ & xTableName & """ WHERE  NULLIF (CAST(""" & sImport & """ as NVARCHAR(4000)),'') is not null " + IIf(xFilter = "", "", " AND " & xFilter), ADOcnSBO, ADODB.CursorTypeEnum.adOpenUnspecified)
                                                 Do While Not rs1.EOF
-                                                    Dim t1 As String = rs1.Fields(sImport).Value
+                                                    Dim sFieldText As String = rs1.Fields(sImport).Value
                                                     For i = 0 To pSQLObjects.Length - 1
-                                                        If ADOTools.ExistsSQLObjectInReqSql(t1, pSQLObjects(i)) Then
+                                                        If ADOTools.ExistsSQLObjectInReqSql(sFieldText, pSQLObjects(i)) Then
                                                             Dim ChampComp As String = "", Condit As Object = " WHERE "
                                                             For x As Integer = 0 To sSqlPK.Length - 1
                                                                 If x > 0 Then
@@ -325,7 +325,7 @@ Partial Public Class SBOTools
                                                                 Condit += "Cast(""" & sSqlPK(x).Trim & """ as nvarchar(200)) = '" + ObsaTix.Objets.StrClean(rs1.Fields(ChampPKx).Value.ToString, False) & "'"
                                                             Next
                                                             If pFichierSauvegarde <> "" Then
-                                                                Call Objets.FileWrite(pFichierSauvegarde, "--" & ChampComp & vbCrLf & t1 & vbCrLf, True)
+                                                                Call Objets.FileWrite(pFichierSauvegarde, "--" & ChampComp & vbCrLf & sFieldText & vbCrLf, True)
                                                             End If
                                                             ' The loop stops at the first matching object, so
                                                             ' each field row is exported once.

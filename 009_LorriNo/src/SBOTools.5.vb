@@ -393,16 +393,16 @@ Partial Public Class SBOTools
     ''' </summary>
     ''' <param name="pformUID"></param>
     Public Sub ReLoadForm(ByVal pformUID As String, Optional ByVal ItemKey As String = "8")
-        Dim ob1 As String
+        Dim sKeyValue As String
 
         ' The form is reloaded only in OK or view mode. In any other mode it is left unchanged.
         If SBOforms.Item(pformUID).Mode = SAPbouiCOM.BoFormMode.fm_OK_MODE Or SBOforms.Item(pformUID).Mode = SAPbouiCOM.BoFormMode.fm_VIEW_MODE Then
             ' The key value is read before switching to find mode. It is then written back and
             ' item "1" is clicked, so the same record is searched for again.
-            ob1 = SBOforms.Item(pformUID).Items.Item(ItemKey).Specific.String
+            sKeyValue = SBOforms.Item(pformUID).Items.Item(ItemKey).Specific.String
             SBOforms.Item(pformUID).Select()
             SBOforms.Item(pformUID).Mode = SAPbouiCOM.BoFormMode.fm_FIND_MODE
-            SBOforms.Item(pformUID).Items.Item(ItemKey).Specific.String = ob1
+            SBOforms.Item(pformUID).Items.Item(ItemKey).Specific.String = sKeyValue
             SBOforms.Item(pformUID).Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
         End If
 

@@ -73,11 +73,11 @@ Partial Public Class SBOTools
                         ' The name is recorded before copying, so the final parent copy skips this
                         ' property even if the copy below throws.
                         FieldsToUpdate.Add(subObject.Name)
-                        Dim obA As Object = sboObjectRef.GetInterface("I" & entity).GetProperty(subObject.Name).GetValue(pBP1, Nothing)
-                        Dim obB As Object = sboObjectRef.GetInterface("I" & entity).GetProperty(subObject.Name).GetValue(pBP2, Nothing)
+                        Dim oSubObject1 As Object = sboObjectRef.GetInterface("I" & entity).GetProperty(subObject.Name).GetValue(pBP1, Nothing)
+                        Dim oSubObject2 As Object = sboObjectRef.GetInterface("I" & entity).GetProperty(subObject.Name).GetValue(pBP2, Nothing)
                         ' Strips the "SAPquadaTec." prefix, for example
                         ' "SAPquadaTec.ContactEmployees" becomes "ContactEmployees".
-                        UpdateSboObjectFromAnother(obA, obB, subObject.PropertyType.ToString.Substring("SAPquadaTec.".Length), exclusions, ofileLog, False, linkedObjectListSource, linkedObjectListDest)
+                        UpdateSboObjectFromAnother(oSubObject1, oSubObject2, subObject.PropertyType.ToString.Substring("SAPquadaTec.".Length), exclusions, ofileLog, False, linkedObjectListSource, linkedObjectListDest)
 
                         Select Case subObject.Name
 

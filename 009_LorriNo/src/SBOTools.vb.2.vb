@@ -37,20 +37,20 @@ Partial Public Class SBOTools
                 End Select
             End If
 
-            Dim tmp As Boolean = False
+            Dim bChanged As Boolean = False
 
             ' Any other mode installs nothing and returns False.
             Select Case modeInstal
                 Case clsEcotaxe.en_EcotaxeManagement.Ecotaxe_UDO
-                    tmp = tmp Or clsEcotaxe.CheckInstall(pForceInstall, False)
+                    bChanged = bChanged Or clsEcotaxe.CheckInstall(pForceInstall, False)
 
                 Case clsEcotaxe.en_EcotaxeManagement.DEEE_SORECOP_UDT
-                    tmp = tmp Or ParamsStdO1.CheckInstallDEEE()
-                    tmp = tmp Or ParamsStdO1.CheckInstallSORECOP()
+                    bChanged = bChanged Or ParamsStdO1.CheckInstallDEEE()
+                    bChanged = bChanged Or ParamsStdO1.CheckInstallSORECOP()
 
             End Select
 
-            Return tmp
+            Return bChanged
         End Function
 
         ''' <summary>
@@ -58,13 +58,13 @@ Partial Public Class SBOTools
         ''' </summary>
         ''' <returns></returns>
         Public Shared Function CheckInstallDEEE() As Boolean
-            Dim tmp As Boolean = False
+            Dim bChanged As Boolean = False
 
             Try
                 ' The table definition is installed first, because the rate import below writes
                 ' into it.
-                tmp = CheckInstall(My.Application.Info.DirectoryPath & "\ParamsStdO1_DEEE.o1umd", True, False, False, False, Nothing, Nothing)
-                tmp = tmp Or DI.UserFields.AddValidValue("OEXD", "OPT1_TAX", "DEEE", "DEEE")
+                bChanged = CheckInstall(My.Application.Info.DirectoryPath & "\ParamsStdO1_DEEE.o1umd", True, False, False, False, Nothing, Nothing)
+                bChanged = bChanged Or DI.UserFields.AddValidValue("OEXD", "OPT1_TAX", "DEEE", "DEEE")
 
 
                 Dim maxC As Integer = GetSelect("SELECT COUNT(""Code"") FROM ""@OPT1_DEEE""")
@@ -118,14 +118,14 @@ Partial Public Class SBOTools
                     If System.Runtime.InteropServices.Marshal.IsComObject(odt) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
 
 
-                    tmp = True
+                    bChanged = True
                 End If
 
             Catch Ex As Exception
                 Throw New Exception("Erreur lors de l'installation du paramétrage standard Opti-One de la DEEE via le message suivant : " & Ex.Message, Ex)
             End Try
 
-            Return tmp
+            Return bChanged
         End Function
 
 
@@ -161,12 +161,12 @@ Partial Public Class SBOTools
         ''' </summary>
         ''' <returns></returns>
         Public Shared Function CheckInstallSORECOP() As Boolean
-            Dim tmp As Boolean = False
+            Dim bChanged As Boolean = False
 
             Try
                 ' The table definition must exist before the rates are read.
-                tmp = CheckInstall(My.Application.Info.DirectoryPath & "\ParamsStdO1_SORECOP.o1umd", True, False, False, False, Nothing, Nothing)
-                tmp = tmp Or DI.UserFields.AddValidValue("OEXD", "OPT1_TAX", "SORECOP", "SORECOP")
+                bChanged = CheckInstall(My.Application.Info.DirectoryPath & "\ParamsStdO1_SORECOP.o1umd", True, False, False, False, Nothing, Nothing)
+                bChanged = bChanged Or DI.UserFields.AddValidValue("OEXD", "OPT1_TAX", "SORECOP", "SORECOP")
 
 
                 Dim maxC As Integer = GetSelect("SELECT COUNT(""Code"") FROM ""@OPT1_SORECOP""")
@@ -212,14 +212,14 @@ Partial Public Class SBOTools
                     If System.Runtime.InteropServices.Marshal.IsComObject(odt) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(odt)
 
 
-                    tmp = True
+                    bChanged = True
                 End If
 
             Catch Ex As Exception
                 Throw New Exception("Erreur lors de l'installation du paramétrage standard Opti-One de la SORECOP via le message suivant : " & Ex.Message, Ex)
             End Try
 
-            Return tmp
+            Return bChanged
         End Function
 
 

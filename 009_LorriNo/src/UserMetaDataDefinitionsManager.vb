@@ -327,10 +327,10 @@ Partial Public Class SBOTools
 
                 ' Twelve spinner frames at one every 333 ms give a full cycle of about 4
                 ' seconds.
-                Dim xx As String() = {"[|  ]", "[/  ]", "[-  ]", "[\  ]",
+                Dim sSpinnerFrames As String() = {"[|  ]", "[/  ]", "[-  ]", "[\  ]",
                                       "[ | ]", "[ / ]", "[ - ]", "[ \ ]",
                                       "[  |]", "[  /]", "[  -]", "[  \]"}
-                Dim ii As Integer = 0
+                Dim iFrame As Integer = 0
 
                 AddLog("Attente de la notification par SAP de la prise en compte de ces modifications.", 4)
 
@@ -344,10 +344,10 @@ Partial Public Class SBOTools
                 SBOapp.MetadataAutoRefresh = True
 
                 While FormExists("frmTemoin") = True
-                    ii += 1
+                    iFrame += 1
                     ' The index wraps from 11 back to 0, so the first frame shown is index 1.
-                    If ii > xx.Length - 1 Then ii = 0
-                    SBOTools.StatusBarSetText(My.Application.Info.ProductName & " : Initialisation de la base... cliquez sur 'Oui' quand SAP vous demandera la fermeture de toutes les fenêtres... " & xx(ii), SAPbouiCOM.BoMessageTime.bmt_Medium,
+                    If iFrame > sSpinnerFrames.Length - 1 Then iFrame = 0
+                    SBOTools.StatusBarSetText(My.Application.Info.ProductName & " : Initialisation de la base... cliquez sur 'Oui' quand SAP vous demandera la fermeture de toutes les fenêtres... " & sSpinnerFrames(iFrame), SAPbouiCOM.BoMessageTime.bmt_Medium,
                               SAPbouiCOM.BoStatusBarMessageType.smt_Warning)
                     System.Threading.Thread.Sleep(333)
                 End While

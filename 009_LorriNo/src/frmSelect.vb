@@ -50,9 +50,9 @@ Public Class frmSelect
             sboform.Freeze(True)
             If pAdocn IsNot Nothing Then
                 With ZeGrid
-                    Dim Xxx As New SBOTools.UI.DataTable(.DataTable)
+                    Dim oDataTable As New SBOTools.UI.DataTable(.DataTable)
 
-                    Xxx.ExecuteQuery(value, pAdocn)
+                    oDataTable.ExecuteQuery(value, pAdocn)
                 End With
             Else
                 ZeGrid.DataTable.ExecuteQuery(value)
@@ -286,12 +286,12 @@ Public Class frmSelect
 
                             If objfrmSelect._Adocn IsNot Nothing Then
                                 With objfrmSelect.ZeGrid
-                                    Dim Xxx As New SBOTools.UI.DataTable(.DataTable)
+                                    Dim oDataTable As New SBOTools.UI.DataTable(.DataTable)
 
                                     ' The stored query is run again with an ORDER BY on the
                                     ' clicked column UID, which must match the query's column
                                     ' name.
-                                    Xxx.ExecuteQuery(objfrmSelect._SQL_Select & vbCrLf & " ORDER BY """ & objfrmSelect.lastorderby & """" & IIf(objfrmSelect.LastOrderByDesc, " DESC", ""), objfrmSelect._Adocn)
+                                    oDataTable.ExecuteQuery(objfrmSelect._SQL_Select & vbCrLf & " ORDER BY """ & objfrmSelect.lastorderby & """" & IIf(objfrmSelect.LastOrderByDesc, " DESC", ""), objfrmSelect._Adocn)
                                 End With
                             Else
                                 objfrmSelect.ZeGrid.DataTable.ExecuteQuery(objfrmSelect._SQL_Select & vbCrLf & " ORDER BY """ & objfrmSelect.lastorderby & """" & IIf(objfrmSelect.LastOrderByDesc, " DESC", ""))
