@@ -347,7 +347,7 @@ Partial Public Class SBOTools
             End While
 
             '******************************************************************************
-            '** Spécial Line : cf demande du 20/02/2015 et #2128 du 13/04/2015
+            '** Spécial Line
             '******************************************************************************
             w_SpecLineDest = pDocDest.SpecialLines
             w_SpecLineSource = pDocSource.SpecialLines

@@ -187,7 +187,6 @@ Partial Public Class SBOTools
                 With SBOudt
                     DRow("TableName") = .TableName
                     DRow("Descr") = .TableDescription
-                    '#41
                     DRow("ObjectType") = CInt(SBOudt.TableType)
                     ' If reading Archivable throws for any reason, the table is recorded as not
                     ' archivable.
@@ -229,7 +228,6 @@ Partial Public Class SBOTools
                         Case SAPquadaTec.BoFieldTypes.db_Numeric
                             DRow("TypeID") = "N"
                     End Select
-                    '#41
                     'Liste des EditTypes
                     '     Column
                     'No value, any value is acceptable
@@ -249,7 +247,6 @@ Partial Public Class SBOTools
                     'Button used as a hyperlink to launch the Business Partner's web page...
                     'M
                     'Multi-line free text
-                    '#41
                     'P
                     'Price
                     'T
