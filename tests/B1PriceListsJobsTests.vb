@@ -34,7 +34,7 @@ Public Class B1PriceListsJobsTests
     End Function
 
     <Fact>
-    Public Sub A1_RulesInTheRegistryAndInstances()
+    Public Sub RulesInTheRegistryAndInstances()
         Dim rules As New B1PriceLists With {.DBName = "APL_A1", .UpdateZULots = True}
         rules.AddZULots("U_Cout", "SELECT 1 AS prix")
         Try
@@ -57,7 +57,7 @@ Public Class B1PriceListsJobsTests
     End Sub
 
     <Fact>
-    Public Sub A3_PriceListFromUserSqlForFlaggedItems()
+    Public Sub PriceListFromUserSqlForFlaggedItems()
         Societe("APL_A3",
                 "INSERT INTO OITM (ItemCode, LastPurPrc, U_IXVINOR_B1APL_TOUPD) VALUES ('A1', 10, 'Y'), ('A2', 20, 'N'), ('A3', 4, 'Y')",
                 "INSERT INTO ITM1 (ItemCode, PriceList, Price, Currency) VALUES ('A1', 1, 10, 'EUR'), ('A1', 2, 0, 'EUR'), ('A2', 1, 20, 'EUR'), ('A2', 2, 0, 'EUR'), ('A3', 1, 4, 'EUR'), ('A3', 2, 0, 'EUR')")
@@ -75,7 +75,7 @@ Public Class B1PriceListsJobsTests
     End Sub
 
     <Fact>
-    Public Sub A4_LotAndSerialUserFieldsFromUserSql()
+    Public Sub LotAndSerialUserFieldsFromUserSql()
         Societe("APL_A4",
                 "ALTER TABLE OBTN ADD COLUMN U_Cout numeric(19,6)", "ALTER TABLE OSRN ADD COLUMN U_Cout numeric(19,6)",
                 "INSERT INTO OITM (ItemCode, LastPurPrc) VALUES ('L1', 10), ('S1', 20)",
@@ -88,7 +88,7 @@ Public Class B1PriceListsJobsTests
     End Sub
 
     <Fact>
-    Public Sub A5_GrossBuyPriceOfDocumentLinesFromAListThenAQuery()
+    Public Sub GrossBuyPriceOfDocumentLinesFromAListThenAQuery()
         Societe("APL_A5",
                 "INSERT INTO OITM (ItemCode) VALUES ('B1'), ('B2')",
                 "INSERT INTO ITM1 (ItemCode, PriceList, Price, Currency) VALUES ('B1', 1, 10, 'EUR'), ('B2', 1, 20, 'USD')",
@@ -106,7 +106,7 @@ Public Class B1PriceListsJobsTests
     End Sub
 
     <Fact>
-    Public Sub A6_UnitPriceOfOpenSalesAndPurchaseLines()
+    Public Sub UnitPriceOfOpenSalesAndPurchaseLines()
         Societe("APL_A6",
                 "INSERT INTO OITM (ItemCode, LastPurPrc, LastPurCur) VALUES ('U1', 7, 'USD'), ('U2', 8, 'EUR')",
                 "INSERT INTO ITM1 (ItemCode, PriceList, Price, Currency) VALUES ('U1', 2, 12.5, 'EUR'), ('U2', 2, 3, 'EUR')",
@@ -125,7 +125,7 @@ Public Class B1PriceListsJobsTests
     End Sub
 
     <Fact>
-    Public Sub A7_BomParentPriceFromComponentsAndComponentPrices()
+    Public Sub BomParentPriceFromComponentsAndComponentPrices()
         Societe("APL_A7",
                 "INSERT INTO OITM (ItemCode) VALUES ('P1'), ('C1'), ('C2')",
                 "INSERT INTO ITM1 (ItemCode, PriceList, Price, Currency) VALUES ('P1', 2, 0, 'EUR'), ('C1', 1, 10, 'EUR'), ('C2', 1, 5, 'EUR'), ('C1', 2, 11, 'EUR'), ('C2', 2, 6, 'EUR')",
@@ -140,7 +140,7 @@ Public Class B1PriceListsJobsTests
     End Sub
 
     <Fact>
-    Public Sub A7_DisassemblySpreadsTheBomPriceByQuantityOrCoefficient()
+    Public Sub DisassemblySpreadsTheBomPriceByQuantityOrCoefficient()
         Societe("APL_A7D",
                 "INSERT INTO OITM (ItemCode) VALUES ('D1'), ('X1'), ('X2')",
                 "INSERT INTO ITM1 (ItemCode, PriceList, Price, Currency) VALUES ('D1', 2, 100, 'USD')",
@@ -159,7 +159,7 @@ Public Class B1PriceListsJobsTests
     End Sub
 
     <Fact>
-    Public Sub A8_WithoutLicenceEveryDatabaseIsSkippedAndTheErrorIsMailed()
+    Public Sub WithoutLicenceEveryDatabaseIsSkippedAndTheErrorIsMailed()
         Societe("APL_A8", "INSERT INTO OITM (ItemCode, U_IXVINOR_B1APL_TOUPD) VALUES ('A1', 'Y')")
         Dim rules As New B1PriceLists With {.DBName = "APL_A8", .UpdatePricesFromSQL = True, .SQL_LoadItemComplement = ""}
         rules.AddPriceList_FromSQL("Vente", "SELECT 1 AS prix, 'EUR' AS devise")

@@ -12,7 +12,7 @@ Public Class B1PriceListsTests
     End Function
 
     <Fact>
-    Public Sub A1_RulesRoundTripThroughXmlAndTheUserTable()
+    Public Sub RulesRoundTripThroughXmlAndTheUserTable()
         Dim oCompany = NewCompanyWithParamsTable("B1APL_A1")
         Dim rules As New B1PriceLists With {.DBName = "B1APL_A1", .UpdatePricesFromZU = True}
         rules.AddPriceList_FromZU("Prix public", "U_PrixPublic", "EUR")
@@ -33,7 +33,7 @@ Public Class B1PriceListsTests
     End Sub
 
     <Fact>
-    Public Sub A2_PriceListTakesTheItemUserField()
+    Public Sub PriceListTakesTheItemUserField()
         Dim oCompany = NewCompanyWithParamsTable("B1APL_A2")
         LorriNo.SBOTools.SQLExec("INSERT INTO OADM (CompnyName, MainCurncy) VALUES ('Test', 'EUR')")
         LorriNo.SBOTools.SQLExec("INSERT INTO OPLN (ListNum, ListName) VALUES (1, 'Base'), (2, 'Prix public')")
@@ -65,7 +65,7 @@ Public Class B1PriceListsTests
     End Sub
 
     <Fact>
-    Public Sub P3_ConfigurationProgramSavesTheRulesOfTheChosenCompany()
+    Public Sub ConfigurationProgramSavesTheRulesOfTheChosenCompany()
         Dim oCompany = NewDiCompany("B1APL_P3")
         ObsaTix.Objets.GlobalSaveSetting("B1AutoPriceLists", "ConfigGénérale", "Societes", "B1APL_P3")
         Try

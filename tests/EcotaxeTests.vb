@@ -115,7 +115,7 @@ Public Class EcotaxeTests
     End Function
 
     <Fact>
-    Public Sub S18_InstallMovesTheOldDEEEAndSORECOPRulesIntoTheUDO()
+    Public Sub InstallMovesTheOldDEEEAndSORECOPRulesIntoTheUDO()
         Using u As New Utilisateur(Sub(f) Repond(f))
             Dim ex() As Exception = Installe("ECO_S18", u)
             ' 1er lancement : TUs/ZUs, UDO et reprise des règles ; la 2e passe lit la taille de Code dans le catalogue SQL Server

@@ -43,7 +43,7 @@ Public Class LorriNoConnectTests
     End Sub
 
     <Fact>
-    Public Sub S1_AddOnStartsAsTheClientStartsIt()
+    Public Sub AddOnStartsAsTheClientStartsIt()
         NewDiCompany("CNX_S1").Disconnect()
         Environment.SetEnvironmentVariable("SAPBOUICOM_COMPANYDB", "CNX_S1")
         SAPbouiCOM.Application.Current = Nothing
@@ -107,7 +107,7 @@ Public Class LorriNoConnectTests
     End Sub
 
     <Fact>
-    Public Sub S2_CredentialsKeptInTheCompanyTableOpenAdoOnTheCompanyFile()
+    Public Sub CredentialsKeptInTheCompanyTableOpenAdoOnTheCompanyFile()
         ConnectAddOn("CNX_S2")
         SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName) VALUES ('A1', 'Article 1')")
         SBOTools.SQLSaveMode = SBOTools.enSQLSaveMode.Database
@@ -192,7 +192,7 @@ Public Class LorriNoConnectTests
     End Sub
 
     <Fact>
-    Public Sub S3_LogFileStatusBarAndMessageBox()
+    Public Sub LogFileStatusBarAndMessageBox()
         ConnectAddOn("CNX_S3")
         Dim sLog As String = IO.Path.Combine(IO.Path.GetTempPath(), "b1apl-tests", "CNX_S3.log")
         IO.File.Delete(sLog)
@@ -220,7 +220,7 @@ Public Class LorriNoConnectTests
     End Sub
 
     <Fact>
-    Public Sub S4_TransactionCommitsRollsBackAndRefusesNesting()
+    Public Sub TransactionCommitsRollsBackAndRefusesNesting()
         ConnectAddOn("CNX_S4")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         SBOTools.StartTransaction("essai")
@@ -258,7 +258,7 @@ Public Class LorriNoConnectTests
     End Sub
 
     <Fact>
-    Public Sub S8_RecordsetToDatatableFieldIndexAndCsv()
+    Public Sub RecordsetToDatatableFieldIndexAndCsv()
         SBOTools.SBOcomp = NewDiCompany("CNX_S8")
         SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName, LastPurDat) VALUES ('A1', 'Article 1', '2024-05-31')")
         SBOTools.SQLExec("INSERT INTO ITM1 (ItemCode, PriceList, Price) VALUES ('A1', 1, 12.5)")

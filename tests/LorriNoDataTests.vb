@@ -43,7 +43,7 @@ Public Class LorriNoDataTests
     End Function
 
     <Fact>
-    Public Sub S9_ConversionsAndMasterDataLookups()
+    Public Sub ConversionsAndMasterDataLookups()
         Dim oComp As Company = ConnectAddOn("DAT_S9")
         Sql("INSERT INTO OADM (DecSep, ThousSep) VALUES (',', '.')",
             "INSERT INTO OUSR VALUES (1, '" & oComp.UserName & "', 'Y')",
@@ -86,7 +86,7 @@ Public Class LorriNoDataTests
     End Sub
 
     <Fact>
-    Public Sub S10_WinFormsListsFromTheCompany()
+    Public Sub WinFormsListsFromTheCompany()
         ConnectAddOn("DAT_S10")
         Sql("INSERT INTO OWHS VALUES ('01', 'Principal'), ('02', 'Annexe')", "INSERT INTO OPLN VALUES (1, 'Base'), (2, 'Public')",
             "INSERT INTO CUFD (TableID, FieldID, AliasID, Descr) VALUES ('OITM', 0, 'Coul', 'Couleur'), ('OCRD', 0, 'Zone', 'Zone')")
@@ -109,7 +109,7 @@ Public Class LorriNoDataTests
     End Sub
 
     <Fact>
-    Public Sub S11_PermissionsOfTheUserAndOnUserTables()
+    Public Sub PermissionsOfTheUserAndOnUserTables()
         Dim oComp As Company = ConnectAddOn("DAT_S11")
         Sql("INSERT INTO OUSR VALUES (1, '" & oComp.UserName & "', 'N')")
         Assert.Equal(0, SBOTools.CheckAuth("DAT_P", "Droits DAT", BoUPTOptions.bou_FullReadNone, Nothing, "DAT_F"))
@@ -135,7 +135,7 @@ Public Class LorriNoDataTests
     End Sub
 
     <Fact>
-    Public Sub S15_ComboAndGridColumnValidValues()
+    Public Sub ComboAndGridColumnValidValues()
         ConnectAddOn("DAT_S15C")
         Sql("INSERT INTO CUFD (TableID, FieldID, AliasID, Descr) VALUES ('OITM', 0, 'Coul', 'Couleur')",
             "INSERT INTO UFD1 VALUES ('OITM', 0, 0, 'R', 'Rouge'), ('OITM', 0, 1, 'V', 'Vert')",
@@ -171,7 +171,7 @@ Public Class LorriNoDataTests
     End Sub
 
     <Fact>
-    Public Sub S15_GridHelpersAndUIDataTable()
+    Public Sub GridHelpersAndUIDataTable()
         ConnectAddOn("DAT_S15G")
         Sql("INSERT INTO ITM1 VALUES ('A1', 1, 2.5, 'EUR'), ('A2', 1, 4, NULL)")
         Dim oForm As SAPbouiCOM.Form = NewForm("DAT_S15G")
@@ -269,7 +269,7 @@ Public Class LorriNoDataTests
     End Sub
 
     <Fact>
-    Public Sub S17_AddressDescriptionFollowsTheCountryFormat()
+    Public Sub AddressDescriptionFollowsTheCountryFormat()
         ConnectAddOn("DAT_S17A")
         Sql("INSERT INTO OCRY VALUES ('FR', 'France', 1)", "INSERT INTO OADF VALUES (1, '$T $1$N$2$N$3 $4[U]$N$7$N$6[D]')",
             "INSERT INTO CRD1 (CardCode, Address, AdresType, Street, StreetNo, Block, ZipCode, City, County, Country, Building) " &
@@ -288,7 +288,7 @@ Public Class LorriNoDataTests
     End Sub
 
     <Fact>
-    Public Sub S17_DIMapShippedNextToTheProgram()
+    Public Sub DIMapShippedNextToTheProgram()
         SBOTools.DI.DIMAP = Nothing
         Assert.True(File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DIMAP.o1dimap")))
         Assert.Equal("OITM", SBOTools.DI.GetTableName("Items"))
@@ -302,7 +302,7 @@ Public Class LorriNoDataTests
     End Sub
 
     <Fact>
-    Public Sub S17_ObjectTypeNamesAndKeys()
+    Public Sub ObjectTypeNamesAndKeys()
         ConnectAddOn("DAT_S17O")
         Sql("INSERT INTO OQUT (DocEntry, DocNum) VALUES (5, 1005)")
         Dim ht As Hashtable = SBOTools.GetObjectTypeList()

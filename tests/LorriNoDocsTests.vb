@@ -54,7 +54,7 @@ Public Class LorriNoDocsTests
     End Function
 
     <Fact>
-    Public Sub S16_1_UpdateSboObjectFromAnotherCopiesAnItemAndCompareFindsNoDifference()
+    Public Sub UpdateSboObjectFromAnotherCopiesAnItemAndCompareFindsNoDifference()
         Dim oComp As Company = Societe("DOC_COPIE")
         ChampUtilisateur("OITM", "Couleur", BoFieldTypes.db_Alpha)
         Dim oA As Items = oComp.GetBusinessObject(BoObjectTypes.oItems)
@@ -79,7 +79,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_2_CopyBusinessPartnerAndServiceContractThroughXML()
+    Public Sub CopyBusinessPartnerAndServiceContractThroughXML()
         Dim oComp As Company = Societe("DOC_XML")
         Dim oBP As BusinessPartners = oComp.GetBusinessObject(BoObjectTypes.oBusinessPartners)
         oBP.GetByKey("C1")
@@ -112,7 +112,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_3_UnLinkThenReLinkAnEquipmentCardRestoresItsContract()
+    Public Sub UnLinkThenReLinkAnEquipmentCardRestoresItsContract()
         Dim oComp As Company = Societe("DOC_CONTRAT")
         Dim oCt As ServiceContracts = Contrat(oComp)
         Dim sId As String = oCt.ContractID.ToString
@@ -135,7 +135,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_4_QuotationSuperUpdateRetargetsAndDuplicateCopiesAQuotation()
+    Public Sub QuotationSuperUpdateRetargetsAndDuplicateCopiesAQuotation()
         Dim oComp As Company = Societe("DOC_DEVIS")
         ChampUtilisateur("OQUT", "Etat", BoFieldTypes.db_Alpha)
         Dim oDevis As Documents = Devis(oComp, "C1")
@@ -165,7 +165,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_5_DocumentsAddAndXMLHelperBuildAddAndUpdateADocument()
+    Public Sub DocumentsAddAndXMLHelperBuildAddAndUpdateADocument()
         Dim oComp As Company = Societe("DOC_DOCS")
         Dim oCmd As Documents = oComp.GetBusinessObject(BoObjectTypes.oOrders)
         oCmd.CardCode = "C1"
@@ -190,7 +190,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_5d_XMLHelperKeepsHeaderTextAndRowWritesAfterMoveAndDelete()
+    Public Sub XMLHelperKeepsHeaderTextAndRowWritesAfterMoveAndDelete()
         Societe("DOC_XMLLIGNES")
         Dim oXml As New XMLHelper.clsDocument(BoObjectTypes.oQuotations)
         Assert.NotNull(oXml.Lines.GlobalBatchNumbers)
@@ -216,7 +216,7 @@ Public Class LorriNoDocsTests
     ' Règles et chemins d'erreur
 
     <Fact>
-    Public Sub S16_1b_CopyAndCompareMapPriceListsThroughTheConcordanceTables()
+    Public Sub CopyAndCompareMapPriceListsThroughTheConcordanceTables()
         Dim oComp As Company = Societe("DOC_CONCORDANCE")
         Dim oA As Items = oComp.GetBusinessObject(BoObjectTypes.oItems)
         oA.GetByKey("A")
@@ -242,7 +242,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_1c_XMLRemoveReadOnlyCleansEveryRowOfEachSection()
+    Public Sub XMLRemoveReadOnlyCleansEveryRowOfEachSection()
         Dim oComp As Company = Societe("DOC_LECTURE")
         Dim oXml As New Xml.XmlDocument
         oXml.LoadXml(Devis(oComp, "C1").GetAsXML())
@@ -257,7 +257,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_1d_UpdateBusinessPartnerSequentialCopiesAddressesAndContacts()
+    Public Sub UpdateBusinessPartnerSequentialCopiesAddressesAndContacts()
         Dim oComp As Company = Societe("DOC_BP")
         Dim oBP1 As BusinessPartners = oComp.GetBusinessObject(BoObjectTypes.oBusinessPartners)
         oBP1.GetByKey("C1")
@@ -284,7 +284,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_1e_SetValueThroughReflectorTakesEnumNamesValidValuesAndUserFields()
+    Public Sub SetValueThroughReflectorTakesEnumNamesValidValuesAndUserFields()
         Dim oComp As Company = Societe("DOC_REFLET")
         ChampUtilisateur("OCRD", "Note", BoFieldTypes.db_Float)
         Dim oBP As BusinessPartners = oComp.GetBusinessObject(BoObjectTypes.oBusinessPartners)
@@ -304,7 +304,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_3b_GetEnumValueForStatutMeasuresTheStatusesAndLeavesNoTransactionOpen()
+    Public Sub GetEnumValueForStatutMeasuresTheStatusesAndLeavesNoTransactionOpen()
         Dim oComp As Company = Societe("DOC_STATUTS")
         ' La table que DI_ServiceContracts.o1umd installe (DI.ServiceContracts.CheckInstall)
         Dim oTable As UserTablesMD = oComp.GetBusinessObject(BoObjectTypes.oUserTables)
@@ -328,7 +328,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_5b_DocumentsUpdateFailureEndsOnlyTheTransactionItOpened()
+    Public Sub DocumentsUpdateFailureEndsOnlyTheTransactionItOpened()
         Dim oComp As Company = Societe("DOC_TRANS")
         Dim oDoc As Documents = oComp.GetBusinessObject(BoObjectTypes.oOrders)
         oDoc.CardCode = "C1" : oDoc.Lines.ItemCode = "A" : oDoc.Lines.Quantity = 1
@@ -343,7 +343,7 @@ Public Class LorriNoDocsTests
     End Sub
 
     <Fact>
-    Public Sub S16_5c_CorrigeDocFromSourceAndLineHelpersReworkALoadedDocument()
+    Public Sub CorrigeDocFromSourceAndLineHelpersReworkALoadedDocument()
         Dim oComp As Company = Societe("DOC_CORRIGE")
         Dim oSrc As Documents = Devis(oComp, "C1")
         Dim oDst As Documents = oComp.GetBusinessObject(BoObjectTypes.oQuotations)

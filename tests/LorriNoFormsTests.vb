@@ -24,7 +24,7 @@ Public Class LorriNoFormsTests
     End Function
 
     <Fact>
-    Public Sub S13_FormValuesFindingGeometryAndXMLForms()
+    Public Sub FormValuesFindingGeometryAndXMLForms()
         ConnectAddOn("FRM_S13")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         Dim sFichier As String = ObsaTix.Objets.AppPath(True) & "FRM_S13.srf"
@@ -129,7 +129,7 @@ Public Class LorriNoFormsTests
     End Class
 
     <Fact>
-    Public Sub S14_AddOnFormGetsItsEventsAndManagesItsUserTable()
+    Public Sub AddOnFormGetsItsEventsAndManagesItsUserTable()
         ConnectAddOn("FRM_S14")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         Dim oMD As SAPquadaTec.UserTablesMD = SBOTools.SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserTables)
@@ -227,7 +227,7 @@ Public Class LorriNoFormsTests
     End Sub
 
     <Fact>
-    Public Sub S19_QuotationOpenElsewhereIsReportedOrBlocked()
+    Public Sub QuotationOpenElsewhereIsReportedOrBlocked()
         ConnectAddOn("FRM_S19")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         Dim iVivant As Integer = Process.GetCurrentProcess().Id
@@ -314,7 +314,7 @@ Public Class LorriNoFormsTests
     End Sub
 
     <Fact>
-    Public Sub S22_DialogsSelectionSearchAndAsynchronousValue()
+    Public Sub DialogsSelectionSearchAndAsynchronousValue()
         ' AskSqlCon : login prérempli, mot de passe saisi, enregistrer ; annuler vide les deux
         Dim oAsk As New AskSqlCon With {.Login = "sa"}
         Assert.Equal(Windows.Forms.DialogResult.OK, Montre(oAsk, Sub(f)
@@ -391,7 +391,7 @@ Public Class LorriNoFormsTests
     End Sub
 
     <Fact>
-    Public Sub S22_SearchDialogSelectsTheNextMatchingRowAndRemembersItsChoice()
+    Public Sub SearchDialogSelectsTheNextMatchingRowAndRemembersItsChoice()
         ConnectAddOn("FRM_S22R")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName, ManBtchNum) VALUES ('A1', 'Vis', 'Y'), ('B2', 'Raccord droit', 'N'), ('C3', 'Raccord coude', 'Y')")

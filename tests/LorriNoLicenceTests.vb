@@ -149,7 +149,7 @@ Public Class LorriNoLicenceTests
     ' ---------------------------------------------------------------- S20 licence
 
     <Fact>
-    Public Sub S20_CheckInstallThenUnsignedLicencesStoredInDbOrRegistryAreCorrupted()
+    Public Sub CheckInstallThenUnsignedLicencesStoredInDbOrRegistryAreCorrupted()
         Dim oComp As SAPquadaTec.Company = ConnectAddOn("LIC_S20")
         App("LIC-S20-Soft")
         Dim modif As Boolean = False
@@ -184,7 +184,7 @@ Public Class LorriNoLicenceTests
     End Sub
 
     <Fact>
-    Public Sub S20_B1FormImportsAFileOrATextOnlyWhenSigned()
+    Public Sub B1FormImportsAFileOrATextOnlyWhenSigned()
         ConnectAddOn("LIC_S20F")
         Environment.SetEnvironmentVariable("SAPBOUICOM_INSTALLATIONID", "0020000777")
         App("LIC_S20F_Soft")
@@ -226,7 +226,7 @@ Public Class LorriNoLicenceTests
     End Sub
 
     <Fact>
-    Public Sub S20_LicenceServerFromTheSettingRefusesTheNumberAndTheRequests()
+    Public Sub LicenceServerFromTheSettingRefusesTheNumberAndTheRequests()
         ConnectAddOn("LIC_S20H")
         Environment.SetEnvironmentVariable("SAPBOUICOM_INSTALLATIONID", "0020000888")
         Dim nom As String = App("LIC_S20H_Soft")
@@ -262,7 +262,7 @@ Public Class LorriNoLicenceTests
     End Sub
 
     <Fact>
-    Public Sub S20_WindowsLicenceFormShowsTheStatusOfTheLastCheck()
+    Public Sub WindowsLicenceFormShowsTheStatusOfTheLastCheck()
         SBOTools.SBOcomp = Nothing
         Dim nom As String = App("LIC_S20W_Soft")
         ' Sans société, le stockage en base est vide
@@ -317,7 +317,7 @@ Public Class LorriNoLicenceTests
     End Sub
 
     <Fact>
-    Public Sub S21_LanceAddonInstallsOnFirstRunThenRefreshesAndStarts()
+    Public Sub LanceAddonInstallsOnFirstRunThenRefreshesAndStarts()
         Const A As String = "LIC_S21L"
         Dim appli As String = Dossier("LIC_S21L_appli"), serveur As String = Dossier("LIC_S21L_serveur")
         Dim temp As String = Path.Combine(Path.GetTempPath(), A)
@@ -373,7 +373,7 @@ Public Class LorriNoLicenceTests
     End Sub
 
     <Fact>
-    Public Sub S21_VersionedFilesGoToTheSharedFolderOnlyForManagerOrForcedThenBackLocally()
+    Public Sub VersionedFilesGoToTheSharedFolderOnlyForManagerOrForcedThenBackLocally()
         Dim base As String = Dossier("LIC_S21V")
         Dim partage As String = Path.Combine(base, "partage"), local As String = Path.Combine(base, "local"), src As String = Path.Combine(base, "src")
         Directory.CreateDirectory(Path.Combine(partage, "sous")) : Directory.CreateDirectory(local) : Directory.CreateDirectory(src)
@@ -427,7 +427,7 @@ Public Class LorriNoLicenceTests
     End Sub
 
     <Fact>
-    Public Sub S21_LoadExtensionStartsTheExtensionInItsOwnDomainOnTheSameConnections()
+    Public Sub LoadExtensionStartsTheExtensionInItsOwnDomainOnTheSameConnections()
         Const X As String = "LIC_S21X"
         ConnectAddOn(X).UseTrusted = True
         Dim base As String = Dossier(X), defaut As String = Path.Combine(base, "defaut"), bin As String = AppDomain.CurrentDomain.BaseDirectory

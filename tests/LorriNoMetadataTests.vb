@@ -63,7 +63,7 @@ Public Class LorriNoMetadataTests
     End Function
 
     <Fact>
-    Public Sub S6_CheckInstallCreatesTableFieldsValidValuesAndKeyThenFindsNothingToDo()
+    Public Sub CheckInstallCreatesTableFieldsValidValuesAndKeyThenFindsNothingToDo()
         ConnectAddOn("MD_S6")
         Dim f As String = WriteDefs(Defs)
         Dim lSeen As List(Of String) = AnswerConfirmation(True)
@@ -83,7 +83,7 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S6_LaterDefinitionsAddOnlyTheMissingFieldsAndKeys()
+    Public Sub LaterDefinitionsAddOnlyTheMissingFieldsAndKeys()
         ConnectAddOn("MD_S6B")
         SBOTools.CheckInstall(WriteDefs(Defs), False, False)
         Dim lSeen As List(Of String) = AnswerConfirmation(True)
@@ -104,7 +104,7 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S6_RefusedConfirmationCreatesNothing()
+    Public Sub RefusedConfirmationCreatesNothing()
         ConnectAddOn("MD_S6R")
         Dim lSeen As List(Of String) = AnswerConfirmation(False, 2)
         Assert.False(SBOTools.CheckInstall(WriteDefs(Defs)))
@@ -118,7 +118,7 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S6_ServiceContractsCheckInstallReadsItsFileBesideTheProgram()
+    Public Sub ServiceContractsCheckInstallReadsItsFileBesideTheProgram()
         ConnectAddOn("MD_S6SC")
         Assert.True(SBOTools.DI.ServiceContracts.CheckInstall(False))
         For Each c As String In {"B1Version", "DraftValue", "FrozenValue", "ApprovedValue", "TerminatedValue"}
@@ -131,7 +131,7 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S5_UserTableFieldAndIndexHelpers()
+    Public Sub UserTableFieldAndIndexHelpers()
         ConnectAddOn("MD_S5")
         Assert.True(SBOTools.CheckInstall(WriteDefs(Defs), False, False))
         Assert.True(SBOTools.UDTExists("ixvinor_mdt"))
@@ -177,7 +177,7 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S5_Opt1TablesGetTheirAtPrefixInEveryHelper()
+    Public Sub Opt1TablesGetTheirAtPrefixInEveryHelper()
         ConnectAddOn("MD_S5O")
         SBOTools.CheckInstall(WriteDefs(Defs.Replace("IXVINOR_MDT", "OPT1_MDT")), False, False)
         Assert.True(SBOTools.UDFExists("opt1_mdt", "Qte"))
@@ -193,7 +193,7 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S7_AdoConnectionFromTheDICompanyCountsAndExportsQueriesUsingAnObject()
+    Public Sub AdoConnectionFromTheDICompanyCountsAndExportsQueriesUsingAnObject()
         ConnectAddOn("MD_S7")
         SBOTools.SBOcomp.UseTrusted = True
         SBOTools.ADO.ADOcnSBO = Nothing
@@ -222,7 +222,7 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S12_CheckFormatedSearchCreatesCategoryQueryAndAttachmentThenExecuteUserQueryRunsItsMenu()
+    Public Sub CheckFormatedSearchCreatesCategoryQueryAndAttachmentThenExecuteUserQueryRunsItsMenu()
         ConnectAddOn("MD_S12")
         Assert.Equal(0, SBOTools.UI.UserQueries.CheckFormatedSearch("MD Requêtes", "Articles", "SELECT ItemCode FROM OITM", "139", "38", "1", "3"))
         Dim lKey As String = SBOTools.GetSelect("SELECT IntrnalKey FROM OUQR Q JOIN OQCN C ON C.CategoryId=Q.QCategory WHERE C.CatName='MD Requêtes' AND Q.QName='Articles'")
@@ -254,7 +254,7 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S12_UserTableFormsAndHeaderFieldsInFormattedSearches()
+    Public Sub UserTableFormsAndHeaderFieldsInFormattedSearches()
         ConnectAddOn("MD_S12U")
         SBOTools.CheckInstall(WriteDefs(Defs), False, False)
         Dim lForm As String = (11000 + CInt(SBOTools.GetSelect("SELECT TblNum FROM OUTB WHERE TableName='IXVINOR_MDT'"))).ToString

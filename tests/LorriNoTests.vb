@@ -12,7 +12,7 @@ Public Class LorriNoTests
     End Sub
 
     <Fact>
-    Public Sub S13_CorrigeFormSizeRaisesTheMaximumToTheLastItemButTheGrid()
+    Public Sub CorrigeFormSizeRaisesTheMaximumToTheLastItemButTheGrid()
         Dim oGui As New SAPbouiCOM.SboGuiApi()
         oGui.Connect("test")
         Dim oApp As SAPbouiCOM.Application = oGui.GetApplication()

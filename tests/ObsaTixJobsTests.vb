@@ -32,7 +32,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O1_CreateADOCnx_OuvreLaBaseDeSocieteParSesParametres()
+    Public Sub CreateADOCnx_OuvreLaBaseDeSocieteParSesParametres()
         NewCompanyCnx("OBSATIX_O1")
         Assert.Equal("Provider=SQLNCLI11;Data Source=.;User ID=sa;Password=mdp;Initial Catalog=OBSATIX_O1",
                      ADOTools.BuildConnectionString(".", ST.MSSQL2012, "sa", "mdp", False, "OBSATIX_O1"))
@@ -44,7 +44,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O2_CreateADONETCnx_OuvreMariaDBParOdbc()
+    Public Sub CreateADONETCnx_OuvreMariaDBParOdbc()
         Using cn = OdbcOuverte()
             Assert.Equal(ConnectionState.Open, cn.State)
             Assert.Equal(DB, ADONETTools.GetSelect(cn, "SELECT DATABASE()"))
@@ -56,7 +56,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O3_ScriptRequetesCsvEtBlob_SurLaBaseDeSociete()
+    Public Sub ScriptRequetesCsvEtBlob_SurLaBaseDeSociete()
         Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O3J"))
         ADOTools.SqlExecuteScript(cn, Script("CREATE TABLE OITM (ItemCode VARCHAR(20), ItemName VARCHAR(100), Prix DECIMAL(10,2), Photo BLOB)", "go",
                                              "INSERT INTO OITM VALUES ('A1', 'Vis ""6 pans""', 1.5, x'89504E47')", " GO ", "INSERT INTO OITM VALUES ('B2', 'Écrou', 0.25, NULL)"))
@@ -82,7 +82,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O4_AdoNetEtRecordsetOdbc_SurMariaDB()
+    Public Sub AdoNetEtRecordsetOdbc_SurMariaDB()
         Using cn = OdbcOuverte()
             ADONETTools.SqlExecuteScript(cn, Script("DROP TABLE IF EXISTS T_O4", "GO", "CREATE TABLE T_O4 (Code VARCHAR(10), Qte INT)", "GO", "INSERT INTO T_O4 VALUES ('A', 3), ('B', 5)"))
             Assert.Equal("8", ADONETTools.GetSelect(cn, "SELECT SUM(Qte) FROM T_O4"))
@@ -107,7 +107,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O4_BackgroundExecuteOdbc_SurMariaDB()
+    Public Sub BackgroundExecuteOdbc_SurMariaDB()
         Using cn = OdbcOuverte()
             ADONETTools.SqlExecute(cn, "DROP TABLE IF EXISTS BGX_O4")
             ADONETTools.SqlExecute(cn, "CREATE TABLE BGX_O4 (Code VARCHAR(10))")
@@ -121,7 +121,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O5_CatalogueMySQL_SurMariaDB()
+    Public Sub CatalogueMySQL_SurMariaDB()
         Dim cn As ADODB.Connection = Maria()
         CreeObjetsMySQL(cn, "O5")
         Assert.Contains(DB, ADOTools.GetDataBasesList(cn, ST.MySQL))
@@ -151,7 +151,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O6_ChangementsDeSchema_MariaDBEtBaseDeSociete()
+    Public Sub ChangementsDeSchema_MariaDBEtBaseDeSociete()
         Dim cn As ADODB.Connection = Maria()
         CreeObjetsMySQL(cn, "O6")
         ADOTools.SetCurrentDataBase(cn, DB, ST.MySQL)
@@ -187,7 +187,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O8_CopyTableEtSynchroQuerying_EntreDeuxBasesDeSociete()
+    Public Sub CopyTableEtSynchroQuerying_EntreDeuxBasesDeSociete()
         Dim src As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8S")), dst As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8D"))
         src.Execute("CREATE TABLE OPLN (ListNum INTEGER, ListName VARCHAR(32), Factor REAL, ValidFor DATETIME, Remarque VARCHAR(50))")
         src.Execute("INSERT INTO OPLN VALUES (1, 'Prix d''achat', 1.5, '2020-12-31 08:30:00', NULL), (2, 'Public', 2, NULL, 'x')")
@@ -205,7 +205,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O8_DataTableToDBEtDataTableToSQL_EcriventLesLignes()
+    Public Sub DataTableToDBEtDataTableToSQL_EcriventLesLignes()
         Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8T"))
         cn.Execute("CREATE TABLE ITM1 (ItemCode VARCHAR(20), PriceList INTEGER, Price REAL, MajLe DATETIME, PRIMARY KEY (ItemCode, PriceList))")
         cn.Execute("INSERT INTO ITM1 VALUES ('A1', 1, 10, NULL)")
@@ -228,7 +228,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O8_DataSetToDB_AvanceLaBarreGlobaleParTable()
+    Public Sub DataSetToDB_AvanceLaBarreGlobaleParTable()
         Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8DS"))
         Dim ds As New DataSet
         For Each nom In {"OWHS", "OCRD"}
@@ -244,7 +244,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O8_CopyTableOdbc_SurMariaDB()
+    Public Sub CopyTableOdbc_SurMariaDB()
         Using cn = OdbcOuverte()
             For Each req In {"SET SESSION sql_mode = CONCAT(@@sql_mode, ',ANSI_QUOTES')", "DROP TABLE IF EXISTS T_O8_SRC", "DROP TABLE IF EXISTS T_O8_DST",
                              "CREATE TABLE T_O8_SRC (Code VARCHAR(20), Qte INT, Prix DECIMAL(10,2), Le DATE, Note VARCHAR(10))",
@@ -258,7 +258,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O9_InstructionsPreparees_AdoEtOdbc()
+    Public Sub InstructionsPreparees_AdoEtOdbc()
         Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O9"))
         cn.Execute("CREATE TABLE OCRD (CardCode VARCHAR(15), Solde REAL)")
         Dim ins = ADOTools.Statement.Add("O9_INS", "INSERT INTO OCRD VALUES (?, ?)", cn)
@@ -283,7 +283,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O10_TexteSQL_RemplaceLesObjetsEtEchappeLike()
+    Public Sub TexteSQL_RemplaceLesObjetsEtEchappeLike()
         Dim req As String = "SELECT * FROM [@SYM_PRIX] T0 JOIN [@SYM_PRIX2] T1 ON 1=1 JOIN dbo.vPrix V ON 1=1 JOIN @vPrix ON 1=1 JOIN vPrix-old ON 1=1"
         Assert.Equal("SELECT * FROM [@SYM_TARIF] T0 JOIN [@SYM_PRIX2] T1 ON 1=1 JOIN dbo.vTarifs V ON 1=1 JOIN @vPrix ON 1=1 JOIN vPrix-old ON 1=1",
                      ADOTools.ReplaceSQLObjectInReqSql(ADOTools.ReplaceSQLObjectInReqSql(req, "@SYM_PRIX", "@SYM_TARIF"), "VPRIX", "vTarifs"))
@@ -294,7 +294,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O10_DiffTables_ListeLesEcarts()
+    Public Sub DiffTables_ListeLesEcarts()
         Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O10D"))
         cn.Execute("CREATE TABLE REF (ItemCode VARCHAR(10), ItemName VARCHAR(20), Price REAL)")
         cn.Execute("INSERT INTO REF VALUES ('A1', 'Vis', 10), ('B2', 'Écrou', 4), ('C3', 'Clou', 2)")
@@ -306,7 +306,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O11_ListesEtGrilles_WinForms()
+    Public Sub ListesEtGrilles_WinForms()
         Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O11"))
         cn.Execute("CREATE TABLE OWHS (WhsCode VARCHAR(8), WhsName VARCHAR(50))")
         cn.Execute("INSERT INTO OWHS VALUES ('01', 'Central'), ('02', 'Annexe')")
@@ -342,7 +342,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O11_InsertBeforeSelectedRow_CollerDuPressePapier()
+    Public Sub InsertBeforeSelectedRow_CollerDuPressePapier()
         Dim refus As Integer = 0
         Using g As New DataGridView, t As New Timer With {.Interval = 100}
             ' Chaque boîte de message (refus du collage) est comptée et fermée
@@ -367,7 +367,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O12_Planification_ParLeRegistre()
+    Public Sub Planification_ParLeRegistre()
         Dim app As String = "B1APL_Tests_" & Guid.NewGuid().ToString("N")
         Objets.GlobalSaveSetting(app, "Planif", "MAJ", New ExecutionProperties With {.Actif = True, .Intervalle = 1}.ToXML)
         Try
@@ -382,7 +382,7 @@ Public Class ObsaTixJobsTests
     End Sub
 
     <Fact>
-    Public Sub O13_Chrono_MesureEtTours()
+    Public Sub Chrono_MesureEtTours()
         Dim tours As New clsChrono(True, True)
         Threading.Thread.Sleep(300)
         Assert.InRange(tours.ValueSeconds, 0.25, 5)
