@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports B1_AutoPriceLists_Tools
 
 ''' <summary>
-''' Travaux A1 (registre, instances) et A3 à A8 de B1PriceLists, appelés comme le service et le programme de configuration
+''' Règles de B1PriceLists (registre, instances) et ses mises à jour, appelées comme le service et le programme de configuration
 ''' les appellent, sur une base de société où l'extension est installée et qui porte les lignes du test.
 ''' </summary>
 Public Class B1PriceListsJobsTests

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports B1_AutoPriceLists_Tools
 
-''' <summary>Le programme de configuration (007) tel qu'il s'ouvre : paramètres généraux et listes d'une société.</summary>
+''' <summary>Le programme de configuration tel qu'il s'ouvre : paramètres généraux et listes d'une société.</summary>
 Public Class ConfigurationProgramTests
 
     Private Shared Function Membre(f As Form, pNom As String) As Object

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports LorriNo
 
-''' <summary>S18 : Ecotaxe et DEEE/SORECOP (clsEcotaxe, SBOTools.ParamsStdO1, frmEcotaxe*), sur les stand-ins comme une extension.</summary>
+''' <summary>Ecotaxe et DEEE/SORECOP (clsEcotaxe, SBOTools.ParamsStdO1, frmEcotaxe*), sur les stand-ins comme une extension.</summary>
 Public Class EcotaxeTests
 
     ''' <summary>Joue l'utilisateur : chaque fenêtre qui s'ouvre passe une fois à pRepond ; une erreur y est gardée et ferme la fenêtre.</summary>

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports LorriNo
 
-''' <summary>LorriNo S1–S4 et S8 : démarrage d'une extension, identifiants et connexions, log, messages, transactions, SQL par DI.</summary>
+''' <summary>LorriNo : démarrage d'une extension, identifiants et connexions, log, messages, transactions, SQL par DI.</summary>
 Public Class LorriNoConnectTests
     Implements IDisposable
 

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports LorriNo
 Imports SAPquadaTec
 
-''' <summary>LorriNo S9–S11, S15 et S17 : conversions et recherches, listes WinForms, autorisations, combos/grilles/DataTable, adresses et noms d'objets.</summary>
+''' <summary>LorriNo : conversions et recherches, listes WinForms, autorisations, combos/grilles/DataTable, adresses et noms d'objets.</summary>
 Public Class LorriNoDataTests
 
     Private Shared Sub Sql(ParamArray pReqs As String())
@@ -64,7 +64,7 @@ Public Class LorriNoDataTests
         Assert.Equal("N/A", SBOTools.GetIntituleSerie(8))
         Assert.Equal(3, SBOTools.GetUnitCode("k%", True))
         Assert.Equal(-1, SBOTools.GetUnitCode("g"))
-        Assert.Equal(1, SBOTools.GetListNum("Tarif public")) ' ListNum - 1 : 001 ajoute 1
+        Assert.Equal(1, SBOTools.GetListNum("Tarif public")) ' ListNum - 1 : B1PriceLists ajoute 1
         Assert.Equal(-1, SBOTools.GetListNum("Absent"))
         Assert.Equal(12.5, SBOTools.GetItemPrice("A1", "C1"))
         Assert.Equal("EUR", SBOTools.GetItemDevise("A1", "C1"))

@@ -1,7 +1,7 @@
 Imports LorriNo
 Imports SAPquadaTec
 
-''' <summary>S16 : objets DI copiés et comparés, contrats et fiches équipement, devis, documents (extension connectée au stand-in DI).</summary>
+''' <summary>Objets DI copiés et comparés, contrats et fiches équipement, devis, documents (extension connectée au stand-in DI).</summary>
 Public Class LorriNoDocsTests
 
     ' Société de l'extension : tarifs, articles, clients avec adresse, fiches équipement.

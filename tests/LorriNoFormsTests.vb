@@ -2,7 +2,7 @@ Imports System.Linq
 Imports LorriNo
 Imports Microsoft.Win32
 
-''' <summary>Jobs S13, S14, S19 et S22 : formulaires, événements, moniteur de devis, boîtes de dialogue.</summary>
+''' <summary>Formulaires, événements, moniteur de devis, boîtes de dialogue.</summary>
 Public Class LorriNoFormsTests
 
     Private Shared ReadOnly Produit As String = GetType(SBOTools).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyProductAttribute), False).Cast(Of Reflection.AssemblyProductAttribute)().First().Product

@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports LorriNo
 
 ''' <summary>
-''' S20 (LicenseLib) et S21 (lanceur d'add-on, extensions, fichiers versionnés). Aucune licence signée n'existe
+''' Licences (LicenseLib), lanceur d'add-on, extensions et fichiers versionnés. Aucune licence signée n'existe
 ''' ici : chaque contrôle est essayé sur des licences non signées ou mal signées, et le serveur de licences est
 ''' un écouteur HTTP local qui refuse tout.
 ''' </summary>
@@ -146,7 +146,7 @@ Public Class LorriNoLicenceTests
         Return CType(s, SAPbouiCOM.EditText).Value
     End Function
 
-    ' ---------------------------------------------------------------- S20 licence
+    ' ---------------------------------------------------------------- Licence
 
     <Fact>
     Public Sub CheckInstallThenUnsignedLicencesStoredInDbOrRegistryAreCorrupted()
@@ -274,7 +274,7 @@ Public Class LorriNoLicenceTests
         Assert.Equal({"Licence LIC_S20W_Soft|Numéro d'installation||Nombre d'utilisateurs|4|Date d'expiration|01/01/1980|Statut|Licence corrompue"}, vus)
     End Sub
 
-    ' ---------------------------------------------------------------- S21 lanceur, extensions, fichiers versionnés
+    ' ---------------------------------------------------------------- Lanceur, extensions, fichiers versionnés
 
     ''' <summary>Le My.Application de l'add-on appelant, tel que LanceAddon s'en sert (liaison tardive).</summary>
     Public Class Appelant

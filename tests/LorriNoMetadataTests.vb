@@ -1,7 +1,7 @@
 Imports LorriNo
 Imports System.Windows.Forms
 
-''' <summary>LorriNo S5–S7 et S12 : tables et champs utilisateur, installation depuis un .o1umd, objets SQL, requêtes et recherches formatées.</summary>
+''' <summary>LorriNo : tables et champs utilisateur, installation depuis un .o1umd, objets SQL, requêtes et recherches formatées.</summary>
 Public Class LorriNoMetadataTests
     Implements IDisposable
 

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports ObsaTix
 Imports ST = ObsaTix.ADOTools.en_DataServerTypes
 
-''' <summary>Les travaux O1–O13 d'ObsaTix par son propre code : base de société SQLite (chaîne SQL Server) et MariaDB (ODBC).</summary>
+''' <summary>Les outils d'ObsaTix par son propre code : base de société SQLite (chaîne SQL Server) et MariaDB (ODBC).</summary>
 Public Class ObsaTixJobsTests
     Private Const DB As String = "obsatix"
 
