@@ -6,7 +6,7 @@ Imports B1_AutoPriceLists_Tools
 ''' Règles de B1PriceLists (registre, instances) et ses mises à jour, appelées comme le service et le programme de configuration
 ''' les appellent, sur une base de société où l'extension est installée et qui porte les lignes du test.
 ''' </summary>
-Public Class B1PriceListsJobsTests
+Public Class B1PriceListsUpdateTests
 
     ''' <summary>Base neuve installée, avec OADM (EUR, 2 décimales), les listes Achat (1) et Vente (2) et les lignes pSQL</summary>
     Private Shared Sub Societe(pNom As String, ParamArray pSQL() As String)

@@ -100,7 +100,7 @@ Public Class LorriNoFormsTests
     End Sub
 
     ''' <summary>Formulaire d'extension de test : note chaque événement reçu.</summary>
-    Private Class FormeS14
+    Private Class FormeEspion
         Inherits clsSBOForms
         Public Recus As New List(Of String)
         Public Overrides Sub ItemEvent(ByRef pEvent As Object, ByRef pBubbleEvent As Boolean)
@@ -161,7 +161,7 @@ Public Class LorriNoFormsTests
         Assert.Equal(2, oFiltres.Count)
         Assert.Equal({"FRM14"}, Enumerable.Range(0, oFiltres.Item(0).Count).Select(Function(i) oFiltres.Item(0).Item(i).StringValue).ToArray())
 
-        Dim f As New FormeS14
+        Dim f As New FormeEspion
         SBOTools.UI.Forms.Add(f, True, False, "[@FRM_S14]")
         Dim oForm As SAPbouiCOM.Form = oApp.Forms.Item("F14")
         Try

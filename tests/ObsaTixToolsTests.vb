@@ -4,7 +4,7 @@ Imports ObsaTix
 Imports ST = ObsaTix.ADOTools.en_DataServerTypes
 
 ''' <summary>Les outils d'ObsaTix par son propre code : base de société SQLite (chaîne SQL Server) et MariaDB (ODBC).</summary>
-Public Class ObsaTixJobsTests
+Public Class ObsaTixToolsTests
     Private Const DB As String = "obsatix"
 
     Private Shared Function Maria() As ADODB.Connection
