@@ -13,8 +13,8 @@ Public Class B1PriceListsTests
 
     <Fact>
     Public Sub RulesRoundTripThroughXmlAndTheUserTable()
-        Dim oCompany = NewCompanyWithParamsTable("B1APL_A1")
-        Dim rules As New B1PriceLists With {.DBName = "B1APL_A1", .UpdatePricesFromZU = True}
+        Dim oCompany = NewCompanyWithParamsTable("B1APL_XML")
+        Dim rules As New B1PriceLists With {.DBName = "B1APL_XML", .UpdatePricesFromZU = True}
         rules.AddPriceList_FromZU("Prix public", "U_PrixPublic", "EUR")
         rules.AddPriceList_FromZU("Prix d'été", "U_PrixEte", "USD")
         Assert.Throws(Of Exception)(Sub() rules.AddPriceList_FromZU("", "U_X", "EUR"))
@@ -25,7 +25,7 @@ Public Class B1PriceListsTests
         Assert.Equal("Prix d'été", copie.ZU_ListName(1))
 
         rules.SaveToUDT()
-        Dim relu As B1PriceLists = B1PriceLists.LoadFromUDT("B1APL_A1", 0, oCompany)
+        Dim relu As B1PriceLists = B1PriceLists.LoadFromUDT("B1APL_XML", 0, oCompany)
         Assert.True(relu.UpdatePricesFromZU)
         Assert.Equal(2, relu.ZU_ListCount)
         Assert.Equal("U_PrixEte", relu.ZU_Src(1))
@@ -34,13 +34,13 @@ Public Class B1PriceListsTests
 
     <Fact>
     Public Sub PriceListTakesTheItemUserField()
-        Dim oCompany = NewCompanyWithParamsTable("B1APL_A2")
+        Dim oCompany = NewCompanyWithParamsTable("B1APL_ZU")
         LorriNo.SBOTools.SQLExec("INSERT INTO OADM (CompnyName, MainCurncy) VALUES ('Test', 'EUR')")
         LorriNo.SBOTools.SQLExec("INSERT INTO OPLN (ListNum, ListName) VALUES (1, 'Base'), (2, 'Prix public')")
         LorriNo.SBOTools.SQLExec("ALTER TABLE OITM ADD COLUMN U_PrixPublic numeric(19,6)")
         LorriNo.SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName, U_PrixPublic) VALUES ('A1', 'Article 1', 12.5), ('A2', 'Article 2', 7)")
         LorriNo.SBOTools.SQLExec("INSERT INTO ITM1 (ItemCode, PriceList, Price, Currency) VALUES ('A1', 1, 3, 'EUR'), ('A1', 2, 10, 'EUR'), ('A2', 1, 3, 'EUR'), ('A2', 2, 7, 'EUR')")
-        Dim rules As New B1PriceLists With {.DBName = "B1APL_A2", .UpdatePricesFromZU = True}
+        Dim rules As New B1PriceLists With {.DBName = "B1APL_ZU", .UpdatePricesFromZU = True}
         rules.AddPriceList_FromZU("Prix public", "U_PrixPublic", "USD")
 
         ' Les options qu'une licence chargée donnerait, posées par le test lui-même
@@ -66,15 +66,15 @@ Public Class B1PriceListsTests
 
     <Fact>
     Public Sub ConfigurationProgramSavesTheRulesOfTheChosenCompany()
-        Dim oCompany = NewDiCompany("B1APL_P3")
-        ObsaTix.Objets.GlobalSaveSetting("B1AutoPriceLists", "ConfigGénérale", "Societes", "B1APL_P3")
+        Dim oCompany = NewDiCompany("B1APL_CONFIG")
+        ObsaTix.Objets.GlobalSaveSetting("B1AutoPriceLists", "ConfigGénérale", "Societes", "B1APL_CONFIG")
         Try
             B1AutoPriceLists_Tools.Settings(True)
             Using f As New B1_AutoPriceLists.FrmMaster
                 Dim c = Function(pNom As String) f.GetType().GetProperty(pNom, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
                 f.Show()
                 Dim cSociete As ComboBox = c("cSociete")
-                Assert.Equal({"B1APL_P3"}, cSociete.Items.Cast(Of String).ToArray())
+                Assert.Equal({"B1APL_CONFIG"}, cSociete.Items.Cast(Of String).ToArray())
                 cSociete.SelectedIndex = 0
                 Assert.Equal({"Standard"}, CType(c("cInstance"), ComboBox).Items.Cast(Of String).ToArray())
                 CType(c("chUpdateZU"), CheckBox).Checked = True
@@ -82,7 +82,7 @@ Public Class B1PriceListsTests
                 Assert.Contains("enregistrés", CType(c("tStatusText"), ToolStripStatusLabel).Text)
                 f.Close()
             End Using
-            Assert.True(B1PriceLists.LoadFromUDT("B1APL_P3", 0, oCompany).UpdatePricesFromZU)
+            Assert.True(B1PriceLists.LoadFromUDT("B1APL_CONFIG", 0, oCompany).UpdatePricesFromZU)
         Finally
             ObsaTix.Objets.GlobalDropSetting("B1AutoPriceLists", "ConfigGénérale", "Societes")
             B1AutoPriceLists_Tools.Settings(True)
