@@ -117,7 +117,7 @@ Public Class EcotaxeTests
     <Fact>
     Public Sub InstallMovesTheOldDEEEAndSORECOPRulesIntoTheUDO()
         Using u As New Utilisateur(Sub(f) Repond(f))
-            Dim ex() As Exception = Installe("ECO_S18", u)
+            Dim ex() As Exception = Installe("ECO_INSTALL", u)
             ' 1er lancement : TUs/ZUs, UDO et reprise des règles ; la 2e passe lit la taille de Code dans le catalogue SQL Server
             Assert.Contains("(2ème passe)", ex(0).Message)
             Assert.Equal(clsEcotaxe.en_EcotaxeManagement.Ecotaxe_UDO, clsEcotaxe.GetEcotaxeManagementInCompany(SBOTools.SBOcomp))

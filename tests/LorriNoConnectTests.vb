@@ -44,8 +44,8 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub AddOnStartsAsTheClientStartsIt()
-        NewDiCompany("CNX_S1").Disconnect()
-        Environment.SetEnvironmentVariable("SAPBOUICOM_COMPANYDB", "CNX_S1")
+        NewDiCompany("CNX_DEMARRE").Disconnect()
+        Environment.SetEnvironmentVariable("SAPBOUICOM_COMPANYDB", "CNX_DEMARRE")
         SAPbouiCOM.Application.Current = Nothing
         Dim args As String() = {CnxClient}
 
@@ -58,7 +58,7 @@ Public Class LorriNoConnectTests
         Assert.Same(SBOTools.SBOapp, SBOTools.UI.SBOApp)
         Assert.Same(SBOTools.SBOapp.Forms, SBOTools.SBOforms)
         Assert.False(SBOTools.IsB1HVersion)
-        Assert.Equal("Extension connectée à CNX_S1", SBOTools.SBOapp.StatusBar.LastText)
+        Assert.Equal("Extension connectée à CNX_DEMARRE", SBOTools.SBOapp.StatusBar.LastText)
 
         Assert.True(SBOTools.ConnectOnlyUI(args(0)))
         Assert.Null(SBOTools.SBOcomp)
@@ -67,12 +67,12 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub Connect_CompatibilityModeLogsInFromTheClientContextAndReportsAMissingCompany()
-        NewDiCompany("CNX_S1H").Disconnect()
-        Environment.SetEnvironmentVariable("SAPBOUICOM_COMPANYDB", "CNX_S1H")
+        NewDiCompany("CNX_HANA").Disconnect()
+        Environment.SetEnvironmentVariable("SAPBOUICOM_COMPANYDB", "CNX_HANA")
         Environment.SetEnvironmentVariable("SAPBOUICOM_DBTYPE", "dst_HANADB")
         SAPbouiCOM.Application.Current = Nothing
         Assert.True(SBOTools.Connect(CnxClient, True), SBOTools.LastErrorString)
-        Assert.Equal("CNX_S1H", SBOTools.SBOcomp.CompanyDB)
+        Assert.Equal("CNX_HANA", SBOTools.SBOcomp.CompanyDB)
         Assert.True(SBOTools.IsB1HVersion)
 
         Environment.SetEnvironmentVariable("SAPBOUICOM_COMPANYDB", "CNX_ABSENTE")
@@ -108,13 +108,13 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub CredentialsKeptInTheCompanyTableOpenAdoOnTheCompanyFile()
-        ConnectAddOn("CNX_S2")
+        ConnectAddOn("CNX_IDENT")
         SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName) VALUES ('A1', 'Article 1')")
         SBOTools.SQLSaveMode = SBOTools.enSQLSaveMode.Database
         SBOTools.SQLLogin = "sa" : SBOTools.SQLPassword = "mdpsql"
         Assert.NotEqual("mdpsql", SBOTools.GetSelect("SELECT ""U_SQLPass"" FROM ""@IXVINOR_SBOTSQL"""))
         Assert.Equal("mdpsql", SBOTools.SQLPassword)
-        Assert.Equal("Provider=SQLNCLI11;Data Source=localhost;User ID=sa;Password=mdpsql;Initial Catalog=CNX_S2", SBOTools.GetConnectionString())
+        Assert.Equal("Provider=SQLNCLI11;Data Source=localhost;User ID=sa;Password=mdpsql;Initial Catalog=CNX_IDENT", SBOTools.GetConnectionString())
 
         Dim cn As ADODB.Connection = SBOTools.GetADOcnx()
         Assert.Same(cn, SBOTools.ADO.ADOcnSBO)
@@ -142,7 +142,7 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub SQLLogin_EachRegistryModeKeepsItsOwnValuesAndThePasswordEncrypted()
-        ConnectAddOn("CNX_S2R")
+        ConnectAddOn("CNX_REGISTRE")
         Dim remet As Action = ReleveRegistre()
         Try
             For Each mode In {SBOTools.enSQLSaveMode.Local_Registre, SBOTools.enSQLSaveMode.Global_Registre}
@@ -161,7 +161,7 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub FailedConnection_TriesEveryStoredSourceThenAsksOnceAndThrowsWithTheModeRestored()
-        ConnectAddOn("CNX_S2F")
+        ConnectAddOn("CNX_ECHEC")
         Dim remet As Action = ReleveRegistre()
         Try
             SBOTools.SQLSaveMode = SBOTools.enSQLSaveMode.Global_Registre
@@ -182,19 +182,19 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub ReadingConnection_UsesTheTableItsCreatorMakes()
-        ConnectAddOn("CNX_S2L")
+        ConnectAddOn("CNX_LECTURE")
         Assert.True(SBOTools.initIXVINOR_SBO_READPARAMS())
         Assert.Null(SBOTools.GetReadingCnxString("CNX"))
         Dim sMdp As String = ObsaTix.Objets.StrCrypt("mdphana", ObsaTix.Objets.MD5("CNX" & "K" & ChrW(168) & ".", False))
         SBOTools.SQLExec("INSERT INTO ""@IXVINOR_SBO_READPARAMS"" (Code, Name, U_Active, U_Server, U_Port, U_Login, U_Password) VALUES ('CNX', 'CNX', 'N', 'hana', '30015', 'SYSTEM', '" & sMdp & "')")
-        Assert.Equal("DRIVER={HDBODBC32};UID=SYSTEM;PWD=mdphana;SERVERNODE=hana:30015;DATABASE=CNX_S2L", SBOTools.GetReadingCnxString("CNX"))
+        Assert.Equal("DRIVER={HDBODBC32};UID=SYSTEM;PWD=mdphana;SERVERNODE=hana:30015;DATABASE=CNX_LECTURE", SBOTools.GetReadingCnxString("CNX"))
         Assert.Null(SBOTools.GetReadingCnx("CNX"))
     End Sub
 
     <Fact>
     Public Sub LogFileStatusBarAndMessageBox()
-        ConnectAddOn("CNX_S3")
-        Dim sLog As String = IO.Path.Combine(IO.Path.GetTempPath(), "b1apl-tests", "CNX_S3.log")
+        ConnectAddOn("CNX_JOURNAL")
+        Dim sLog As String = IO.Path.Combine(IO.Path.GetTempPath(), "b1apl-tests", "CNX_JOURNAL.log")
         IO.File.Delete(sLog)
         SBOTools.LogFile = sLog : SBOTools.LogInFile = True : SBOTools.LogLevel = 1
         SBOTools.LogAutoType = SBOTools.EnumLogType.LogWarningAndError
@@ -221,7 +221,7 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub TransactionCommitsRollsBackAndRefusesNesting()
-        ConnectAddOn("CNX_S4")
+        ConnectAddOn("CNX_TRANS")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         SBOTools.StartTransaction("essai")
         Assert.False(oApp.Company.EnableAlerts)
@@ -242,7 +242,7 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub DatabaseLog_WaitsForTheEndOfTheTransaction()
-        ConnectAddOn("CNX_S4L")
+        ConnectAddOn("CNX_LOGBASE")
         Try
             SBOTools.InitLogTable()
         Catch ex As Runtime.InteropServices.COMException
@@ -259,7 +259,7 @@ Public Class LorriNoConnectTests
 
     <Fact>
     Public Sub RecordsetToDatatableFieldIndexAndCsv()
-        SBOTools.SBOcomp = NewDiCompany("CNX_S8")
+        SBOTools.SBOcomp = NewDiCompany("CNX_RECORDSET")
         SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName, LastPurDat) VALUES ('A1', 'Article 1', '2024-05-31')")
         SBOTools.SQLExec("INSERT INTO ITM1 (ItemCode, PriceList, Price) VALUES ('A1', 1, 12.5)")
         Dim rs As SAPquadaTec.Recordset = SBOTools.SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
@@ -271,15 +271,15 @@ Public Class LorriNoConnectTests
         Assert.Equal({GetType(String), GetType(Date), GetType(Double)}, dt.Columns.Cast(Of DataColumn).Select(Function(c) c.DataType))
         Assert.Equal({"Article 1", CObj(#5/31/2024#), 12.5}, dt.Rows(0).ItemArray)
 
-        Dim sCsv As String = IO.Path.Combine(IO.Path.GetTempPath(), "b1apl-tests", "CNX_S8.csv")
+        Dim sCsv As String = IO.Path.Combine(IO.Path.GetTempPath(), "b1apl-tests", "CNX_RECORDSET.csv")
         SBOTools.DI.ReqToCSVfile("SELECT ItemCode, PriceList FROM ITM1", sCsv, pIncludeFieldName:=True)
         Assert.Equal({"""ItemCode"";""PriceList""", """A1"";1"}, IO.File.ReadAllLines(sCsv))
     End Sub
 
     <Fact>
     Public Sub InsertManager_SendsCodesOfTheFixedSize()
-        SBOTools.SBOcomp = NewDiCompany("CNX_S8I")
-        Dim sLog As String = IO.Path.Combine(IO.Path.GetTempPath(), "b1apl-tests", "CNX_S8I.log")
+        SBOTools.SBOcomp = NewDiCompany("CNX_INSERT")
+        Dim sLog As String = IO.Path.Combine(IO.Path.GetTempPath(), "b1apl-tests", "CNX_INSERT.log")
         IO.File.Delete(sLog)
         SBOTools.LogFile = sLog : SBOTools.LogInFile = True : SBOTools.LogLevel = 5
         Dim oIns As New SBOTools.DI.UserTables.InsertManager("[@CNX_T]", 8)

@@ -44,7 +44,7 @@ Public Class LorriNoDataTests
 
     <Fact>
     Public Sub ConversionsAndMasterDataLookups()
-        Dim oComp As Company = ConnectAddOn("DAT_S9")
+        Dim oComp As Company = ConnectAddOn("DAT_CONV")
         Sql("INSERT INTO OADM (DecSep, ThousSep) VALUES (',', '.')",
             "INSERT INTO OUSR VALUES (1, '" & oComp.UserName & "', 'Y')",
             "INSERT INTO ONNM VALUES ('23', 1, 7)", "INSERT INTO NNM1 VALUES ('23', 7, 'DEVIS')",
@@ -87,7 +87,7 @@ Public Class LorriNoDataTests
 
     <Fact>
     Public Sub WinFormsListsFromTheCompany()
-        ConnectAddOn("DAT_S10")
+        ConnectAddOn("DAT_LISTES")
         Sql("INSERT INTO OWHS VALUES ('01', 'Principal'), ('02', 'Annexe')", "INSERT INTO OPLN VALUES (1, 'Base'), (2, 'Public')",
             "INSERT INTO CUFD (TableID, FieldID, AliasID, Descr) VALUES ('OITM', 0, 'Coul', 'Couleur'), ('OCRD', 0, 'Zone', 'Zone')")
         Using cbSQL As New ComboBox, cbHANA As New ComboBox, clbWhs As New CheckedListBox, clbZU As New CheckedListBox, cbPL As New ComboBox
@@ -110,7 +110,7 @@ Public Class LorriNoDataTests
 
     <Fact>
     Public Sub PermissionsOfTheUserAndOnUserTables()
-        Dim oComp As Company = ConnectAddOn("DAT_S11")
+        Dim oComp As Company = ConnectAddOn("DAT_DROITS")
         Sql("INSERT INTO OUSR VALUES (1, '" & oComp.UserName & "', 'N')")
         Assert.Equal(0, SBOTools.CheckAuth("DAT_P", "Droits DAT", BoUPTOptions.bou_FullReadNone, Nothing, "DAT_F"))
         Assert.Equal(0, SBOTools.CheckAuth("DAT_P", "Droits DAT 2", BoUPTOptions.bou_FullReadNone, RenamePermIfDiff:=True))
@@ -136,11 +136,11 @@ Public Class LorriNoDataTests
 
     <Fact>
     Public Sub ComboAndGridColumnValidValues()
-        ConnectAddOn("DAT_S15C")
+        ConnectAddOn("DAT_COMBO")
         Sql("INSERT INTO CUFD (TableID, FieldID, AliasID, Descr) VALUES ('OITM', 0, 'Coul', 'Couleur')",
             "INSERT INTO UFD1 VALUES ('OITM', 0, 0, 'R', 'Rouge'), ('OITM', 0, 1, 'V', 'Vert')",
             "INSERT INTO OWHS VALUES ('01', 'Principal')", "INSERT INTO ITM1 VALUES ('A1', 1, 2, 'EUR')")
-        Dim oForm As SAPbouiCOM.Form = NewForm("DAT_S15C")
+        Dim oForm As SAPbouiCOM.Form = NewForm("DAT_COMBO")
         Dim oCB As SAPbouiCOM.ComboBox = oForm.Items.Item("cb").Specific
         SBOTools.UI.ComboBox.LoadUDFValidValuesByInLine(oCB, "OITM", "Coul")
         SBOTools.UI.ComboBox.LoadValidValuesByInLine(oCB, "SELECT WhsCode FROM OWHS", True)
@@ -172,11 +172,11 @@ Public Class LorriNoDataTests
 
     <Fact>
     Public Sub GridHelpersAndUIDataTable()
-        ConnectAddOn("DAT_S15G")
+        ConnectAddOn("DAT_GRILLE")
         Sql("INSERT INTO ITM1 VALUES ('A1', 1, 2.5, 'EUR'), ('A2', 1, 4, NULL)")
-        Dim oForm As SAPbouiCOM.Form = NewForm("DAT_S15G")
+        Dim oForm As SAPbouiCOM.Form = NewForm("DAT_GRILLE")
         Dim oGrid As SAPbouiCOM.Grid = oForm.Items.Item("g").Specific
-        Dim oDT As New SBOTools.UI.DataTable("DAT_S15G", "DT")
+        Dim oDT As New SBOTools.UI.DataTable("DAT_GRILLE", "DT")
         oDT.SpecificColFormat.Add("Price", SAPbouiCOM.BoFieldsType.ft_Price)
         oDT.ExecuteQuery("SELECT ItemCode, Price, PriceList, Currency FROM ITM1 ORDER BY ItemCode")
         Assert.Equal(SAPbouiCOM.BoFieldsType.ft_Price, oGrid.DataTable.Columns.Item("Price").Type)
@@ -214,7 +214,7 @@ Public Class LorriNoDataTests
         ' ExecuteQuery par une connexion ADO : la table .NET lue passe par CopyFrom
         Dim oDT4 As New SBOTools.UI.DataTable(oForm.DataSources.DataTables.Add("DT4"))
         oDT4.SpecificColFormat.Add("Price", SAPbouiCOM.BoFieldsType.ft_Price)
-        oDT4.ExecuteQuery("SELECT ItemCode, Price FROM ITM1 ORDER BY ItemCode", ObsaTix.ADOTools.CreateADOCnx("Provider=SQLNCLI11;Data Source=.;Initial Catalog=DAT_S15G"))
+        oDT4.ExecuteQuery("SELECT ItemCode, Price FROM ITM1 ORDER BY ItemCode", ObsaTix.ADOTools.CreateADOCnx("Provider=SQLNCLI11;Data Source=.;Initial Catalog=DAT_GRILLE"))
         Dim oUiDT4 As SAPbouiCOM.DataTable = oForm.DataSources.DataTables.Item("DT4")
         Assert.Equal(SAPbouiCOM.BoFieldsType.ft_Price, oUiDT4.Columns.Item("Price").Type)
         Assert.Equal(2.5, oUiDT4.GetValue("Price", 0))
@@ -270,7 +270,7 @@ Public Class LorriNoDataTests
 
     <Fact>
     Public Sub AddressDescriptionFollowsTheCountryFormat()
-        ConnectAddOn("DAT_S17A")
+        ConnectAddOn("DAT_ADRESSE")
         Sql("INSERT INTO OCRY VALUES ('FR', 'France', 1)", "INSERT INTO OADF VALUES (1, '$T $1$N$2$N$3 $4[U]$N$7$N$6[D]')",
             "INSERT INTO CRD1 (CardCode, Address, AdresType, Street, StreetNo, Block, ZipCode, City, County, Country, Building) " &
             "VALUES ('C1', 'Siège', 'B', 'rue des Lilas', '12', 'Bât. C', '75001', 'Paris', 'Seine', 'FR', 'Etage 2')")
@@ -303,7 +303,7 @@ Public Class LorriNoDataTests
 
     <Fact>
     Public Sub ObjectTypeNamesAndKeys()
-        ConnectAddOn("DAT_S17O")
+        ConnectAddOn("DAT_OBJETS")
         Sql("INSERT INTO OQUT (DocEntry, DocNum) VALUES (5, 1005)")
         Dim ht As Hashtable = SBOTools.GetObjectTypeList()
         Assert.Equal("oQuotations", ht("23"))
