@@ -315,7 +315,7 @@ Public Class LorriNoDocsTests
             ChampUtilisateur("@OPT1_CTR_STATUS", sChamp, BoFieldTypes.db_Numeric)
         Next
 
-        SBOTools.StartTransaction("S16")
+        SBOTools.StartTransaction("statuts")
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() SBOTools.DI.ServiceContracts.GetEnumValueForStatut(BoSvcContractStatus.scs_Frozen))
         Assert.Contains("Transaction interrompue", ex.Message)
         Assert.False(SBOTools.InTransaction)

@@ -25,77 +25,77 @@ Public Class LorriNoFormsTests
 
     <Fact>
     Public Sub FormValuesFindingGeometryAndXMLForms()
-        ConnectAddOn("FRM_S13")
+        ConnectAddOn("FRM_VALEURS")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
-        Dim sFichier As String = ObsaTix.Objets.AppPath(True) & "FRM_S13.srf"
+        Dim sFichier As String = ObsaTix.Objets.AppPath(True) & "FRM_VALEURS.srf"
         Try
             ' Sans formulaire ouvert : rien n'existe, l'attente expire
-            Assert.False(SBOTools.FormExists("F13"))
+            Assert.False(SBOTools.FormExists("FVAL"))
             Assert.False(SBOTools.FormTypeExists("9013"))
             Assert.False(SBOTools.WaitForm("9013", False, 0))
 
             ' Formulaire XML chargé par UI.Forms.LoadFromXML : centré sans préférences enregistrées
             IO.File.WriteAllText(sFichier, FormXml("x", "9013"))
-            Assert.Equal("F13", SBOTools.UI.Forms.LoadFromXML("FRM_S13.srf", "F13"))
-            Dim oForm As SAPbouiCOM.Form = oApp.Forms.Item("F13")
+            Assert.Equal("FVAL", SBOTools.UI.Forms.LoadFromXML("FRM_VALEURS.srf", "FVAL"))
+            Dim oForm As SAPbouiCOM.Form = oApp.Forms.Item("FVAL")
             Assert.Equal((1280 - 420) \ 2, oForm.Left)
-            Assert.True(SBOTools.FormExists("F13"))
+            Assert.True(SBOTools.FormExists("FVAL"))
             Assert.True(SBOTools.FormTypeExists("9013"))
             Assert.True(SBOTools.WaitForm("9013", True, 1))
             Assert.Same(oForm, SBOTools.GetLastFormByType("9013"))
-            Assert.True(SBOTools.DBSourceExists("F13", "oqut "))
-            Assert.False(SBOTools.DBSourceExists("F13", "ORDR"))
+            Assert.True(SBOTools.DBSourceExists("FVAL", "oqut "))
+            Assert.False(SBOTools.DBSourceExists("FVAL", "ORDR"))
 
             ' Valeurs des items et des sources utilisateur
-            SBOTools.SetValEditText("F13", "e", "abc")
-            SBOTools.SetValCheckBox("F13", "c", True)
-            SBOTools.SetValOption("F13", "o", "1")
+            SBOTools.SetValEditText("FVAL", "e", "abc")
+            SBOTools.SetValCheckBox("FVAL", "c", True)
+            SBOTools.SetValOption("FVAL", "o", "1")
             CType(oForm.Items.Item("cb").Specific, SAPbouiCOM.ComboBox).Select("A")
-            Assert.Equal({"abc", "Libellé", "OK", "True", "A", "1"}, {"e", "s", "b", "c", "cb", "o"}.Select(Function(i) SBOTools.GetValItem("F13", i)).ToArray())
-            Assert.Equal("abc", SBOTools.GetValDataSource("F13", "UE"))
+            Assert.Equal({"abc", "Libellé", "OK", "True", "A", "1"}, {"e", "s", "b", "c", "cb", "o"}.Select(Function(i) SBOTools.GetValItem("FVAL", i)).ToArray())
+            Assert.Equal("abc", SBOTools.GetValDataSource("FVAL", "UE"))
             SBOTools.SQLExec("INSERT INTO OADM (PriceDec, DecSep, ThousSep) VALUES (2, ',', ' ')")
-            SBOTools.SetValDataSource("F13", "UN", 5)
-            SBOTools.SetValDataSource("F13", "UP", 12.5)
-            Assert.Equal("5", SBOTools.GetValDataSource("F13", "UN"))
-            Assert.Equal("12,50", SBOTools.GetValDataSource("F13", "UP"))
+            SBOTools.SetValDataSource("FVAL", "UN", 5)
+            SBOTools.SetValDataSource("FVAL", "UP", 12.5)
+            Assert.Equal("5", SBOTools.GetValDataSource("FVAL", "UN"))
+            Assert.Equal("12,50", SBOTools.GetValDataSource("FVAL", "UP"))
             ' Erreurs : item inconnu affiché en barre d'état, valeur non numérique refusée sans toucher la source
-            Assert.Equal("", SBOTools.GetValItem("F13", "zz"))
+            Assert.Equal("", SBOTools.GetValItem("FVAL", "zz"))
             Assert.EndsWith("zz", oApp.StatusBar.LastText)
             SBOTools.LastErrorNum = 0
-            SBOTools.SetValDataSource("F13", "UP", "abc", False)
+            SBOTools.SetValDataSource("FVAL", "UP", "abc", False)
             Assert.Equal(-1, SBOTools.LastErrorNum)
-            Assert.Equal("12,50", SBOTools.GetValDataSource("F13", "UP"))
+            Assert.Equal("12,50", SBOTools.GetValDataSource("FVAL", "UP"))
 
             ' Géométrie : enregistrée puis rechargée ; une clé jamais enregistrée centre le formulaire
-            SBOTools.FormLoadSettings("FRM_S13", "F13")
+            SBOTools.FormLoadSettings("FRM_VALEURS", "FVAL")
             Assert.Equal((1280 - 420) \ 2, oForm.Left)
             oForm.Left = 10 : oForm.Top = 20
             SBOTools.UI.Forms.Resize(oForm, 350, 500)
             Assert.Equal(500, oForm.Width)
             Assert.Equal(350, oForm.Height)
-            SBOTools.FormSaveSettings("FRM_S13", "F13")
+            SBOTools.FormSaveSettings("FRM_VALEURS", "FVAL")
             oForm.Left = 0 : SBOTools.UI.Forms.Resize(oForm, 300, 420)
-            SBOTools.FormLoadSettings("FRM_S13", "F13")
+            SBOTools.FormLoadSettings("FRM_VALEURS", "FVAL")
             Assert.Equal({10, 20, 500, 350}, {oForm.Left, oForm.Top, oForm.Width, oForm.Height})
 
             ' SRF nettoyé (couleur, taille forcée) puis chargé avec les préférences du même type
             Dim oXml As Xml.XmlDocument = SBOTools.LoadAndCleanSRF(sFichier)
             Dim oAttrs As Xml.XmlAttributeCollection = oXml.SelectSingleNode("/Application/forms/action/form").Attributes
             Assert.True(oAttrs("color") Is Nothing AndAlso oAttrs("width") Is Nothing AndAlso oAttrs("client_width") IsNot Nothing)
-            oAttrs("uid").Value = "F13b"
-            Dim oForm2 As SAPbouiCOM.Form = SBOTools.LoadFormWithSettings("FRM_S13", oXml)
-            Assert.Equal("F13b", oForm2.UniqueID)
+            oAttrs("uid").Value = "FVALb"
+            Dim oForm2 As SAPbouiCOM.Form = SBOTools.LoadFormWithSettings("FRM_VALEURS", oXml)
+            Assert.Equal("FVALb", oForm2.UniqueID)
             Assert.True(oForm2.Visible)
             Assert.Equal({10, 20, 500, 350}, {oForm2.Left, oForm2.Top, oForm2.Width, oForm2.Height})
 
             ' Un formulaire enregistré agrandi est rouvert agrandi
             oForm2.State = SAPbouiCOM.BoFormStateEnum.fs_Maximized
-            SBOTools.FormSaveSettings("FRM_S13", "F13b")
-            SBOTools.FormLoadSettings("FRM_S13", "F13")
+            SBOTools.FormSaveSettings("FRM_VALEURS", "FVALb")
+            SBOTools.FormLoadSettings("FRM_VALEURS", "FVAL")
             Assert.Equal(SAPbouiCOM.BoFormStateEnum.fs_Maximized, oForm.State)
         Finally
             IO.File.Delete(sFichier)
-            Registry.CurrentUser.DeleteSubKeyTree("Software\FRM_S13", False)
+            Registry.CurrentUser.DeleteSubKeyTree("Software\FRM_VALEURS", False)
         End Try
     End Sub
 
@@ -119,68 +119,68 @@ Public Class LorriNoFormsTests
             Recus.Add("picker " & pItemUID)
         End Sub
         Public Overrides Function Load(Optional pFormUID As String = "") As String
-            SBOTools.SBOapp.LoadBatchActions("<Application><forms><action type=""add""><form uid=""F14"" FormType=""FRM14"" title=""Table S14"" visible=""1"">" &
+            SBOTools.SBOapp.LoadBatchActions("<Application><forms><action type=""add""><form uid=""FTAB"" FormType=""FRMTAB"" title=""Table de test"" visible=""1"">" &
                 "<datasources><userdatasources><action type=""add""><datasource uid=""Code"" type=""9"" size=""50""/><datasource uid=""Name"" type=""9"" size=""100""/><datasource uid=""Lib"" type=""9"" size=""30""/></action></userdatasources></datasources>" &
                 "<items><action type=""add""><item uid=""tCode"" type=""103""><databind databound=""1"" table="""" alias=""Code""/></item>" &
                 "<item uid=""tLib"" type=""103""><databind databound=""1"" table="""" alias=""Lib""/></item><item uid=""1"" type=""101""/></action></items></form></action></forms></Application>")
-            FormUID = "F14"
+            FormUID = "FTAB"
             Return FormUID
         End Function
     End Class
 
     <Fact>
     Public Sub AddOnFormGetsItsEventsAndManagesItsUserTable()
-        ConnectAddOn("FRM_S14")
+        ConnectAddOn("FRM_TABLE")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         Dim oMD As SAPquadaTec.UserTablesMD = SBOTools.SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserTables)
-        oMD.TableName = "FRM_S14" : oMD.TableDescription = "S14"
+        oMD.TableName = "FRM_TABLE" : oMD.TableDescription = "Table de test"
         Assert.Equal(0, oMD.Add())
         Dim oFld As SAPquadaTec.UserFieldsMD = SBOTools.SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.oUserFields)
-        oFld.TableName = "@FRM_S14" : oFld.Name = "Lib" : oFld.Description = "Libellé" : oFld.Type = SAPquadaTec.BoFieldTypes.db_Alpha : oFld.EditSize = 30
+        oFld.TableName = "@FRM_TABLE" : oFld.Name = "Lib" : oFld.Description = "Libellé" : oFld.Type = SAPquadaTec.BoFieldTypes.db_Alpha : oFld.EditSize = 30
         Assert.Equal(0, oFld.Add())
 
         ' Menus de l'extension
-        Dim oMenu As SAPbouiCOM.MenuItem = SBOTools.UI.Menus.Add(oApp.Menus, "FRM14M", "S14", SAPbouiCOM.BoMenuType.mt_POPUP)
+        Dim oMenu As SAPbouiCOM.MenuItem = SBOTools.UI.Menus.Add(oApp.Menus, "FRMTABM", "Table de test", SAPbouiCOM.BoMenuType.mt_POPUP)
         Dim oParams As SAPbouiCOM.MenuCreationParams = oApp.CreateObject(SAPbouiCOM.BoCreatableObjectType.cot_MenuCreationParams)
-        oParams.UniqueID = "FRM14M" : oParams.String = "Autre"
+        oParams.UniqueID = "FRMTABM" : oParams.String = "Autre"
         Assert.Same(oMenu, SBOTools.UI.Menus.AddEx(oApp.Menus, oParams, False))
-        SBOTools.UI.Menus.Add(oMenu.SubMenus, "FRM14S", "Fiche", SAPbouiCOM.BoMenuType.mt_STRING)
-        SBOTools.UI.Menus.Enable(oApp.Menus, "FRM14S", False)
-        Assert.False(oApp.Menus.Item("FRM14S").Enabled)
+        SBOTools.UI.Menus.Add(oMenu.SubMenus, "FRMTABS", "Fiche", SAPbouiCOM.BoMenuType.mt_STRING)
+        SBOTools.UI.Menus.Enable(oApp.Menus, "FRMTABS", False)
+        Assert.False(oApp.Menus.Item("FRMTABS").Enabled)
         SBOTools.UI.Menus.Remove(oApp.Menus, oMenu)
-        Assert.False(SBOTools.UI.Menus.Exists(oApp.Menus, "FRM14S"))
+        Assert.False(SBOTools.UI.Menus.Exists(oApp.Menus, "FRMTABS"))
 
         ' Filtres : ceux du fichier, plus les menus
-        Dim sFiltres As String = Path.Combine(Path.GetTempPath(), "FRM_S14.txt")
-        IO.File.WriteAllLines(sFiltres, {"Events et_ALL_EVENTS 0", ">FRM14"})
+        Dim sFiltres As String = Path.Combine(Path.GetTempPath(), "FRM_TABLE.txt")
+        IO.File.WriteAllLines(sFiltres, {"Events et_ALL_EVENTS 0", ">FRMTAB"})
         SBOTools.UI.LoadFilters(sFiltres)
         IO.File.Delete(sFiltres)
         SBOTools.UI.CheckEventFilter(SAPbouiCOM.BoEventTypes.et_MENU_CLICK)
-        SBOTools.UI.CheckEventFilter(SAPbouiCOM.BoEventTypes.et_ALL_EVENTS, "FRM14")
+        SBOTools.UI.CheckEventFilter(SAPbouiCOM.BoEventTypes.et_ALL_EVENTS, "FRMTAB")
         Dim oFiltres As SAPbouiCOM.EventFilters = oApp.GetFilter()
         Assert.Equal(2, oFiltres.Count)
-        Assert.Equal({"FRM14"}, Enumerable.Range(0, oFiltres.Item(0).Count).Select(Function(i) oFiltres.Item(0).Item(i).StringValue).ToArray())
+        Assert.Equal({"FRMTAB"}, Enumerable.Range(0, oFiltres.Item(0).Count).Select(Function(i) oFiltres.Item(0).Item(i).StringValue).ToArray())
 
         Dim f As New FormeEspion
-        SBOTools.UI.Forms.Add(f, True, False, "[@FRM_S14]")
-        Dim oForm As SAPbouiCOM.Form = oApp.Forms.Item("F14")
+        SBOTools.UI.Forms.Add(f, True, False, "[@FRM_TABLE]")
+        Dim oForm As SAPbouiCOM.Form = oApp.Forms.Item("FTAB")
         Try
             Assert.Equal("tCode", f.AutoManage.KeyField_ItemName)
-            oApp.RaiseItemEvent("F14", SAPbouiCOM.BoEventTypes.et_CLICK, "tLib")
-            oApp.RaiseItemEvent("F14", SAPbouiCOM.BoEventTypes.et_CLICK, "tLib", False)
-            oApp.RaiseRightClickEvent("F14", "tLib")
-            oApp.RaiseMenuEvent("FRM14X")
-            oApp.RaiseFormDataEvent("F14", SAPbouiCOM.BoEventTypes.et_FORM_DATA_LOAD, False)
-            Assert.Equal({"item et_CLICK tLib True", "item et_CLICK tLib False", "droit tLib", "menu FRM14X True", "data et_FORM_DATA_LOAD"}, f.Recus.ToArray())
+            oApp.RaiseItemEvent("FTAB", SAPbouiCOM.BoEventTypes.et_CLICK, "tLib")
+            oApp.RaiseItemEvent("FTAB", SAPbouiCOM.BoEventTypes.et_CLICK, "tLib", False)
+            oApp.RaiseRightClickEvent("FTAB", "tLib")
+            oApp.RaiseMenuEvent("FRMTABX")
+            oApp.RaiseFormDataEvent("FTAB", SAPbouiCOM.BoEventTypes.et_FORM_DATA_LOAD, False)
+            Assert.Equal({"item et_CLICK tLib True", "item et_CLICK tLib False", "droit tLib", "menu FRMTABX True", "data et_FORM_DATA_LOAD"}, f.Recus.ToArray())
 
             ' Deux enregistrements ajoutés par le bouton 1, le second après "Nouveau" (1282)
             For Each oLigne As String() In {New String() {"A1", "Un"}, New String() {"B2", "Deux"}}
                 oApp.ActivateMenuItem("1282")
                 Assert.True(oForm.Items.Item("tCode").Enabled)
-                Assert.Equal("", SBOTools.GetValEditText("F14", "tLib"))
+                Assert.Equal("", SBOTools.GetValEditText("FTAB", "tLib"))
                 oForm.Mode = SAPbouiCOM.BoFormMode.fm_ADD_MODE
-                SBOTools.SetValEditText("F14", "tCode", oLigne(0))
-                SBOTools.SetValEditText("F14", "tLib", oLigne(1))
+                SBOTools.SetValEditText("FTAB", "tCode", oLigne(0))
+                SBOTools.SetValEditText("FTAB", "tLib", oLigne(1))
                 oForm.Items.Item("1").Click()
                 Assert.True(oForm.Mode = SAPbouiCOM.BoFormMode.fm_OK_MODE, oApp.StatusBar.LastText)
                 Assert.False(oForm.Items.Item("tCode").Enabled)
@@ -192,31 +192,31 @@ Public Class LorriNoFormsTests
             oForm.Items.Item("1").Click()
             Assert.EndsWith("Code non renseigné.", oApp.StatusBar.LastText.Split("("c)(0).Trim())
             Assert.Equal(SAPbouiCOM.BoFormMode.fm_ADD_MODE, oForm.Mode)
-            Assert.Equal("A1=Un;B2=Deux", SBOTools.GetSelect("SELECT GROUP_CONCAT(Code || '=' || U_Lib, ';') FROM ""@FRM_S14"""))
+            Assert.Equal("A1=Un;B2=Deux", SBOTools.GetSelect("SELECT GROUP_CONCAT(Code || '=' || U_Lib, ';') FROM ""@FRM_TABLE"""))
 
             ' Parcours : dernier, précédent, suivant
             Dim sVus As New List(Of String)
             For Each sMenu As String In {"1291", "1289", "1288"}
                 oApp.ActivateMenuItem(sMenu)
-                sVus.Add(SBOTools.GetValEditText("F14", "tCode") & "=" & SBOTools.GetValEditText("F14", "tLib"))
+                sVus.Add(SBOTools.GetValEditText("FTAB", "tCode") & "=" & SBOTools.GetValEditText("FTAB", "tLib"))
             Next
             Assert.Equal({"B2=Deux", "A1=Un", "B2=Deux"}, sVus.ToArray())
 
             ' Recherche : la recherche formatée est créée, le picker est joué, puis la clé saisie est chargée
             oForm.Mode = SAPbouiCOM.BoFormMode.fm_FIND_MODE
-            SBOTools.SetValEditText("F14", "tCode", "A1")
+            SBOTools.SetValEditText("FTAB", "tCode", "A1")
             oForm.Items.Item("1").Click()
-            Assert.Equal("1", SBOTools.GetSelect("SELECT 1 FROM OUQR WHERE QName='Search FRM14'"))
+            Assert.Equal("1", SBOTools.GetSelect("SELECT 1 FROM OUQR WHERE QName='Search FRMTAB'"))
             Assert.Contains("item et_PICKER_CLICKED tCode True", f.Recus)
-            Assert.Equal("Un", SBOTools.GetValEditText("F14", "tLib"))
+            Assert.Equal("Un", SBOTools.GetValEditText("FTAB", "tLib"))
             Assert.Equal(SAPbouiCOM.BoFormMode.fm_OK_MODE, oForm.Mode)
 
             ' En mode OK, le bouton 1 ferme le formulaire et le retire des formulaires gérés
             oForm.Items.Item("1").Click()
-            Assert.False(SBOTools.FormExists("F14"))
-            Assert.False(SBOTools.UI.Forms.htForms.ContainsKey("F14"))
+            Assert.False(SBOTools.FormExists("FTAB"))
+            Assert.False(SBOTools.UI.Forms.htForms.ContainsKey("FTAB"))
         Finally
-            SBOTools.UI.Forms.htForms.Remove("F14")
+            SBOTools.UI.Forms.htForms.Remove("FTAB")
         End Try
     End Sub
 
@@ -228,7 +228,7 @@ Public Class LorriNoFormsTests
 
     <Fact>
     Public Sub QuotationOpenElsewhereIsReportedOrBlocked()
-        ConnectAddOn("FRM_S19")
+        ConnectAddOn("FRM_DEVIS")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         Dim iVivant As Integer = Process.GetCurrentProcess().Id
         clsDocMonitor.SBOcomp = Nothing
@@ -335,7 +335,7 @@ Public Class LorriNoFormsTests
         Assert.Equal(MsgBoxResult.Cancel, oConf.Result)
 
         ' frmSelect sur les articles : tri par clic d'en-tête, sélection d'une ligne, clé rendue par SelectCompleted
-        ConnectAddOn("FRM_S22")
+        ConnectAddOn("FRM_DIALOG")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName) VALUES ('A1', 'Zèbre'), ('B2', 'Abeille')")
         Dim sRecu As String = Nothing
@@ -344,7 +344,7 @@ Public Class LorriNoFormsTests
         AddHandler frmSelect.SelectCompleted, hSelect
         AddHandler oApp.ItemEvent, hItem
         Try
-            Dim oSel As New frmSelect("PARENT", False, "FRM22")
+            Dim oSel As New frmSelect("PARENT", False, "FRMSEL")
             oSel.SQL_Select = "SELECT ItemCode, ItemName FROM OITM"
             oSel.KeyColumn = "ItemCode"
             ' Sélection simple sans ligne choisie : refusée, la fenêtre reste
@@ -373,37 +373,37 @@ Public Class LorriNoFormsTests
             Assert.False(SBOTools.FormExists(oSel.formUID))
 
             ' Sélection multiple : colonne à cocher ajoutée à la requête, valeurs cochées par AddSelectedValue ; Annuler rend une liste vide
-            Dim oMulti As New frmSelect("PARENT2", False, "FRM22")
+            Dim oMulti As New frmSelect("PARENT2", False, "FRMSEL")
             oMulti.SQL_Select(True) = "SELECT ItemCode FROM OITM"
             oMulti.KeyColumn = "ItemCode"
             oMulti.AddSelectedValue("A1")
             oMulti.AddSelectedValue("B2")
             oApp.Forms.Item(oMulti.formUID).Items.Item("bSelect").Click()
             Assert.Equal("PARENT2:A1,B2", sRecu)
-            Dim oAnnule As New frmSelect("PARENT3", False, "FRM22")
+            Dim oAnnule As New frmSelect("PARENT3", False, "FRMSEL")
             oApp.Forms.Item(oAnnule.formUID).Items.Item("2").Click()
             Assert.Equal("PARENT3:", sRecu)
         Finally
             RemoveHandler frmSelect.SelectCompleted, hSelect
             RemoveHandler oApp.ItemEvent, hItem
-            Registry.CurrentUser.DeleteSubKeyTree("Software\" & Produit & "-CFLFRM22", False)
+            Registry.CurrentUser.DeleteSubKeyTree("Software\" & Produit & "-CFLFRMSEL", False)
         End Try
     End Sub
 
     <Fact>
     Public Sub SearchDialogSelectsTheNextMatchingRowAndRemembersItsChoice()
-        ConnectAddOn("FRM_S22R")
+        ConnectAddOn("FRM_RECH")
         Dim oApp As SAPbouiCOM.Application = SBOTools.SBOapp
         SBOTools.SQLExec("INSERT INTO OITM (ItemCode, ItemName, ManBtchNum) VALUES ('A1', 'Vis', 'Y'), ('B2', 'Raccord droit', 'N'), ('C3', 'Raccord coude', 'Y')")
         ' Grille de l'extension : 3 lignes, ManBtchNum en liste de valeurs
-        Dim oGrid As SAPbouiCOM.Grid = oApp.Forms.Add("PARENT_S22R").Items.Add("g", SAPbouiCOM.BoFormItemTypes.it_GRID).Specific
+        Dim oGrid As SAPbouiCOM.Grid = oApp.Forms.Add("PARENT_RECH").Items.Add("g", SAPbouiCOM.BoFormItemTypes.it_GRID).Specific
         oGrid.DataTable.ExecuteQuery("SELECT ItemCode, ItemName, ManBtchNum FROM OITM ORDER BY ItemCode")
         oGrid.Columns.Item("ManBtchNum").Type = SAPbouiCOM.BoGridColumnType.gct_ComboBox
         CType(oGrid.Columns.Item("ManBtchNum"), SAPbouiCOM.ComboBoxColumn).ValidValues.Add("Y", "Oui")
         CType(oGrid.Columns.Item("ManBtchNum"), SAPbouiCOM.ComboBoxColumn).ValidValues.Add("N", "Non")
         Dim Choisie = Function() If(oGrid.Rows.SelectedRows.Count = 1, oGrid.Rows.SelectedRows.Item(0, SAPbouiCOM.BoOrderType.ot_RowOrder), -1)
         Try
-            frmSearch.NewSearch("PARENT_S22R", "g", frmSearch.en_TypeGrid.Grid)
+            frmSearch.NewSearch("PARENT_RECH", "g", frmSearch.en_TypeGrid.Grid)
             Dim oSearch As SAPbouiCOM.Form = oApp.Forms.Cast(Of SAPbouiCOM.Form)().Last(Function(f) f.TypeEx = "IXVINOR_Search")
             ' L'utilisateur choisit dans une liste : valeur posée, puis COMBO_SELECT
             Dim Choisit = Sub(pItem As String, pValeur As String)
@@ -435,7 +435,7 @@ Public Class LorriNoFormsTests
             ' Fermée par "2" ; rouverte, elle reprend la colonne et la méthode enregistrées
             oSearch.Items.Item("2").Click()
             Assert.False(SBOTools.FormExists(oSearch.UniqueID))
-            frmSearch.NewSearch("PARENT_S22R", "g", frmSearch.en_TypeGrid.Grid)
+            frmSearch.NewSearch("PARENT_RECH", "g", frmSearch.en_TypeGrid.Grid)
             oSearch = oApp.Forms.Cast(Of SAPbouiCOM.Form)().Last(Function(f) f.TypeEx = "IXVINOR_Search")
             Assert.Equal({"ItemName", "Like"}, {SBOTools.GetValComboBox(oSearch.UniqueID, "cColUid"), SBOTools.GetValComboBox(oSearch.UniqueID, "cMethode")})
         Finally
