@@ -150,13 +150,13 @@ Public Class LorriNoLicenceTests
 
     <Fact>
     Public Sub CheckInstallThenUnsignedLicencesStoredInDbOrRegistryAreCorrupted()
-        Dim oComp As SAPquadaTec.Company = ConnectAddOn("LIC_S20")
-        App("LIC-S20-Soft")
+        Dim oComp As SAPquadaTec.Company = ConnectAddOn("LIC_INS")
+        App("LIC-INS-Soft")
         Dim modif As Boolean = False
         LicenseLib.CheckInstall(modif)
         Assert.True(modif)
         Assert.True(SBOTools.UDFExists("IXVINOR_Lic", "Signature"))
-        Assert.True(SBOTools.UDFExists("OUSR", "IXVINOR_LicLIC_S20"))
+        Assert.True(SBOTools.UDFExists("OUSR", "IXVINOR_LicLIC_INS"))
         modif = False
         LicenseLib.CheckInstall(modif)
         Assert.False(modif)
@@ -169,7 +169,7 @@ Public Class LorriNoLicenceTests
         Charge("0020000001", 3, New Date(2099, 12, 31), "UPDATELIST", "AAAA")
         Appel("SaveInDb")
         Appel("SaveInDb")
-        Assert.Equal("1|LIC-S20-Soft|0020000001|3|UPDATELIST", SBOTools.GetSelect("SELECT Code || '|' || Name || '|' || U_InstallNr || '|' || U_NbUsers || '|' || U_Options FROM ""@IXVINOR_LIC"""))
+        Assert.Equal("1|LIC-INS-Soft|0020000001|3|UPDATELIST", SBOTools.GetSelect("SELECT Code || '|' || Name || '|' || U_InstallNr || '|' || U_NbUsers || '|' || U_Options FROM ""@IXVINOR_LIC"""))
         Charge("", 0, Nothing, "", "")
         Assert.Equal(LicenseLib.enLicenseStatut.Corrupted, LicenseLib.CheckLicense(LicenseLib.en_StorageType.Database))
         Assert.Equal("0020000001", LicenseLib.InstallNr)
@@ -185,21 +185,21 @@ Public Class LorriNoLicenceTests
 
     <Fact>
     Public Sub B1FormImportsAFileOrATextOnlyWhenSigned()
-        ConnectAddOn("LIC_S20F")
+        ConnectAddOn("LIC_FORM")
         Environment.SetEnvironmentVariable("SAPBOUICOM_INSTALLATIONID", "0020000777")
-        App("LIC_S20F_Soft")
+        App("LIC_FORM_Soft")
         Dim modif As Boolean
         LicenseLib.CheckInstall(modif)
         Assert.Equal(LicenseLib.enLicenseStatut.Empty, LicenseLib.CheckLicense(LicenseLib.en_StorageType.Database))
 
         LicenseLib.ShowFrmLicense()
         Dim frm As SAPbouiCOM.Form = FormLicence()
-        Assert.Equal("Licence LIC_S20F_Soft", frm.Title)
+        Assert.Equal("Licence LIC_FORM_Soft", frm.Title)
         Assert.Equal({"0020000777", "0", "Licence absente"}, {Texte(frm, "lInstallNr"), Texte(frm, "lNbUsers"), Texte(frm, "lStatus")})
 
         ' Parcourir : le fichier choisi va dans tLicFile ; Importer : texte non signé refusé, rien d'enregistré
-        Dim fichier As String = Path.Combine(Path.GetTempPath(), "LIC_S20F.lic")
-        File.WriteAllText(fichier, "Société" & vbCrLf & "0020000777" & vbCrLf & "LIC_S20F_Soft" & vbCrLf & "5" & vbCrLf & "31/12/2099" & vbCrLf & "UPDATELIST" & vbCrLf & "sign=AAAA")
+        Dim fichier As String = Path.Combine(Path.GetTempPath(), "LIC_FORM.lic")
+        File.WriteAllText(fichier, "Société" & vbCrLf & "0020000777" & vbCrLf & "LIC_FORM_Soft" & vbCrLf & "5" & vbCrLf & "31/12/2099" & vbCrLf & "UPDATELIST" & vbCrLf & "sign=AAAA")
         ' Sans fichier choisi, la bulle d'aide s'efface aussi
         Dialogues(Sub() frm.Items.Item("bParcourir").Click())
         Dim fin As Date = Now.AddSeconds(5)
@@ -219,17 +219,17 @@ Public Class LorriNoLicenceTests
         File.Delete(fichier)
 
         ' Texte de licence mal signé, vers le registre : refusé ; VerifieImport le dit
-        Assert.Equal("Invalid license data", Assert.Throws(Of Exception)(Sub() Appel("ImporteLicence", "a" & vbCrLf & "b" & vbCrLf & "LIC_S20F_Soft" & vbCrLf & "1" & vbCrLf & "01/01/2099" & vbCrLf & "" & vbCrLf & "sign=bWFs")).Message)
-        Assert.Equal("LIC_S20F_Soft", LicenseLib.AppName)
+        Assert.Equal("Invalid license data", Assert.Throws(Of Exception)(Sub() Appel("ImporteLicence", "a" & vbCrLf & "b" & vbCrLf & "LIC_FORM_Soft" & vbCrLf & "1" & vbCrLf & "01/01/2099" & vbCrLf & "" & vbCrLf & "sign=bWFs")).Message)
+        Assert.Equal("LIC_FORM_Soft", LicenseLib.AppName)
         Appel("VerifieImport")
         Assert.Equal("La licence n'est pas valide.", SBOTools.SBOapp.LastMessageBox)
     End Sub
 
     <Fact>
     Public Sub LicenceServerFromTheSettingRefusesTheNumberAndTheRequests()
-        ConnectAddOn("LIC_S20H")
+        ConnectAddOn("LIC_SERVEUR")
         Environment.SetEnvironmentVariable("SAPBOUICOM_INSTALLATIONID", "0020000888")
-        Dim nom As String = App("LIC_S20H_Soft")
+        Dim nom As String = App("LIC_SERVEUR_Soft")
         Using srv As New ServeurQuiRefuse
             ObsaTix.Objets.GlobalSaveSetting(nom, "Licence", "URLServeur", srv.Url)
             LicenseLib.ShowFrmLicense()
@@ -255,23 +255,23 @@ Public Class LorriNoLicenceTests
             Assert.False(CBool(Appel("SndServiceDemande", "svc@client.fr", "0020000999", False)))
 
             Assert.Equal({"/data/0110abcdef0123456789abcdef012345",
-                          "/reqlic.php?e=achat@client.fr&a=LIC_S20H_Soft&c=&i=0020000888&d=N",
-                          "/reqlic.php?e=achat@client.fr&a=LIC_S20H_Soft&c=&i=0020000888&d=Y",
-                          "/reqlic.php?e=svc@client.fr&a=LIC_S20H_Soft&c=*&i=0020000999&d=N"}, srv.Requetes)
+                          "/reqlic.php?e=achat@client.fr&a=LIC_SERVEUR_Soft&c=&i=0020000888&d=N",
+                          "/reqlic.php?e=achat@client.fr&a=LIC_SERVEUR_Soft&c=&i=0020000888&d=Y",
+                          "/reqlic.php?e=svc@client.fr&a=LIC_SERVEUR_Soft&c=*&i=0020000999&d=N"}, srv.Requetes)
         End Using
     End Sub
 
     <Fact>
     Public Sub WindowsLicenceFormShowsTheStatusOfTheLastCheck()
         SBOTools.SBOcomp = Nothing
-        Dim nom As String = App("LIC_S20W_Soft")
+        Dim nom As String = App("LIC_WIN_Soft")
         ' Sans société, le stockage en base est vide
         Assert.Equal(LicenseLib.enLicenseStatut.Empty, LicenseLib.CheckLicense(LicenseLib.en_StorageType.Database))
         ObsaTix.Objets.GlobalSaveSetting(nom, "Licence", "Signature", "AAAA")
         ObsaTix.Objets.GlobalSaveSetting(nom, "Licence", "NbUsers", "4")
         Assert.Equal(LicenseLib.enLicenseStatut.Corrupted, LicenseLib.CheckLicense(LicenseLib.en_StorageType.Registre))
         Dim vus As List(Of String) = Dialogues(Sub() LicenseLib.ShowWindowsFrmLicense())
-        Assert.Equal({"Licence LIC_S20W_Soft|Numéro d'installation||Nombre d'utilisateurs|4|Date d'expiration|01/01/1980|Statut|Licence corrompue"}, vus)
+        Assert.Equal({"Licence LIC_WIN_Soft|Numéro d'installation||Nombre d'utilisateurs|4|Date d'expiration|01/01/1980|Statut|Licence corrompue"}, vus)
     End Sub
 
     ' ---------------------------------------------------------------- Lanceur, extensions, fichiers versionnés
@@ -318,8 +318,8 @@ Public Class LorriNoLicenceTests
 
     <Fact>
     Public Sub LanceAddonInstallsOnFirstRunThenRefreshesAndStarts()
-        Const A As String = "LIC_S21L"
-        Dim appli As String = Dossier("LIC_S21L_appli"), serveur As String = Dossier("LIC_S21L_serveur")
+        Const A As String = "LIC_LANCE"
+        Dim appli As String = Dossier("LIC_LANCE_appli"), serveur As String = Dossier("LIC_LANCE_serveur")
         Dim temp As String = Path.Combine(Path.GetTempPath(), A)
         If Directory.Exists(temp) Then Directory.Delete(temp, True)
         Dim trace As String = Path.Combine(serveur, "lance.txt")
@@ -374,7 +374,7 @@ Public Class LorriNoLicenceTests
 
     <Fact>
     Public Sub VersionedFilesGoToTheSharedFolderOnlyForManagerOrForcedThenBackLocally()
-        Dim base As String = Dossier("LIC_S21V")
+        Dim base As String = Dossier("LIC_VERSIONS")
         Dim partage As String = Path.Combine(base, "partage"), local As String = Path.Combine(base, "local"), src As String = Path.Combine(base, "src")
         Directory.CreateDirectory(Path.Combine(partage, "sous")) : Directory.CreateDirectory(local) : Directory.CreateDirectory(src)
         File.WriteAllText(Path.Combine(partage, "Outil.ver"), "1.0")
@@ -428,27 +428,27 @@ Public Class LorriNoLicenceTests
 
     <Fact>
     Public Sub LoadExtensionStartsTheExtensionInItsOwnDomainOnTheSameConnections()
-        Const X As String = "LIC_S21X"
+        Const X As String = "LIC_EXT"
         ConnectAddOn(X).UseTrusted = True
         Dim base As String = Dossier(X), defaut As String = Path.Combine(base, "defaut"), bin As String = AppDomain.CurrentDomain.BaseDirectory
         Directory.CreateDirectory(defaut)
         Dim deps() As String = {"LorriNo.dll", "ObsaTix.dll", "Interop.SAPquadaTec.dll", "SAPbouiCOM.dll", "ADODB.dll", "ADOX.dll", "Shell32.dll"}
-        Compile("namespace LIC_S21X { public class Ext : LorriNo.clsExtensionBase { public override bool LoadFilter() { " &
-                "sboapp.MessageBox(System.AppDomain.CurrentDomain.FriendlyName + ""|"" + LorriNo.SBOTools.SBOcomp.CompanyDB + ""|"" + FilePath(""regles.txt"").Replace('\\', '/') + ""|"" + adocnSBO.ConnectionString.Contains(""Catalog=LIC_S21X"")); return true; } } }",
+        Compile("namespace LIC_EXT { public class Ext : LorriNo.clsExtensionBase { public override bool LoadFilter() { " &
+                "sboapp.MessageBox(System.AppDomain.CurrentDomain.FriendlyName + ""|"" + LorriNo.SBOTools.SBOcomp.CompanyDB + ""|"" + FilePath(""regles.txt"").Replace('\\', '/') + ""|"" + adocnSBO.ConnectionString.Contains(""Catalog=LIC_EXT"")); return true; } } }",
                 Path.Combine(defaut, X & ".dll"), deps.Take(5).Select(Function(f) Path.Combine(bin, f)).ToArray())
         File.WriteAllText(Path.Combine(defaut, X & ".ver.xml"), "<Extension><Version>1.0</Version><FilesDependencies>" &
                           String.Concat(deps.Select(Function(f) "<File>" & Path.Combine(bin, f) & "</File>")) & "</FilesDependencies></Extension>")
         ' Le dossier de l'utilisateur (ApplicationData) est pris dans le dossier du test ; sa copie d'un fichier passe avant celle par défaut
         Dim conf As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(base, "config"))
-        Directory.CreateDirectory(Path.Combine(base, "config", "ZalteRen", "LIC_S21X_App"))
-        File.WriteAllText(Path.Combine(base, "config", "ZalteRen", "LIC_S21X_App", "regles.txt"), "")
+        Directory.CreateDirectory(Path.Combine(base, "config", "ZalteRen", "LIC_EXT_App"))
+        File.WriteAllText(Path.Combine(base, "config", "ZalteRen", "LIC_EXT_App", "regles.txt"), "")
         Try
-            Dim ext As clsExtensionBase = SBOTools.LoadExtension(X, "Ext", "LIC_S21X_App", defaut)
+            Dim ext As clsExtensionBase = SBOTools.LoadExtension(X, "Ext", "LIC_EXT_App", defaut)
             Assert.True(ext.LoadFilter())
-            Assert.Equal(X & "|" & X & "|" & base & "/config/ZalteRen/LIC_S21X_App/regles.txt|True", SBOTools.SBOapp.LastMessageBox)
+            Assert.Equal(X & "|" & X & "|" & base & "/config/ZalteRen/LIC_EXT_App/regles.txt|True", SBOTools.SBOapp.LastMessageBox)
             Assert.Equal("1.0", File.ReadAllText(Path.Combine(base, "config", "ZalteRen", "x64", "Shared", X, X & ".ver.xml")))
-            Assert.True(File.Exists(Path.Combine(base, "config", "ZalteRen", "x64", "LIC_S21X_App", X, "LorriNo.dll")))
+            Assert.True(File.Exists(Path.Combine(base, "config", "ZalteRen", "x64", "LIC_EXT_App", X, "LorriNo.dll")))
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", conf)
             Directory.Delete(base, True)
