@@ -64,7 +64,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub CheckInstallCreatesTableFieldsValidValuesAndKeyThenFindsNothingToDo()
-        ConnectAddOn("MD_S6")
+        ConnectAddOn("MD_INSTALL")
         Dim f As String = WriteDefs(Defs)
         Dim lSeen As List(Of String) = AnswerConfirmation(True)
         Assert.True(SBOTools.CheckInstall(f))
@@ -84,7 +84,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub LaterDefinitionsAddOnlyTheMissingFieldsAndKeys()
-        ConnectAddOn("MD_S6B")
+        ConnectAddOn("MD_AJOUT")
         SBOTools.CheckInstall(WriteDefs(Defs), False, False)
         Dim lSeen As List(Of String) = AnswerConfirmation(True)
         Assert.True(SBOTools.CheckInstall(WriteDefs(Defs & vbLf &
@@ -105,7 +105,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub RefusedConfirmationCreatesNothing()
-        ConnectAddOn("MD_S6R")
+        ConnectAddOn("MD_REFUS")
         Dim lSeen As List(Of String) = AnswerConfirmation(False, 2)
         Assert.False(SBOTools.CheckInstall(WriteDefs(Defs)))
         Assert.Equal(2, lSeen.Count)
@@ -119,7 +119,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub ServiceContractsCheckInstallReadsItsFileBesideTheProgram()
-        ConnectAddOn("MD_S6SC")
+        ConnectAddOn("MD_CONTRATS")
         Assert.True(SBOTools.DI.ServiceContracts.CheckInstall(False))
         For Each c As String In {"B1Version", "DraftValue", "FrozenValue", "ApprovedValue", "TerminatedValue"}
             Assert.True(SBOTools.UDFExists("OPT1_CTR_STATUS", c), c)
@@ -132,7 +132,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub UserTableFieldAndIndexHelpers()
-        ConnectAddOn("MD_S5")
+        ConnectAddOn("MD_OUTILS")
         Assert.True(SBOTools.CheckInstall(WriteDefs(Defs), False, False))
         Assert.True(SBOTools.UDTExists("ixvinor_mdt"))
         Assert.False(SBOTools.UDTExists("IXVINOR_AUTRE"))
@@ -178,7 +178,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub Opt1TablesGetTheirAtPrefixInEveryHelper()
-        ConnectAddOn("MD_S5O")
+        ConnectAddOn("MD_OPT1")
         SBOTools.CheckInstall(WriteDefs(Defs.Replace("IXVINOR_MDT", "OPT1_MDT")), False, False)
         Assert.True(SBOTools.UDFExists("opt1_mdt", "Qte"))
         Assert.True(SBOTools.ValidValueExists("OPT1_MDT", "Statut", "C"))
@@ -194,7 +194,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub AdoConnectionFromTheDICompanyCountsAndExportsQueriesUsingAnObject()
-        ConnectAddOn("MD_S7")
+        ConnectAddOn("MD_ADO")
         SBOTools.SBOcomp.UseTrusted = True
         SBOTools.ADO.ADOcnSBO = Nothing
         Try
@@ -208,7 +208,7 @@ Public Class LorriNoMetadataTests
 
             Assert.Equal(0, SBOTools.CheckFormatedSearch("MD", "Vue", "SELECT * FROM MD_VUE T0"))
             Assert.Equal(0, SBOTools.CheckFormatedSearch("MD", "Autre", "SELECT * FROM OITM"))
-            Dim f As String = Path.Combine(Path.GetTempPath(), "b1apl-tests", "md_s7_export.sql")
+            Dim f As String = Path.Combine(Path.GetTempPath(), "b1apl-tests", "md_ado_export.sql")
             IO.File.Delete(f)
             ' La partie « champs » lit le catalogue de SQL Server (sys.databases) : elle ne va pas au bout sur SQLite.
             Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() SBOTools.ADO.ExportParamsUsedBySQLObjects({"MD_VUE"}, f))
@@ -223,7 +223,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub CheckFormatedSearchCreatesCategoryQueryAndAttachmentThenExecuteUserQueryRunsItsMenu()
-        ConnectAddOn("MD_S12")
+        ConnectAddOn("MD_REQUETES")
         Assert.Equal(0, SBOTools.UI.UserQueries.CheckFormatedSearch("MD Requêtes", "Articles", "SELECT ItemCode FROM OITM", "139", "38", "1", "3"))
         Dim lKey As String = SBOTools.GetSelect("SELECT IntrnalKey FROM OUQR Q JOIN OQCN C ON C.CategoryId=Q.QCategory WHERE C.CatName='MD Requêtes' AND Q.QName='Articles'")
         Assert.NotEqual("", lKey)
@@ -255,7 +255,7 @@ Public Class LorriNoMetadataTests
 
     <Fact>
     Public Sub UserTableFormsAndHeaderFieldsInFormattedSearches()
-        ConnectAddOn("MD_S12U")
+        ConnectAddOn("MD_FORMTABLE")
         SBOTools.CheckInstall(WriteDefs(Defs), False, False)
         Dim lForm As String = (11000 + CInt(SBOTools.GetSelect("SELECT TblNum FROM OUTB WHERE TableName='IXVINOR_MDT'"))).ToString
         ' Table utilisateur : formulaire 11000+TblNum, l'item donné devient la colonne de la matrice « 3 ».
