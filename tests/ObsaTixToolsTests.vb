@@ -33,10 +33,10 @@ Public Class ObsaTixToolsTests
 
     <Fact>
     Public Sub CreateADOCnx_OuvreLaBaseDeSocieteParSesParametres()
-        NewCompanyCnx("OBSATIX_O1")
-        Assert.Equal("Provider=SQLNCLI11;Data Source=.;User ID=sa;Password=mdp;Initial Catalog=OBSATIX_O1",
-                     ADOTools.BuildConnectionString(".", ST.MSSQL2012, "sa", "mdp", False, "OBSATIX_O1"))
-        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(".", ST.MSSQL2012, "sa", "mdp", False, "OBSATIX_O1")
+        NewCompanyCnx("OBSATIX_CNX")
+        Assert.Equal("Provider=SQLNCLI11;Data Source=.;User ID=sa;Password=mdp;Initial Catalog=OBSATIX_CNX",
+                     ADOTools.BuildConnectionString(".", ST.MSSQL2012, "sa", "mdp", False, "OBSATIX_CNX"))
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(".", ST.MSSQL2012, "sa", "mdp", False, "OBSATIX_CNX")
         cn.Execute("CREATE TABLE OADM (CompnyName VARCHAR(100))")
         cn.Execute("INSERT INTO OADM VALUES ('Société ''A''')")
         Assert.Equal("Société 'A'", ADOTools.GetSelect(cn, "SELECT CompnyName FROM OADM"))
@@ -57,7 +57,7 @@ Public Class ObsaTixToolsTests
 
     <Fact>
     Public Sub ScriptRequetesCsvEtBlob_SurLaBaseDeSociete()
-        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O3J"))
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_SCRIPT"))
         ADOTools.SqlExecuteScript(cn, Script("CREATE TABLE OITM (ItemCode VARCHAR(20), ItemName VARCHAR(100), Prix DECIMAL(10,2), Photo BLOB)", "go",
                                              "INSERT INTO OITM VALUES ('A1', 'Vis ""6 pans""', 1.5, x'89504E47')", " GO ", "INSERT INTO OITM VALUES ('B2', 'Écrou', 0.25, NULL)"))
         Dim dt As DataTable = ADOTools.QueryToDataTable("SELECT ItemCode, Prix FROM OITM ORDER BY ItemCode", cn, "OITM")
@@ -84,13 +84,13 @@ Public Class ObsaTixToolsTests
     <Fact>
     Public Sub AdoNetEtRecordsetOdbc_SurMariaDB()
         Using cn = OdbcOuverte()
-            ADONETTools.SqlExecuteScript(cn, Script("DROP TABLE IF EXISTS T_O4", "GO", "CREATE TABLE T_O4 (Code VARCHAR(10), Qte INT)", "GO", "INSERT INTO T_O4 VALUES ('A', 3), ('B', 5)"))
-            Assert.Equal("8", ADONETTools.GetSelect(cn, "SELECT SUM(Qte) FROM T_O4"))
-            Assert.True(ADONETTools.Exists(cn, "SELECT 1 FROM T_O4 WHERE Code = 'B'"))
-            Assert.Equal(2, ADONETTools.QueryToDataTable(cn, "SELECT * FROM T_O4", "T_O4").Rows.Count)
+            ADONETTools.SqlExecuteScript(cn, Script("DROP TABLE IF EXISTS T_ADONET", "GO", "CREATE TABLE T_ADONET (Code VARCHAR(10), Qte INT)", "GO", "INSERT INTO T_ADONET VALUES ('A', 3), ('B', 5)"))
+            Assert.Equal("8", ADONETTools.GetSelect(cn, "SELECT SUM(Qte) FROM T_ADONET"))
+            Assert.True(ADONETTools.Exists(cn, "SELECT 1 FROM T_ADONET WHERE Code = 'B'"))
+            Assert.Equal(2, ADONETTools.QueryToDataTable(cn, "SELECT * FROM T_ADONET", "T_ADONET").Rows.Count)
 
             Dim rs As New ADONET_ODBCRecordset
-            rs.Open("SELECT Code, Qte FROM T_O4 ORDER BY Code", cn)
+            rs.Open("SELECT Code, Qte FROM T_ADONET ORDER BY Code", cn)
             Assert.Equal(2L, rs.RecordCount)
             Assert.Equal("integer", rs.Fields(1).Type)
             Dim lu As String = ""
@@ -102,18 +102,18 @@ Public Class ObsaTixToolsTests
             rs.MoveFirst()
             Assert.Equal(2, ADONETTools.RecordSetToDataTable(rs).Rows.Count)
             rs.Close()
-            Assert.Equal("Qte", ADONETTools.GetSchemaTableFromQuery(cn, "SELECT * FROM T_O4").Rows(1)("ColumnName"))
+            Assert.Equal("Qte", ADONETTools.GetSchemaTableFromQuery(cn, "SELECT * FROM T_ADONET").Rows(1)("ColumnName"))
         End Using
     End Sub
 
     <Fact>
     Public Sub BackgroundExecuteOdbc_SurMariaDB()
         Using cn = OdbcOuverte()
-            ADONETTools.SqlExecute(cn, "DROP TABLE IF EXISTS BGX_O4")
-            ADONETTools.SqlExecute(cn, "CREATE TABLE BGX_O4 (Code VARCHAR(10))")
-            ADONETTools.Background_Execute(cn, "INSERT INTO BGX_O4 VALUES ('A')")
+            ADONETTools.SqlExecute(cn, "DROP TABLE IF EXISTS BGX_TABLE")
+            ADONETTools.SqlExecute(cn, "CREATE TABLE BGX_TABLE (Code VARCHAR(10))")
+            ADONETTools.Background_Execute(cn, "INSERT INTO BGX_TABLE VALUES ('A')")
             Assert.Equal(ADONETTools.enBackground_Execute_Return.Ok, ADONETTools.Background_Execute_Return)
-            Assert.Equal("A", ADONETTools.GetSelect(cn, "SELECT Code FROM BGX_O4"))
+            Assert.Equal("A", ADONETTools.GetSelect(cn, "SELECT Code FROM BGX_TABLE"))
             ADONETTools.Background_Execute(cn, "INSERT INTO BGX_ABSENTE VALUES ('A')")
             Assert.Equal(ADONETTools.enBackground_Execute_Return.Failed, ADONETTools.Background_Execute_Return)
             Assert.Contains("BGX_ABSENTE", ADONETTools.LastErrorString)
@@ -123,29 +123,29 @@ Public Class ObsaTixToolsTests
     <Fact>
     Public Sub CatalogueMySQL_SurMariaDB()
         Dim cn As ADODB.Connection = Maria()
-        CreeObjetsMySQL(cn, "O5")
+        CreeObjetsMySQL(cn, "CATALOGUE")
         Assert.Contains(DB, ADOTools.GetDataBasesList(cn, ST.MySQL))
         Assert.True(ADOTools.DataBaseExists(cn, DB, ST.MySQL))
-        Assert.True(ADOTools.TableExists(cn, DB, "T_O5", ST.MySQL))
+        Assert.True(ADOTools.TableExists(cn, DB, "T_CATALOGUE", ST.MySQL))
         Assert.False(ADOTools.TableExists(cn, DB, "T_ABSENTE", ST.MySQL))
-        Assert.True(ADOTools.ColumnExists(cn, DB, "T_O5", "Note", ST.MySQL))
-        Assert.False(ADOTools.ColumnIsNullable(cn, DB, "T_O5", "Code", ST.MySQL))
-        Assert.True(ADOTools.ColumnIsNullable(cn, DB, "T_O5", "Note", ST.MySQL))
-        Assert.Equal(20, ADOTools.ColumnSize(cn, DB, "T_O5", "Code", ST.MySQL))
-        Assert.Equal(Integer.MaxValue, ADOTools.ColumnSize(cn, DB, "T_O5", "Note", ST.MySQL))
-        Assert.True(ADOTools.ProcedureExists(cn, DB, "P_O5", ST.MySQL))
-        Assert.True(ADOTools.FunctionExists(cn, DB, "F_O5", ST.MySQL))
-        Assert.False(ADOTools.FunctionExists(cn, DB, "P_O5", ST.MySQL))
-        Assert.True(ADOTools.ViewExists(cn, DB, "V_O5", ST.MySQL))
-        Assert.True(ADOTools.TriggerExists(cn, DB, "TR_O5", ST.MySQL))
+        Assert.True(ADOTools.ColumnExists(cn, DB, "T_CATALOGUE", "Note", ST.MySQL))
+        Assert.False(ADOTools.ColumnIsNullable(cn, DB, "T_CATALOGUE", "Code", ST.MySQL))
+        Assert.True(ADOTools.ColumnIsNullable(cn, DB, "T_CATALOGUE", "Note", ST.MySQL))
+        Assert.Equal(20, ADOTools.ColumnSize(cn, DB, "T_CATALOGUE", "Code", ST.MySQL))
+        Assert.Equal(Integer.MaxValue, ADOTools.ColumnSize(cn, DB, "T_CATALOGUE", "Note", ST.MySQL))
+        Assert.True(ADOTools.ProcedureExists(cn, DB, "P_CATALOGUE", ST.MySQL))
+        Assert.True(ADOTools.FunctionExists(cn, DB, "F_CATALOGUE", ST.MySQL))
+        Assert.False(ADOTools.FunctionExists(cn, DB, "P_CATALOGUE", ST.MySQL))
+        Assert.True(ADOTools.ViewExists(cn, DB, "V_CATALOGUE", ST.MySQL))
+        Assert.True(ADOTools.TriggerExists(cn, DB, "TR_CATALOGUE", ST.MySQL))
         Using o = OdbcOuverte()
             Dim my = ADONETTools.en_DataServerTypes.MySQL
-            Assert.True(ADONETTools.TableExists(o, DB, "T_O5", my))
-            Assert.True(ADONETTools.ProcedureExists(o, DB, "P_O5", my))
-            Assert.True(ADONETTools.FunctionExists(o, DB, "F_O5", my))
-            Assert.True(ADONETTools.ViewExists(o, DB, "V_O5", my))
+            Assert.True(ADONETTools.TableExists(o, DB, "T_CATALOGUE", my))
+            Assert.True(ADONETTools.ProcedureExists(o, DB, "P_CATALOGUE", my))
+            Assert.True(ADONETTools.FunctionExists(o, DB, "F_CATALOGUE", my))
+            Assert.True(ADONETTools.ViewExists(o, DB, "V_CATALOGUE", my))
             ADONETTools.SqlExecute(o, "SET SESSION sql_mode = CONCAT(@@sql_mode, ',ANSI_QUOTES')")
-            Assert.True(ADONETTools.TableExists(o, """T_O5"""))
+            Assert.True(ADONETTools.TableExists(o, """T_CATALOGUE"""))
             Assert.False(ADONETTools.TableExists(o, """T_ABSENTE"""))
         End Using
     End Sub
@@ -153,22 +153,22 @@ Public Class ObsaTixToolsTests
     <Fact>
     Public Sub ChangementsDeSchema_MariaDBEtBaseDeSociete()
         Dim cn As ADODB.Connection = Maria()
-        CreeObjetsMySQL(cn, "O6")
+        CreeObjetsMySQL(cn, "SCHEMA")
         ADOTools.SetCurrentDataBase(cn, DB, ST.MySQL)
-        ADOTools.AddColumn(cn, DB, "T_O6", "Prix", "DECIMAL(10,2) NULL", ST.MySQL)
-        ADOTools.ModifyColumn(cn, DB, "T_O6", "Code", "VARCHAR(40) NULL", ST.MySQL)
-        Assert.True(ADOTools.ColumnExists(cn, DB, "T_O6", "Prix", ST.MySQL))
-        Assert.Equal(40, ADOTools.ColumnSize(cn, DB, "T_O6", "Code", ST.MySQL))
-        Assert.True(ADOTools.ColumnIsNullable(cn, DB, "T_O6", "Code", ST.MySQL))
-        ADOTools.DropTrigger(cn, DB, "TR_O6", ST.MySQL)
-        ADOTools.DropView(cn, DB, "V_O6", ST.MySQL)
-        ADOTools.DropProcedure(cn, DB, "P_O6", ST.MySQL)
-        ADOTools.DropFunction(cn, DB, "F_O6", ST.MySQL)
-        Assert.False(ADOTools.TriggerExists(cn, DB, "TR_O6", ST.MySQL) OrElse ADOTools.ViewExists(cn, DB, "V_O6", ST.MySQL) OrElse
-                     ADOTools.ProcedureExists(cn, DB, "P_O6", ST.MySQL) OrElse ADOTools.FunctionExists(cn, DB, "F_O6", ST.MySQL))
+        ADOTools.AddColumn(cn, DB, "T_SCHEMA", "Prix", "DECIMAL(10,2) NULL", ST.MySQL)
+        ADOTools.ModifyColumn(cn, DB, "T_SCHEMA", "Code", "VARCHAR(40) NULL", ST.MySQL)
+        Assert.True(ADOTools.ColumnExists(cn, DB, "T_SCHEMA", "Prix", ST.MySQL))
+        Assert.Equal(40, ADOTools.ColumnSize(cn, DB, "T_SCHEMA", "Code", ST.MySQL))
+        Assert.True(ADOTools.ColumnIsNullable(cn, DB, "T_SCHEMA", "Code", ST.MySQL))
+        ADOTools.DropTrigger(cn, DB, "TR_SCHEMA", ST.MySQL)
+        ADOTools.DropView(cn, DB, "V_SCHEMA", ST.MySQL)
+        ADOTools.DropProcedure(cn, DB, "P_SCHEMA", ST.MySQL)
+        ADOTools.DropFunction(cn, DB, "F_SCHEMA", ST.MySQL)
+        Assert.False(ADOTools.TriggerExists(cn, DB, "TR_SCHEMA", ST.MySQL) OrElse ADOTools.ViewExists(cn, DB, "V_SCHEMA", ST.MySQL) OrElse
+                     ADOTools.ProcedureExists(cn, DB, "P_SCHEMA", ST.MySQL) OrElse ADOTools.FunctionExists(cn, DB, "F_SCHEMA", ST.MySQL))
 
         ' Base de société : table créée depuis un DataTable, champ recodé par table de correspondance, index
-        Dim cs As String = NewCompanyCnx("OBSATIX_O6"), s As ADODB.Connection = ADOTools.CreateADOCnx(cs)
+        Dim cs As String = NewCompanyCnx("OBSATIX_SCHEMA"), s As ADODB.Connection = ADOTools.CreateADOCnx(cs)
         Dim dt As New DataTable("T_ZONES")
         dt.Columns.Add("Id", GetType(Integer)).AutoIncrement = True
         dt.Columns("Id").AllowDBNull = False
@@ -188,7 +188,7 @@ Public Class ObsaTixToolsTests
 
     <Fact>
     Public Sub CopyTableEtSynchroQuerying_EntreDeuxBasesDeSociete()
-        Dim src As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8S")), dst As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8D"))
+        Dim src As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_SRC")), dst As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_DST"))
         src.Execute("CREATE TABLE OPLN (ListNum INTEGER, ListName VARCHAR(32), Factor REAL, ValidFor DATETIME, Remarque VARCHAR(50))")
         src.Execute("INSERT INTO OPLN VALUES (1, 'Prix d''achat', 1.5, '2020-12-31 08:30:00', NULL), (2, 'Public', 2, NULL, 'x')")
         dst.Execute("CREATE TABLE OPLN (Ancienne INTEGER)")
@@ -206,7 +206,7 @@ Public Class ObsaTixToolsTests
 
     <Fact>
     Public Sub DataTableToDBEtDataTableToSQL_EcriventLesLignes()
-        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8T"))
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_DATATABLE"))
         cn.Execute("CREATE TABLE ITM1 (ItemCode VARCHAR(20), PriceList INTEGER, Price REAL, MajLe DATETIME, PRIMARY KEY (ItemCode, PriceList))")
         cn.Execute("INSERT INTO ITM1 VALUES ('A1', 1, 10, NULL)")
         Dim dt As New DataTable("ITM1")
@@ -229,7 +229,7 @@ Public Class ObsaTixToolsTests
 
     <Fact>
     Public Sub DataSetToDB_AvanceLaBarreGlobaleParTable()
-        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O8DS"))
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_DATASET"))
         Dim ds As New DataSet
         For Each nom In {"OWHS", "OCRD"}
             cn.Execute("CREATE TABLE " & nom & " (Code VARCHAR(10))")
@@ -246,39 +246,39 @@ Public Class ObsaTixToolsTests
     <Fact>
     Public Sub CopyTableOdbc_SurMariaDB()
         Using cn = OdbcOuverte()
-            For Each req In {"SET SESSION sql_mode = CONCAT(@@sql_mode, ',ANSI_QUOTES')", "DROP TABLE IF EXISTS T_O8_SRC", "DROP TABLE IF EXISTS T_O8_DST",
-                             "CREATE TABLE T_O8_SRC (Code VARCHAR(20), Qte INT, Prix DECIMAL(10,2), Le DATE, Note VARCHAR(10))",
-                             "INSERT INTO T_O8_SRC VALUES ('l''été', 2, 12.5, '2020-12-31', NULL)", "CREATE TABLE T_O8_DST (Ancienne INT)"}
+            For Each req In {"SET SESSION sql_mode = CONCAT(@@sql_mode, ',ANSI_QUOTES')", "DROP TABLE IF EXISTS T_COPIE_SRC", "DROP TABLE IF EXISTS T_COPIE_DST",
+                             "CREATE TABLE T_COPIE_SRC (Code VARCHAR(20), Qte INT, Prix DECIMAL(10,2), Le DATE, Note VARCHAR(10))",
+                             "INSERT INTO T_COPIE_SRC VALUES ('l''été', 2, 12.5, '2020-12-31', NULL)", "CREATE TABLE T_COPIE_DST (Ancienne INT)"}
                 ADONETTools.SqlExecute(cn, req)
             Next
-            Assert.True(ADONETTools.CopyTable(cn, cn, "T_O8_SRC", "T_O8_DST", "SQL", Nothing, "", False, Nothing, False, False, False, """", """", """", """"), ADONETTools.LastErrorString)
-            Dim r As DataRow = ADONETTools.QueryToDataTable(cn, "SELECT * FROM T_O8_DST").Rows(0)
+            Assert.True(ADONETTools.CopyTable(cn, cn, "T_COPIE_SRC", "T_COPIE_DST", "SQL", Nothing, "", False, Nothing, False, False, False, """", """", """", """"), ADONETTools.LastErrorString)
+            Dim r As DataRow = ADONETTools.QueryToDataTable(cn, "SELECT * FROM T_COPIE_DST").Rows(0)
             Assert.Equal({"l'été", "2", "12.50", "2020-12-31", ""}, {r("Code"), r("Qte").ToString, CDec(r("Prix")).ToString(Globalization.CultureInfo.InvariantCulture), CDate(r("Le")).ToString("yyyy-MM-dd"), r("Note")})
         End Using
     End Sub
 
     <Fact>
     Public Sub InstructionsPreparees_AdoEtOdbc()
-        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O9"))
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_PREPA"))
         cn.Execute("CREATE TABLE OCRD (CardCode VARCHAR(15), Solde REAL)")
-        Dim ins = ADOTools.Statement.Add("O9_INS", "INSERT INTO OCRD VALUES (?, ?)", cn)
+        Dim ins = ADOTools.Statement.Add("PREPA_INS", "INSERT INTO OCRD VALUES (?, ?)", cn)
         ins.SetParams(0, "C001") : ins.SetParams(1, 0) : ins.ExecuteNonQuery()
         ins.SetParams(0, "C002") : ins.SetParams(1, 150.5) : ins.ExecuteNonQuery()
-        Dim sel = ADOTools.Statement.Add("O9_SEL", "SELECT Solde FROM OCRD WHERE CardCode = ?", cn)
+        Dim sel = ADOTools.Statement.Add("PREPA_SEL", "SELECT Solde FROM OCRD WHERE CardCode = ?", cn)
         sel.SetParams(0, "C002")
-        Assert.Equal(150.5, CDbl(ADOTools.Statement.PreparedStatement("O9_SEL").ExecuteQuery().Fields(0).Value))
+        Assert.Equal(150.5, CDbl(ADOTools.Statement.PreparedStatement("PREPA_SEL").ExecuteQuery().Fields(0).Value))
         Assert.Equal(0.0, CDbl(ADOTools.GetSelect(cn, "SELECT Solde FROM OCRD WHERE CardCode = 'C001'")))
-        ADOTools.Statement.remove("O9_INS") : ADOTools.Statement.remove("O9_SEL")
-        Assert.False(ADOTools.Statement.Exists("O9_SEL"))
+        ADOTools.Statement.remove("PREPA_INS") : ADOTools.Statement.remove("PREPA_SEL")
+        Assert.False(ADOTools.Statement.Exists("PREPA_SEL"))
 
         Using o = OdbcOuverte()
-            ADONETTools.SqlExecute(o, "DROP TABLE IF EXISTS T_O9")
-            ADONETTools.SqlExecute(o, "CREATE TABLE T_O9 (Code VARCHAR(15), Qte INT NULL)")
-            Dim st = ADONETTools.Statement.Add("O9_ODBC", "INSERT INTO T_O9 VALUES (?, ?)", o)
+            ADONETTools.SqlExecute(o, "DROP TABLE IF EXISTS T_PREPA")
+            ADONETTools.SqlExecute(o, "CREATE TABLE T_PREPA (Code VARCHAR(15), Qte INT NULL)")
+            Dim st = ADONETTools.Statement.Add("PREPA_ODBC", "INSERT INTO T_PREPA VALUES (?, ?)", o)
             st.SetParams("Code", "B") : st.SetParams("Qte", Nothing) : st.ExecuteNonQuery()
             st.SetParams("Code", "A") : st.SetParams("Qte", 0) : st.ExecuteNonQuery()
-            ADONETTools.Statement.remove("O9_ODBC")
-            Assert.Equal("A=0;B=", String.Join(";", ADONETTools.QueryToDataTable(o, "SELECT Code, Qte FROM T_O9 ORDER BY Code").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "=" & r(1).ToString)))
+            ADONETTools.Statement.remove("PREPA_ODBC")
+            Assert.Equal("A=0;B=", String.Join(";", ADONETTools.QueryToDataTable(o, "SELECT Code, Qte FROM T_PREPA ORDER BY Code").Rows.Cast(Of DataRow).Select(Function(r) r(0) & "=" & r(1).ToString)))
         End Using
     End Sub
 
@@ -295,7 +295,7 @@ Public Class ObsaTixToolsTests
 
     <Fact>
     Public Sub DiffTables_ListeLesEcarts()
-        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O10D"))
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_DIFF"))
         cn.Execute("CREATE TABLE REF (ItemCode VARCHAR(10), ItemName VARCHAR(20), Price REAL)")
         cn.Execute("INSERT INTO REF VALUES ('A1', 'Vis', 10), ('B2', 'Écrou', 4), ('C3', 'Clou', 2)")
         cn.Execute("CREATE TABLE CTRL (ItemCode VARCHAR(10), ItemName VARCHAR(20), Price REAL)")
@@ -307,7 +307,7 @@ Public Class ObsaTixToolsTests
 
     <Fact>
     Public Sub ListesEtGrilles_WinForms()
-        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_O11"))
+        Dim cn As ADODB.Connection = ADOTools.CreateADOCnx(NewCompanyCnx("OBSATIX_LISTES"))
         cn.Execute("CREATE TABLE OWHS (WhsCode VARCHAR(8), WhsName VARCHAR(50))")
         cn.Execute("INSERT INTO OWHS VALUES ('01', 'Central'), ('02', 'Annexe')")
         Using cb As New ComboBox
@@ -426,11 +426,11 @@ Public Class ObsaTixToolsTests
         Assert.Throws(Of Exception)(Function() ADONETTools.GetConnectionStringFromParameters(GetType(String), "srv", "u", "p", False))
         Assert.Throws(Of Exception)(Function() ADOTools.SimplifiedServerType(ST.ACCESS))
         Dim cn As ADODB.Connection = Maria()
-        Assert.Throws(Of Exception)(Function() ADOTools.GetParametersOfProcedure(cn, DB, "P_O5", ST.MySQL))
+        Assert.Throws(Of Exception)(Function() ADOTools.GetParametersOfProcedure(cn, DB, "P_CATALOGUE", ST.MySQL))
         Assert.Throws(Of Exception)(Function() ADOTools.TypeExists(cn, DB, "T", ST.MSSQL))
         Assert.Throws(Of InvalidOperationException)(Function() ADOTools.GetForeignKeys(cn, DB, "T", ST.MySQL))
         Assert.Throws(Of InvalidOperationException)(Sub() ADOTools.AddForeignKey(cn, DB, New ADOTools.FKDefinition, ST.MySQL))
-        Assert.Throws(Of Exception)(Function() ADOTools.ObjectsDependant(cn, DB, "V_O5", ST.MySQL))
-        Assert.Throws(Of Exception)(Sub() ADOTools.RenameSQLObject(cn, DB, "V_O5", "V_O5B", , , ST.ACCESS))
+        Assert.Throws(Of Exception)(Function() ADOTools.ObjectsDependant(cn, DB, "V_CATALOGUE", ST.MySQL))
+        Assert.Throws(Of Exception)(Sub() ADOTools.RenameSQLObject(cn, DB, "V_CATALOGUE", "V_CATALOGUEB", , , ST.ACCESS))
     End Sub
 End Class
