@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports LorriNo
 
-''' <summary>S18 : Ecotaxe et DEEE/SORECOP (clsEcotaxe, SBOTools.ParamsStdO1, frmEcotaxe*), sur les stand-ins comme une extension.</summary>
+''' <summary>Ecotaxe et DEEE/SORECOP (clsEcotaxe, SBOTools.ParamsStdO1, frmEcotaxe*), sur les stand-ins comme une extension.</summary>
 Public Class EcotaxeTests
 
     ''' <summary>Joue l'utilisateur : chaque fenêtre qui s'ouvre passe une fois à pRepond ; une erreur y est gardée et ferme la fenêtre.</summary>
@@ -115,9 +115,9 @@ Public Class EcotaxeTests
     End Function
 
     <Fact>
-    Public Sub S18_InstallMovesTheOldDEEEAndSORECOPRulesIntoTheUDO()
+    Public Sub InstallMovesTheOldDEEEAndSORECOPRulesIntoTheUDO()
         Using u As New Utilisateur(Sub(f) Repond(f))
-            Dim ex() As Exception = Installe("ECO_S18", u)
+            Dim ex() As Exception = Installe("ECO_INSTALL", u)
             ' 1er lancement : TUs/ZUs, UDO et reprise des règles ; la 2e passe lit la taille de Code dans le catalogue SQL Server
             Assert.Contains("(2ème passe)", ex(0).Message)
             Assert.Equal(clsEcotaxe.en_EcotaxeManagement.Ecotaxe_UDO, clsEcotaxe.GetEcotaxeManagementInCompany(SBOTools.SBOcomp))

@@ -1,7 +1,7 @@
 Imports LorriNo
 Imports System.Windows.Forms
 
-''' <summary>LorriNo S5–S7 et S12 : tables et champs utilisateur, installation depuis un .o1umd, objets SQL, requêtes et recherches formatées.</summary>
+''' <summary>LorriNo : tables et champs utilisateur, installation depuis un .o1umd, objets SQL, requêtes et recherches formatées.</summary>
 Public Class LorriNoMetadataTests
     Implements IDisposable
 
@@ -63,8 +63,8 @@ Public Class LorriNoMetadataTests
     End Function
 
     <Fact>
-    Public Sub S6_CheckInstallCreatesTableFieldsValidValuesAndKeyThenFindsNothingToDo()
-        ConnectAddOn("MD_S6")
+    Public Sub CheckInstallCreatesTableFieldsValidValuesAndKeyThenFindsNothingToDo()
+        ConnectAddOn("MD_INSTALL")
         Dim f As String = WriteDefs(Defs)
         Dim lSeen As List(Of String) = AnswerConfirmation(True)
         Assert.True(SBOTools.CheckInstall(f))
@@ -83,8 +83,8 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S6_LaterDefinitionsAddOnlyTheMissingFieldsAndKeys()
-        ConnectAddOn("MD_S6B")
+    Public Sub LaterDefinitionsAddOnlyTheMissingFieldsAndKeys()
+        ConnectAddOn("MD_AJOUT")
         SBOTools.CheckInstall(WriteDefs(Defs), False, False)
         Dim lSeen As List(Of String) = AnswerConfirmation(True)
         Assert.True(SBOTools.CheckInstall(WriteDefs(Defs & vbLf &
@@ -104,8 +104,8 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S6_RefusedConfirmationCreatesNothing()
-        ConnectAddOn("MD_S6R")
+    Public Sub RefusedConfirmationCreatesNothing()
+        ConnectAddOn("MD_REFUS")
         Dim lSeen As List(Of String) = AnswerConfirmation(False, 2)
         Assert.False(SBOTools.CheckInstall(WriteDefs(Defs)))
         Assert.Equal(2, lSeen.Count)
@@ -118,8 +118,8 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S6_ServiceContractsCheckInstallReadsItsFileBesideTheProgram()
-        ConnectAddOn("MD_S6SC")
+    Public Sub ServiceContractsCheckInstallReadsItsFileBesideTheProgram()
+        ConnectAddOn("MD_CONTRATS")
         Assert.True(SBOTools.DI.ServiceContracts.CheckInstall(False))
         For Each c As String In {"B1Version", "DraftValue", "FrozenValue", "ApprovedValue", "TerminatedValue"}
             Assert.True(SBOTools.UDFExists("OPT1_CTR_STATUS", c), c)
@@ -131,8 +131,8 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S5_UserTableFieldAndIndexHelpers()
-        ConnectAddOn("MD_S5")
+    Public Sub UserTableFieldAndIndexHelpers()
+        ConnectAddOn("MD_OUTILS")
         Assert.True(SBOTools.CheckInstall(WriteDefs(Defs), False, False))
         Assert.True(SBOTools.UDTExists("ixvinor_mdt"))
         Assert.False(SBOTools.UDTExists("IXVINOR_AUTRE"))
@@ -177,8 +177,8 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S5_Opt1TablesGetTheirAtPrefixInEveryHelper()
-        ConnectAddOn("MD_S5O")
+    Public Sub Opt1TablesGetTheirAtPrefixInEveryHelper()
+        ConnectAddOn("MD_OPT1")
         SBOTools.CheckInstall(WriteDefs(Defs.Replace("IXVINOR_MDT", "OPT1_MDT")), False, False)
         Assert.True(SBOTools.UDFExists("opt1_mdt", "Qte"))
         Assert.True(SBOTools.ValidValueExists("OPT1_MDT", "Statut", "C"))
@@ -193,8 +193,8 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S7_AdoConnectionFromTheDICompanyCountsAndExportsQueriesUsingAnObject()
-        ConnectAddOn("MD_S7")
+    Public Sub AdoConnectionFromTheDICompanyCountsAndExportsQueriesUsingAnObject()
+        ConnectAddOn("MD_ADO")
         SBOTools.SBOcomp.UseTrusted = True
         SBOTools.ADO.ADOcnSBO = Nothing
         Try
@@ -208,7 +208,7 @@ Public Class LorriNoMetadataTests
 
             Assert.Equal(0, SBOTools.CheckFormatedSearch("MD", "Vue", "SELECT * FROM MD_VUE T0"))
             Assert.Equal(0, SBOTools.CheckFormatedSearch("MD", "Autre", "SELECT * FROM OITM"))
-            Dim f As String = Path.Combine(Path.GetTempPath(), "b1apl-tests", "md_s7_export.sql")
+            Dim f As String = Path.Combine(Path.GetTempPath(), "b1apl-tests", "md_ado_export.sql")
             IO.File.Delete(f)
             ' La partie « champs » lit le catalogue de SQL Server (sys.databases) : elle ne va pas au bout sur SQLite.
             Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() SBOTools.ADO.ExportParamsUsedBySQLObjects({"MD_VUE"}, f))
@@ -222,8 +222,8 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S12_CheckFormatedSearchCreatesCategoryQueryAndAttachmentThenExecuteUserQueryRunsItsMenu()
-        ConnectAddOn("MD_S12")
+    Public Sub CheckFormatedSearchCreatesCategoryQueryAndAttachmentThenExecuteUserQueryRunsItsMenu()
+        ConnectAddOn("MD_REQUETES")
         Assert.Equal(0, SBOTools.UI.UserQueries.CheckFormatedSearch("MD Requêtes", "Articles", "SELECT ItemCode FROM OITM", "139", "38", "1", "3"))
         Dim lKey As String = SBOTools.GetSelect("SELECT IntrnalKey FROM OUQR Q JOIN OQCN C ON C.CategoryId=Q.QCategory WHERE C.CatName='MD Requêtes' AND Q.QName='Articles'")
         Assert.NotEqual("", lKey)
@@ -254,8 +254,8 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
-    Public Sub S12_UserTableFormsAndHeaderFieldsInFormattedSearches()
-        ConnectAddOn("MD_S12U")
+    Public Sub UserTableFormsAndHeaderFieldsInFormattedSearches()
+        ConnectAddOn("MD_FORMTABLE")
         SBOTools.CheckInstall(WriteDefs(Defs), False, False)
         Dim lForm As String = (11000 + CInt(SBOTools.GetSelect("SELECT TblNum FROM OUTB WHERE TableName='IXVINOR_MDT'"))).ToString
         ' Table utilisateur : formulaire 11000+TblNum, l'item donné devient la colonne de la matrice « 3 ».
