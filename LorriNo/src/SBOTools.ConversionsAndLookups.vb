@@ -234,8 +234,6 @@ Partial Public Class SBOTools
         Dim oSBObob As SAPquadaTec.SBObob
         Dim Rs As SAPquadaTec.Recordset
         oSBObob = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)
-        Rs = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
-        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
 
         Rs = oSBObob.GetItemPrice(pCardCode, pItemCode, pQte, pDateTransaction)
 
@@ -256,8 +254,6 @@ Partial Public Class SBOTools
         Dim oSBObob As SAPquadaTec.SBObob
         Dim Rs As SAPquadaTec.Recordset
         oSBObob = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoBridge)
-        Rs = SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
-        If System.Runtime.InteropServices.Marshal.IsComObject(Rs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Rs)
 
         Rs = oSBObob.GetItemPrice(pCardCode, pItemCode, pQte, pDateTransaction)
 
