@@ -73,19 +73,19 @@ Partial Public Class SBOTools
                 ' Delete followed by insert leaves exactly one row, Code '1'. The update below
                 ' fills it.
                 SQLExec("Insert into ""@OPT1_CTR_STATUS"" (""Code"", ""Name"") values ('1','1')")
-                sqlUpdate = "Update ""@OPT1_CTR_STATUS"" set U_B1Version='" & SBOcomp.Version.ToString & "' "
+                sqlUpdate = "Update ""@OPT1_CTR_STATUS"" set ""U_B1Version""='" & SBOcomp.Version.ToString & "' "
                 ' Only the codes D, F, A and T are written. Any other code leaves its column
                 ' unset.
                 For Each sta As String In DicStatut.Keys
                     Select Case sta
                         Case "D"
-                            sqlUpdate &= ", U_DraftValue=" & DicStatut(sta).ToString
+                            sqlUpdate &= ", ""U_DraftValue""=" & DicStatut(sta).ToString
                         Case "F"
-                            sqlUpdate &= ", U_FrozenValue=" & DicStatut(sta).ToString
+                            sqlUpdate &= ", ""U_FrozenValue""=" & DicStatut(sta).ToString
                         Case "A"
-                            sqlUpdate &= ", U_ApprovedValue=" & DicStatut(sta).ToString
+                            sqlUpdate &= ", ""U_ApprovedValue""=" & DicStatut(sta).ToString
                         Case "T"
-                            sqlUpdate &= ", U_TerminatedValue=" & DicStatut(sta).ToString
+                            sqlUpdate &= ", ""U_TerminatedValue""=" & DicStatut(sta).ToString
                     End Select
                 Next
                 SQLExec(sqlUpdate)
