@@ -118,6 +118,14 @@ Public Class LorriNoMetadataTests
     End Sub
 
     <Fact>
+    Public Sub CheckInstallWithoutUIApplicationCreatesAndWaitsForNoNotification()
+        SBOTools.SBOapp = Nothing
+        SBOTools.SBOcomp = NewDiCompany("MD_SANS_UI")
+        Assert.True(SBOTools.CheckInstall(WriteDefs(Defs), False))
+        Assert.True(SBOTools.UDTExists("IXVINOR_MDT"))
+    End Sub
+
+    <Fact>
     Public Sub ServiceContractsCheckInstallReadsItsFileBesideTheProgram()
         ConnectAddOn("MD_CONTRATS")
         Assert.True(SBOTools.DI.ServiceContracts.CheckInstall(False))

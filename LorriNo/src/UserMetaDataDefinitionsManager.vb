@@ -389,8 +389,9 @@ Partial Public Class SBOTools
                     Return False
                 End If
 
-                ' Skipped when nothing was created, because of the early returns above.
-                If pWaitForB1Notif Then WaitForB1Notif()
+                ' Skipped when nothing was created, because of the early returns above, and when no UI
+                ' application is attached to be notified.
+                If pWaitForB1Notif AndAlso SBOapp IsNot Nothing Then WaitForB1Notif()
 
                 Return True
 
