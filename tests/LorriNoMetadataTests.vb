@@ -128,6 +128,10 @@ Public Class LorriNoMetadataTests
     <Fact>
     Public Sub ServiceContractsCheckInstallReadsItsFileBesideTheProgram()
         ConnectAddOn("MD_CONTRATS")
+        ' Installation refusée : la table manque, la vérification rend False
+        AnswerConfirmation(False, 2)
+        Assert.False(SBOTools.DI.ServiceContracts.CheckInstall())
+        Application.DoEvents()
         Assert.True(SBOTools.DI.ServiceContracts.CheckInstall(False))
         For Each c As String In {"B1Version", "DraftValue", "FrozenValue", "ApprovedValue", "TerminatedValue"}
             Assert.True(SBOTools.UDFExists("OPT1_CTR_STATUS", c), c)

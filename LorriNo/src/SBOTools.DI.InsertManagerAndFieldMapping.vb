@@ -546,12 +546,14 @@ Partial Public Class SBOTools
 
                 CheckInstall = SBOTools.CheckInstall(My.Application.Info.DirectoryPath & "\" & "DI_ServiceContracts.o1umd", pAskUserConfirmation, pWaitForB1Notif, pUseB1ProgressBar, pUseB1StatusBar, pWinFormProgressBar, pWinFormLabel)
 
-                ' This runs whatever CheckInstall returned, so the table must already exist.
-                ' The insert happens only when the table is empty, which makes repeated calls
-                ' harmless.
+                ' This runs whatever CheckInstall returned, once the table exists (a refused
+                ' installation leaves it missing). The insert happens only when the table is
+                ' empty, which makes repeated calls harmless.
                 Dim RS As SAPquadaTec.Recordset = SBOTools.SBOcomp.GetBusinessObject(SAPquadaTec.BoObjectTypes.BoRecordset)
-                RS.DoQuery("SELECT 1 from ""@OPT1_CTR_STATUS"" ")
-                If RS.EoF Then RS.DoQuery("Insert into ""@OPT1_CTR_STATUS"" (""Code"", ""Name"") values ('1','1')")
+                If SBOTools.UDTExists("OPT1_CTR_STATUS") Then
+                    RS.DoQuery("SELECT 1 from ""@OPT1_CTR_STATUS"" ")
+                    If RS.EoF Then RS.DoQuery("Insert into ""@OPT1_CTR_STATUS"" (""Code"", ""Name"") values ('1','1')")
+                End If
                 If System.Runtime.InteropServices.Marshal.IsComObject(RS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(RS)
 
             End Function
