@@ -359,6 +359,9 @@ Public Class LorriNoDocsTests
         oDst.Lines.SetCurrentLine(0)
         Assert.Equal(2.0, oDst.Lines.Quantity)
         Assert.False(SBOTools.DI.Documents.CorrigeDocFromSource(oSrc, oDst))
+        ' La destination a une ligne de moins que la source
+        oDst.Lines.SetCurrentLine(1) : oDst.Lines.Delete()
+        Assert.True(SBOTools.DI.Documents.CorrigeDocFromSource(oSrc, oDst))
 
         ' Lignes spéciales : la source en a deux, la destination une seule (après la ligne 1)
         oSrc.SpecialLines.Add() : oSrc.SpecialLines.AfterLineNumber = 0 : oSrc.SpecialLines.LineText = "Note A"

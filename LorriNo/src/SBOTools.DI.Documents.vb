@@ -204,7 +204,7 @@ Partial Public Class SBOTools
                 AddLog("CorrigeDoc : Ligne #" & w_Line.ToString & " : DocSource.SetCurrentLine", 6)
                 w_LineSource.SetCurrentLine(w_Line)
                 AddLog("CorrigeDoc : Ligne #" & w_Line.ToString & " : DocDest.SetCurrentLine", 6)
-                w_LineDest.SetCurrentLine(w_LineDestNum)
+                If w_LineDestNum < w_LineDest.Count Then w_LineDest.SetCurrentLine(w_LineDestNum)
                 ' The destination index moves separately from the source. Destination lines whose
                 ' ItemCode (case-insensitive) differs from the source line are deleted until they
                 ' match. Delete shifts later lines up, so the index stays put and the line is
