@@ -359,9 +359,17 @@ Public Class LorriNoDocsTests
         oDst.Lines.SetCurrentLine(0)
         Assert.Equal(2.0, oDst.Lines.Quantity)
         Assert.False(SBOTools.DI.Documents.CorrigeDocFromSource(oSrc, oDst))
-        ' La destination a une ligne de moins que la source
+        ' La destination a une ligne de moins que la source, puis un autre article à la place de B :
+        ' la ligne B de la source est rajoutée, la ligne A reste
         oDst.Lines.SetCurrentLine(1) : oDst.Lines.Delete()
         Assert.True(SBOTools.DI.Documents.CorrigeDocFromSource(oSrc, oDst))
+        oDst.Lines.SetCurrentLine(1) : oDst.Lines.ItemCode = "X"
+        Assert.True(SBOTools.DI.Documents.CorrigeDocFromSource(oSrc, oDst))
+        Assert.Equal(2, oDst.Lines.Count)
+        oDst.Lines.SetCurrentLine(0)
+        Assert.Equal("A", oDst.Lines.ItemCode)
+        oDst.Lines.SetCurrentLine(1)
+        Assert.Equal("B", oDst.Lines.ItemCode)
 
         ' Lignes spéciales : la source en a deux, la destination une seule (après la ligne 1)
         oSrc.SpecialLines.Add() : oSrc.SpecialLines.AfterLineNumber = 0 : oSrc.SpecialLines.LineText = "Note A"

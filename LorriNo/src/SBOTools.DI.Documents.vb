@@ -208,7 +208,8 @@ Partial Public Class SBOTools
                 ' The destination index moves separately from the source. Destination lines whose
                 ' ItemCode (case-insensitive) differs from the source line are deleted until they
                 ' match. Delete shifts later lines up, so the index stays put and the line is
-                ' reselected.
+                ' reselected. When no destination line is left to match, a line is added for the
+                ' source line.
                 While w_LineDest.ItemCode.ToUpper <> w_LineSource.ItemCode.ToUpper AndAlso w_LineDestNum < w_LineDest.Count
                     AddLog("Suppr ligne " & w_LineDest.LineNum.ToString & " (VisOrder=" & w_LineDest.VisualOrder.ToString & _
                            ") ItemCodeSource=" & w_LineSource.ItemCode & ", ItemCodeDest=" & w_LineDest.ItemCode & ", Qte=" & w_LineDest.Quantity.ToString & _
@@ -226,6 +227,7 @@ Partial Public Class SBOTools
                     If w_LineDestNum < w_LineDest.Count Then w_LineDest.SetCurrentLine(w_LineDestNum)
                     w_ModifOnce = True
                 End While
+                If w_LineDestNum >= w_LineDest.Count Then w_LineDest.Add()
 
                 ' A sales tree parent gets restore mode when tree pricing is off and its
                 ' components are not hidden. Ingredient lines leave the flag unchanged, so they
