@@ -165,16 +165,16 @@ Partial Public Class SBOTools
 
 				Case Else
 
-					' Just for compatibility with older versions
-					xTCBD = LocalGetSetting(My.Application.Info.ProductName, "AuthSQL", "User", "")
-					If xTCBD = "" Then xTCBD = GlobalGetSetting(My.Application.Info.ProductName, "AuthSQL", "User", "", Nothing)
-
-					If xTCBD = "" AndAlso SBOcomp IsNot Nothing AndAlso SBOcomp.Connected Then
+					If SBOcomp IsNot Nothing AndAlso SBOcomp.Connected Then
 						If InitIXVINOR_SBOTSQL() = False Then
 							Throw New Exception("Echec de la création de la table IXVINOR_SBOTSQL : " & SBOcomp.GetLastErrorDescription)
 						End If
 						xTCBD = GetSelect("SELECT ""U_SQLLogin"" FROM ""@IXVINOR_SBOTSQL""")
 					End If
+
+					' Just for compatibility with older versions
+					If xTCBD = "" Then xTCBD = LocalGetSetting(My.Application.Info.ProductName, "AuthSQL", "User", "")
+					If xTCBD = "" Then xTCBD = GlobalGetSetting(My.Application.Info.ProductName, "AuthSQL", "User", "", Nothing)
 			End Select
 
 			Return xTCBD
