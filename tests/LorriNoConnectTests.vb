@@ -154,6 +154,11 @@ Public Class LorriNoConnectTests
                 Assert.Equal({"u" & mode.ToString(), "p" & mode.ToString()}, {SBOTools.SQLLogin, SBOTools.SQLPassword})
             Next
             Assert.NotEqual("pLocal_Registre", Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\LorriNo\AuthSQL").GetValue("Password"))
+            ' Auto : la table vide laisse lire l'ancien registre ; ce que l'utilisateur saisit ensuite est relu
+            SBOTools.SQLSaveMode = SBOTools.enSQLSaveMode.Auto
+            Assert.Equal({"uLocal_Registre", "pLocal_Registre"}, {SBOTools.SQLLogin, SBOTools.SQLPassword})
+            SBOTools.SQLLogin = "uAuto" : SBOTools.SQLPassword = "pAuto"
+            Assert.Equal({"uAuto", "pAuto"}, {SBOTools.SQLLogin, SBOTools.SQLPassword})
         Finally
             remet()
         End Try

@@ -217,17 +217,17 @@ Partial Public Class SBOTools
 					xTCBD = GetSelect("SELECT ""U_SQLPass"" FROM ""@IXVINOR_SBOTSQL""")
 					xKey = MD5(_K, False)
 				Case Else
-					' Just for compatibility with older versions
-					xTCBD = LocalGetSetting(My.Application.Info.ProductName, "AuthSQL", "Password", "")
-					If xTCBD = "" Then xTCBD = GlobalGetSetting(My.Application.Info.ProductName, "AuthSQL", "Password", "", Nothing)
-
-					If xTCBD = "" AndAlso SBOcomp IsNot Nothing AndAlso SBOcomp.Connected Then
+					If SBOcomp IsNot Nothing AndAlso SBOcomp.Connected Then
 						If InitIXVINOR_SBOTSQL() = False Then
 							MsgBox("Echec de la création de la table IXVINOR_SBOTSQL : " & SBOcomp.GetLastErrorDescription, MsgBoxStyle.Exclamation)
 						End If
 						xTCBD = GetSelect("SELECT ""U_SQLPass"" FROM ""@IXVINOR_SBOTSQL""")
-						xKey = MD5(_K, False)
+						If xTCBD <> "" Then xKey = MD5(_K, False)
 					End If
+
+					' Just for compatibility with older versions
+					If xTCBD = "" Then xTCBD = LocalGetSetting(My.Application.Info.ProductName, "AuthSQL", "Password", "")
+					If xTCBD = "" Then xTCBD = GlobalGetSetting(My.Application.Info.ProductName, "AuthSQL", "Password", "", Nothing)
 			End Select
 
 			Try
