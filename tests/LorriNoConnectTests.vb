@@ -115,6 +115,7 @@ Public Class LorriNoConnectTests
         Assert.NotEqual("mdpsql", SBOTools.GetSelect("SELECT ""U_SQLPass"" FROM ""@IXVINOR_SBOTSQL"""))
         Assert.Equal("mdpsql", SBOTools.SQLPassword)
         Assert.Equal("Provider=SQLNCLI11;Data Source=localhost;User ID=sa;Password=mdpsql;Initial Catalog=CNX_IDENT", SBOTools.GetConnectionString())
+        Assert.Equal("Provider=SQLNCLI11;Data Source=localhost;User ID=sa;Password=mdpsql;Initial Catalog=CNX_IDENT", SBOTools.GetConnectionStringOLEDB())
 
         Dim cn As ADODB.Connection = SBOTools.GetADOcnx()
         Assert.Same(cn, SBOTools.ADO.ADOcnSBO)

@@ -312,9 +312,9 @@ Partial Public Class SBOTools
 		End If
 
 		If SBOcomp.UseTrusted = False Then
-			Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
+			Return ADOTools.GetConnectionStringFromParameters(SBOcomp.Server, SBOcomp.DbServerType, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB)
 		End If
-		Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
+		Return ADOTools.GetConnectionStringFromParameters(SBOcomp.Server, SBOcomp.DbServerType, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB)
 
 	End Function
 
