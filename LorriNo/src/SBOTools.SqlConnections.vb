@@ -165,16 +165,16 @@ Partial Public Class SBOTools
 
 				Case Else
 
-					' Just for compatibility with older versions
-					xTCBD = LocalGetSetting(My.Application.Info.ProductName, "AuthSQL", "User", "")
-					If xTCBD = "" Then xTCBD = GlobalGetSetting(My.Application.Info.ProductName, "AuthSQL", "User", "", Nothing)
-
-					If xTCBD = "" AndAlso SBOcomp IsNot Nothing AndAlso SBOcomp.Connected Then
+					If SBOcomp IsNot Nothing AndAlso SBOcomp.Connected Then
 						If InitIXVINOR_SBOTSQL() = False Then
 							Throw New Exception("Echec de la création de la table IXVINOR_SBOTSQL : " & SBOcomp.GetLastErrorDescription)
 						End If
 						xTCBD = GetSelect("SELECT ""U_SQLLogin"" FROM ""@IXVINOR_SBOTSQL""")
 					End If
+
+					' Just for compatibility with older versions
+					If xTCBD = "" Then xTCBD = LocalGetSetting(My.Application.Info.ProductName, "AuthSQL", "User", "")
+					If xTCBD = "" Then xTCBD = GlobalGetSetting(My.Application.Info.ProductName, "AuthSQL", "User", "", Nothing)
 			End Select
 
 			Return xTCBD
@@ -217,17 +217,17 @@ Partial Public Class SBOTools
 					xTCBD = GetSelect("SELECT ""U_SQLPass"" FROM ""@IXVINOR_SBOTSQL""")
 					xKey = MD5(_K, False)
 				Case Else
-					' Just for compatibility with older versions
-					xTCBD = LocalGetSetting(My.Application.Info.ProductName, "AuthSQL", "Password", "")
-					If xTCBD = "" Then xTCBD = GlobalGetSetting(My.Application.Info.ProductName, "AuthSQL", "Password", "", Nothing)
-
-					If xTCBD = "" AndAlso SBOcomp IsNot Nothing AndAlso SBOcomp.Connected Then
+					If SBOcomp IsNot Nothing AndAlso SBOcomp.Connected Then
 						If InitIXVINOR_SBOTSQL() = False Then
 							MsgBox("Echec de la création de la table IXVINOR_SBOTSQL : " & SBOcomp.GetLastErrorDescription, MsgBoxStyle.Exclamation)
 						End If
 						xTCBD = GetSelect("SELECT ""U_SQLPass"" FROM ""@IXVINOR_SBOTSQL""")
-						xKey = MD5(_K, False)
+						If xTCBD <> "" Then xKey = MD5(_K, False)
 					End If
+
+					' Just for compatibility with older versions
+					If xTCBD = "" Then xTCBD = LocalGetSetting(My.Application.Info.ProductName, "AuthSQL", "Password", "")
+					If xTCBD = "" Then xTCBD = GlobalGetSetting(My.Application.Info.ProductName, "AuthSQL", "Password", "", Nothing)
 			End Select
 
 			Try
@@ -312,9 +312,9 @@ Partial Public Class SBOTools
 		End If
 
 		If SBOcomp.UseTrusted = False Then
-			Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
+			Return ADOTools.GetConnectionStringFromParameters(SBOcomp.Server, SBOcomp.DbServerType, SQLLogin, SQLPassword, SBOcomp.UseTrusted, SBOcomp.CompanyDB)
 		End If
-		Return ADONETTools.GetConnectionStringFromParameters(GetType(System.Data.Odbc.OdbcConnection), SBOcomp.Server, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB, ADONETTools.en_DataServerTypes.MSSQL2012)
+		Return ADOTools.GetConnectionStringFromParameters(SBOcomp.Server, SBOcomp.DbServerType, "", "", SBOcomp.UseTrusted, SBOcomp.CompanyDB)
 
 	End Function
 
