@@ -335,8 +335,9 @@ Public Class ObsaTixToolsTests
             DataGridViewTools.SearchAndReplace(g, DataGridViewTools.enSelectionLignes.Toutes, "Code", "B", "C")
             g.Rows(0).Selected = True
             DataGridViewTools.DeleteSelectedRows(g)
+            g.Rows.Add("D")
             Dim dt As DataTable = DataGridViewTools.DGVToDataTable(g)
-            Assert.Equal(";0,00|C;5", String.Join("|", dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ";" & r(1))))
+            Assert.Equal(";0,00|C;5|D;", String.Join("|", dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ";" & r(1))))
             Assert.Equal("Quantité", dt.Columns("Qte").Caption)
         End Using
     End Sub

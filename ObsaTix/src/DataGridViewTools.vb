@@ -261,7 +261,7 @@ Public Class DataGridViewTools
                 If _row.IsNewRow Then Continue For ' ligne de saisie vide : non exportée
                 Dim _drNewRow As DataRow = _dt.NewRow
                 For Each _column As DataColumn In _dt.Columns
-                    _drNewRow(_column.ColumnName) = _row.Cells(_column.ColumnName).Value
+                    _drNewRow(_column.ColumnName) = If(_row.Cells(_column.ColumnName).Value, DBNull.Value)
                 Next
                 _dt.Rows.Add(_drNewRow)
             Next
