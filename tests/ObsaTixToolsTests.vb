@@ -339,6 +339,8 @@ Public Class ObsaTixToolsTests
             Dim dt As DataTable = DataGridViewTools.DGVToDataTable(g)
             Assert.Equal(";0,00|C;5|D;", String.Join("|", dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ";" & r(1))))
             Assert.Equal("Quantité", dt.Columns("Qte").Caption)
+            DataGridViewTools.SearchAndReplace(g, DataGridViewTools.enSelectionLignes.Toutes, "Qte", "", "7", DataGridViewTools.enTypeRemplace.RemplaceDansTexte)
+            Assert.Equal("7|7|7", String.Join("|", g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value)))
         End Using
     End Sub
 

@@ -28,7 +28,7 @@ Public Class DataGridViewTools
 
     ''' <summary>
     ''' An empty column name applies the change to every column. An empty search matches every cell,
-    ''' including cells with no value.
+    ''' including cells with no value, and replaces the whole cell in either mode.
     ''' </summary>
     Public Shared Sub SearchAndReplace(ByVal pDG As DataGridView, ByVal pSelectionLignes As enSelectionLignes, ByVal pSelectionColonne As String, ByVal pRecherche As String, ByVal pRemplace As String, Optional pMethodeRemplace As enTypeRemplace = enTypeRemplace.RemplaceContenuCelluleEntier)
         Dim pToWorkOn As IEnumerable
@@ -42,7 +42,7 @@ Public Class DataGridViewTools
                 If pSelectionColonne = "" OrElse oCell.OwningColumn.Name = pSelectionColonne Then
                     ' The match is case-sensitive, so "abc" does not match "ABC".
                     If pRecherche = "" OrElse (Not oCell.Value Is Nothing AndAlso oCell.Value.ToString.IndexOf(pRecherche) >= 0) Then
-                        If pMethodeRemplace = enTypeRemplace.RemplaceContenuCelluleEntier Then
+                        If pMethodeRemplace = enTypeRemplace.RemplaceContenuCelluleEntier OrElse pRecherche = "" Then
                             ' Whole-cell mode writes the replacement string whatever the column's
                             ' value type.
                             oCell.Value = pRemplace
