@@ -367,6 +367,17 @@ Public Class ObsaTixToolsTests
             Assert.Equal(1, refus)
             Assert.Equal(4, g.Rows.Count)
         End Using
+        ' Colonne combo liée à une table valeur/libellé seulement : le libellé collé donne la valeur
+        Using f As New Form, g As New DataGridView, tb As New DataTable
+            tb.Columns.Add("Code") : tb.Columns.Add("Nom")
+            tb.Rows.Add("01", "Central") : tb.Rows.Add("02", "Annexe")
+            f.Controls.Add(g)
+            g.Columns.Add(New DataGridViewComboBoxColumn With {.Name = "Whs", .DataSource = tb, .ValueMember = "Code", .DisplayMember = "Nom"})
+            g.Rows(0).Cells(0).Selected = True
+            Clipboard.SetText("1" & vbTab & "Annexe")
+            DataGridViewTools.ClipBoardTools.InsertBeforeSelectedRow(g)
+            Assert.Equal("02", g.Rows(0).Cells(0).Value)
+        End Using
     End Sub
 
     <Fact>

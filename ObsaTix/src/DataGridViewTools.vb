@@ -191,10 +191,10 @@ Public Class DataGridViewTools
                             Dim vNbItems As Integer = oCB.Items.Count
                             Dim vIdxItem As Integer = 0
                             Dim vToFind As String = rowsplits(vIdxField)
-                            ' For data-bound items the text may match any of the first four item
-                            ' columns. The cell value is always taken from column 0.
+                            ' For data-bound items the text may match any of the first four (or
+                            ' fewer) item columns. The cell value is always taken from column 0.
                             If vNbItems > 0 AndAlso oCB.Items(0).GetType Is GetType(DataRowView) Then
-                                While (vIdxItem < vNbItems AndAlso CType(oCB.Items(vIdxItem), DataRowView)(0).ToString <> vToFind AndAlso CType(oCB.Items(vIdxItem), DataRowView)(1).ToString <> vToFind AndAlso CType(oCB.Items(vIdxItem), DataRowView)(2).ToString <> vToFind AndAlso CType(oCB.Items(vIdxItem), DataRowView)(3).ToString <> vToFind)
+                                While (vIdxItem < vNbItems AndAlso Not Enumerable.Range(0, Math.Min(4, CType(oCB.Items(vIdxItem), DataRowView).Row.Table.Columns.Count)).Any(Function(iCol) CType(oCB.Items(vIdxItem), DataRowView)(iCol).ToString = vToFind))
                                     vIdxItem += 1
                                 End While
                                 If vIdxItem < vNbItems Then
