@@ -53,6 +53,8 @@ Public Class ObsaTixToolsTests
                      ADONETTools.GetConnectionStringFromParameters(GetType(SqlClient.SqlConnection), "srv", "u", "p", False, "SBO"))
         Assert.StartsWith("Driver={SQL Server Native Client 10.0};Server=srv;Database=SBO;Uid=u;Pwd=p;",
                           ADONETTools.GetConnectionStringFromParameters(GetType(OdbcConnection), "srv", "u", "p", False, "SBO", ADONETTools.en_DataServerTypes.MSSQL2008))
+        Assert.Equal("Driver={SQL Server Native Client 11.0};Server=srv;Uid=u;Pwd=p;MARS_Connection=YES;MultipleActiveResultSets=True;",
+                     ADONETTools.GetConnectionStringFromParameters(GetType(OdbcConnection), "srv", "u", "p", False))
     End Sub
 
     <Fact>

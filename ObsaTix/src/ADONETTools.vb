@@ -116,9 +116,12 @@ Public Class ADONETTools
 						Throw New Exception("ADOTools.GetConnectionStringFromParameters : Le type de serveur '" & pServerType.ToString & "'n'est pas géré.")
 				End Select
 				lCnxStr = lCnxStr.Replace("$[SERVER]", lServerName)
-				' For ODBC, the database is added only when its name is neither Nothing nor empty.
+				' For ODBC, the database is added only when its name is neither Nothing nor empty;
+				' otherwise the SQL Server templates' database attribute is dropped.
 				If Not String.IsNullOrEmpty(lDBName) Then
 					lCnxStr = (lCnxStr & ";" & lCatalogue).Replace("$[DB]", lDBName)
+				Else
+					lCnxStr = lCnxStr.Replace("Database=$[DB];", "")
 				End If
 				' With Windows authentication the SQL Server templates hold no login placeholders; the
 				' HANA one always does.
