@@ -53,6 +53,8 @@ Public Class ObsaTixToolsTests
                      ADONETTools.GetConnectionStringFromParameters(GetType(SqlClient.SqlConnection), "srv", "u", "p", False, "SBO"))
         Assert.StartsWith("Driver={SQL Server Native Client 10.0};Server=srv;Database=SBO;Uid=u;Pwd=p;",
                           ADONETTools.GetConnectionStringFromParameters(GetType(OdbcConnection), "srv", "u", "p", False, "SBO", ADONETTools.en_DataServerTypes.MSSQL2008))
+        Assert.Equal("Driver={SQL Server Native Client 11.0};Server=srv;Uid=u;Pwd=p;MARS_Connection=YES;MultipleActiveResultSets=True;",
+                     ADONETTools.GetConnectionStringFromParameters(GetType(OdbcConnection), "srv", "u", "p", False))
     End Sub
 
     <Fact>
@@ -335,9 +337,12 @@ Public Class ObsaTixToolsTests
             DataGridViewTools.SearchAndReplace(g, DataGridViewTools.enSelectionLignes.Toutes, "Code", "B", "C")
             g.Rows(0).Selected = True
             DataGridViewTools.DeleteSelectedRows(g)
+            g.Rows.Add("D")
             Dim dt As DataTable = DataGridViewTools.DGVToDataTable(g)
-            Assert.Equal(";0,00|C;5", String.Join("|", dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ";" & r(1))))
+            Assert.Equal(";0,00|C;5|D;", String.Join("|", dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ";" & r(1))))
             Assert.Equal("Quantité", dt.Columns("Qte").Caption)
+            DataGridViewTools.SearchAndReplace(g, DataGridViewTools.enSelectionLignes.Toutes, "Qte", "", "7", DataGridViewTools.enTypeRemplace.RemplaceDansTexte)
+            Assert.Equal("7|7|7", String.Join("|", g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value)))
         End Using
     End Sub
 
@@ -363,6 +368,17 @@ Public Class ObsaTixToolsTests
             DataGridViewTools.ClipBoardTools.InsertBeforeSelectedRow(g)
             Assert.Equal(1, refus)
             Assert.Equal(4, g.Rows.Count)
+        End Using
+        ' Colonne combo liée à une table valeur/libellé seulement : le libellé collé donne la valeur
+        Using f As New Form, g As New DataGridView, tb As New DataTable
+            tb.Columns.Add("Code") : tb.Columns.Add("Nom")
+            tb.Rows.Add("01", "Central") : tb.Rows.Add("02", "Annexe")
+            f.Controls.Add(g)
+            g.Columns.Add(New DataGridViewComboBoxColumn With {.Name = "Whs", .DataSource = tb, .ValueMember = "Code", .DisplayMember = "Nom"})
+            g.Rows(0).Cells(0).Selected = True
+            Clipboard.SetText("1" & vbTab & "Annexe")
+            DataGridViewTools.ClipBoardTools.InsertBeforeSelectedRow(g)
+            Assert.Equal("02", g.Rows(0).Cells(0).Value)
         End Using
     End Sub
 

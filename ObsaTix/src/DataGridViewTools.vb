@@ -28,7 +28,7 @@ Public Class DataGridViewTools
 
     ''' <summary>
     ''' An empty column name applies the change to every column. An empty search matches every cell,
-    ''' including cells with no value.
+    ''' including cells with no value, and replaces the whole cell in either mode.
     ''' </summary>
     Public Shared Sub SearchAndReplace(ByVal pDG As DataGridView, ByVal pSelectionLignes As enSelectionLignes, ByVal pSelectionColonne As String, ByVal pRecherche As String, ByVal pRemplace As String, Optional pMethodeRemplace As enTypeRemplace = enTypeRemplace.RemplaceContenuCelluleEntier)
         Dim pToWorkOn As IEnumerable
@@ -42,7 +42,7 @@ Public Class DataGridViewTools
                 If pSelectionColonne = "" OrElse oCell.OwningColumn.Name = pSelectionColonne Then
                     ' The match is case-sensitive, so "abc" does not match "ABC".
                     If pRecherche = "" OrElse (Not oCell.Value Is Nothing AndAlso oCell.Value.ToString.IndexOf(pRecherche) >= 0) Then
-                        If pMethodeRemplace = enTypeRemplace.RemplaceContenuCelluleEntier Then
+                        If pMethodeRemplace = enTypeRemplace.RemplaceContenuCelluleEntier OrElse pRecherche = "" Then
                             ' Whole-cell mode writes the replacement string whatever the column's
                             ' value type.
                             oCell.Value = pRemplace
@@ -191,10 +191,10 @@ Public Class DataGridViewTools
                             Dim vNbItems As Integer = oCB.Items.Count
                             Dim vIdxItem As Integer = 0
                             Dim vToFind As String = rowsplits(vIdxField)
-                            ' For data-bound items the text may match any of the first four item
-                            ' columns. The cell value is always taken from column 0.
+                            ' For data-bound items the text may match any of the first four (or
+                            ' fewer) item columns. The cell value is always taken from column 0.
                             If vNbItems > 0 AndAlso oCB.Items(0).GetType Is GetType(DataRowView) Then
-                                While (vIdxItem < vNbItems AndAlso CType(oCB.Items(vIdxItem), DataRowView)(0).ToString <> vToFind AndAlso CType(oCB.Items(vIdxItem), DataRowView)(1).ToString <> vToFind AndAlso CType(oCB.Items(vIdxItem), DataRowView)(2).ToString <> vToFind AndAlso CType(oCB.Items(vIdxItem), DataRowView)(3).ToString <> vToFind)
+                                While (vIdxItem < vNbItems AndAlso Not Enumerable.Range(0, Math.Min(4, CType(oCB.Items(vIdxItem), DataRowView).Row.Table.Columns.Count)).Any(Function(iCol) CType(oCB.Items(vIdxItem), DataRowView)(iCol).ToString = vToFind))
                                     vIdxItem += 1
                                 End While
                                 If vIdxItem < vNbItems Then
@@ -261,7 +261,7 @@ Public Class DataGridViewTools
                 If _row.IsNewRow Then Continue For ' ligne de saisie vide : non exportée
                 Dim _drNewRow As DataRow = _dt.NewRow
                 For Each _column As DataColumn In _dt.Columns
-                    _drNewRow(_column.ColumnName) = _row.Cells(_column.ColumnName).Value
+                    _drNewRow(_column.ColumnName) = If(_row.Cells(_column.ColumnName).Value, DBNull.Value)
                 Next
                 _dt.Rows.Add(_drNewRow)
             Next
