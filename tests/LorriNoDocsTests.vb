@@ -132,6 +132,14 @@ Public Class LorriNoDocsTests
         SBOTools.SQLExec("INSERT INTO ONNM VALUES ('190', 1, NULL)")
         Assert.True(SBOTools.CorrectServiceContractNextKey())
         Assert.Equal((CInt(sId) + 1).ToString, SBOTools.GetSelect("SELECT AutoKey FROM ONNM WHERE ObjectCode = '190'"))
+
+        ' Un délinkage refusé par la mise à jour n'empêche pas le suivant
+        SBOTools.SQLExec("CREATE TRIGGER refus BEFORE UPDATE ON OCTR BEGIN SELECT RAISE(ABORT, 'refus'); END")
+        Assert.False(SBOTools.UnLinkServiceContract(sId))
+        SBOTools.SQLExec("DROP TRIGGER refus")
+        Assert.True(SBOTools.UnLinkServiceContract(sId), SBOTools.LastErrorString)
+        Assert.True(SBOTools.ReLinkServiceContract(sId), SBOTools.LastErrorString)
+        Assert.Equal(0, SBOTools.colBackupLinkServiceContract.Count)
     End Sub
 
     <Fact>

@@ -422,6 +422,8 @@ Partial Public Class SBOTools
         End If
 
         ' AU TRAVAIL
+        ' A backup left by an earlier call whose update failed is replaced rather than added twice.
+        If colBackupLinkServiceContract.Contains(pContractID.ToString()) Then colBackupLinkServiceContract.Remove(pContractID.ToString())
         colBackupLinkServiceContract.Add(structBackupServiceContract, pContractID.ToString()) ' Ajout du contrat à la collection pour traitement ultérieur
 
         ' The type and the item group of every line must be set before Update. oItemGroupsDeLink
