@@ -247,6 +247,14 @@ Public Class LorriNoDocsTests
         Dim oLog As StreamWriter = Journal()
         Assert.True(SBOTools.CompareSboObjectFromAnother(oA, oB, "Items", excl, oLog, oSrc, oDst, oRev), Texte(oLog))
         Assert.False(SBOTools.CompareSboObjectFromAnother(oA, oB, "Items", excl))
+
+        ' "Article A" n'est pas dans la table source : différence signalée, erreur de copie
+        Dim oA2 As Items = oComp.GetBusinessObject(BoObjectTypes.oItems)
+        oA2.GetByKey("A")
+        Dim oNom As New Hashtable From {{"ItemName", New Hashtable}}
+        oLog = Journal()
+        Assert.False(SBOTools.CompareSboObjectFromAnother(oA, oA2, "Items", excl, oLog, oNom, oNom, oNom))
+        Assert.Contains("ItemName;;Index introuvable", Texte(oLog))
     End Sub
 
     <Fact>
