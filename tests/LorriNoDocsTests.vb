@@ -255,6 +255,9 @@ Public Class LorriNoDocsTests
         oLog = Journal()
         Assert.False(SBOTools.CompareSboObjectFromAnother(oA, oA2, "Items", excl, oLog, oNom, oNom, oNom))
         Assert.Contains("ItemName;;Index introuvable", Texte(oLog))
+        SBOTools.LastErrorNum = 0
+        SBOTools.UpdateSboObjectFromAnother(oA, oA2, "Items", excl, Nothing, False, oNom, oNom)
+        Assert.Equal(-1, SBOTools.LastErrorNum)
     End Sub
 
     <Fact>

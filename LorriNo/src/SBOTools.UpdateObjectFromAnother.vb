@@ -222,7 +222,7 @@ Partial Public Class SBOTools
                                     ' the destination table. Both tables are keyed by the property
                                     ' name in the concordance hashtables.
                                     LibValue = MemberPropertyEnu1(clePart)
-                                    objIndexDst = MemberPropertyEnu2(LibValue.ToString)
+                                    objIndexDst = If(LibValue Is Nothing, Nothing, MemberPropertyEnu2(LibValue.ToString))
                                     If objIndexDst Is Nothing Then
                                         ' "Index" is used as a marker message. The handler below
                                         ' turns it into a message that names the property.
