@@ -258,6 +258,16 @@ Public Class LorriNoDocsTests
         SBOTools.LastErrorNum = 0
         SBOTools.UpdateSboObjectFromAnother(oA, oA2, "Items", excl, Nothing, False, oNom, oNom)
         Assert.Equal(-1, SBOTools.LastErrorNum)
+        ' En ligne : "EUR" se traduit en 1 alors que la destination est vide, "USD" n'est pas dans la table source
+        Dim oDevSrc As New Hashtable From {{"Currency", New Hashtable From {{"EUR", "Euro"}}}}
+        Dim oDevDst As New Hashtable From {{"Currency", New Hashtable From {{"Euro", 1}}}}
+        Dim oDevRev As New Hashtable From {{"Currency", New Hashtable From {{"1", "Euro"}}}}
+        For Each sDevise As String In {"EUR", "USD"}
+            oA.PriceList.SetCurrentLine(0) : oA.PriceList.Currency = sDevise
+            oLog = Journal()
+            Assert.False(SBOTools.CompareSboObjectFromAnother(oA, oA2, "Items", excl, oLog, oDevSrc, oDevDst, oDevRev), sDevise)
+            Assert.Contains("Currency (Ligne 1)", Texte(oLog))
+        Next
     End Sub
 
     <Fact>

@@ -223,9 +223,9 @@ Partial Public Class SBOTools
                                             oValueForAValueSBORef = oIndexSrc(oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectSource, Nothing).ToString)
                                             oValueForAValueSBODest = oIndexActuelInvert(oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectDest, Nothing).ToString)
 
-                                            oValueIndexActuel = oIndexActuel(oValueForAValueSBORef)
+                                            oValueIndexActuel = If(oValueForAValueSBORef Is Nothing, Nothing, oIndexActuel(oValueForAValueSBORef))
                                             If oValueIndexActuel IsNot Nothing Then
-                                                If oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectDest, Nothing).ToString <> oValueIndexActuel Then
+                                                If oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectDest, Nothing).ToString <> oValueIndexActuel.ToString Then
                                                     If Not ofileLog Is Nothing Then
                                                         ofileLog.WriteLine(oPi.Name & " (Ligne " & i.ToString & ");'" & oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectSource, Nothing).ToString & "'(" & oValueForAValueSBORef & ");'" & oType.GetInterface("I" & pTypeObjSBO).GetProperty(oPi.Name).GetValue(pObjectDest, Nothing).ToString.Replace(vbCr, " ") & "'(" & oValueForAValueSBODest & ")")
                                                         sRet = False
@@ -235,7 +235,7 @@ Partial Public Class SBOTools
                                                 End If
                                             Else
                                                 If Not ofileLog Is Nothing Then
-                                                    ofileLog.WriteLine(oPi.Name & " (Ligne " & i.ToString & ");" & oValueForAValueSBORef.ToString & ";Index introuvable (Valeur Actuelle : " & oValueForAValueSBODest & ");'")
+                                                    ofileLog.WriteLine(oPi.Name & " (Ligne " & i.ToString & ");" & oValueForAValueSBORef & ";Index introuvable (Valeur Actuelle : " & oValueForAValueSBODest & ");'")
                                                     sRet = False
                                                 Else
                                                     Return False
