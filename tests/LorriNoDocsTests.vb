@@ -268,6 +268,9 @@ Public Class LorriNoDocsTests
             Assert.False(SBOTools.CompareSboObjectFromAnother(oA, oA2, "Items", excl, oLog, oDevSrc, oDevDst, oDevRev), sDevise)
             Assert.Contains("Currency (Ligne 1)", Texte(oLog))
         Next
+        SBOTools.LastErrorNum = 0
+        SBOTools.UpdateSboObjectFromAnother(oA, oA2, "Items", excl, Nothing, False, oDevSrc, oDevDst)
+        Assert.Equal(-1, SBOTools.LastErrorNum)
     End Sub
 
     <Fact>

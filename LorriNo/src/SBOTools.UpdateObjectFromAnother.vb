@@ -334,7 +334,7 @@ Partial Public Class SBOTools
 
                                         If pinfoProperty.GetValue(pObjectSource, Nothing).ToString <> "" Then
                                             LibValue = MemberPropertyEnu1(pinfoProperty.GetValue(pObjectSource, Nothing).ToString)
-                                            objIndexDst = MemberPropertyEnu2(LibValue.ToString)
+                                            objIndexDst = If(LibValue Is Nothing, Nothing, MemberPropertyEnu2(LibValue.ToString))
                                             If objIndexDst Is Nothing Then
                                                 Throw New Exception("Index")
                                             End If
