@@ -132,6 +132,14 @@ Public Class LorriNoDocsTests
         SBOTools.SQLExec("INSERT INTO ONNM VALUES ('190', 1, NULL)")
         Assert.True(SBOTools.CorrectServiceContractNextKey())
         Assert.Equal((CInt(sId) + 1).ToString, SBOTools.GetSelect("SELECT AutoKey FROM ONNM WHERE ObjectCode = '190'"))
+
+        ' Un délinkage refusé par la mise à jour n'empêche pas le suivant
+        SBOTools.SQLExec("CREATE TRIGGER refus BEFORE UPDATE ON OCTR BEGIN SELECT RAISE(ABORT, 'refus'); END")
+        Assert.False(SBOTools.UnLinkServiceContract(sId))
+        SBOTools.SQLExec("DROP TRIGGER refus")
+        Assert.True(SBOTools.UnLinkServiceContract(sId), SBOTools.LastErrorString)
+        Assert.True(SBOTools.ReLinkServiceContract(sId), SBOTools.LastErrorString)
+        Assert.Equal(0, SBOTools.colBackupLinkServiceContract.Count)
     End Sub
 
     <Fact>
@@ -239,6 +247,30 @@ Public Class LorriNoDocsTests
         Dim oLog As StreamWriter = Journal()
         Assert.True(SBOTools.CompareSboObjectFromAnother(oA, oB, "Items", excl, oLog, oSrc, oDst, oRev), Texte(oLog))
         Assert.False(SBOTools.CompareSboObjectFromAnother(oA, oB, "Items", excl))
+
+        ' "Article A" n'est pas dans la table source : différence signalée, erreur de copie
+        Dim oA2 As Items = oComp.GetBusinessObject(BoObjectTypes.oItems)
+        oA2.GetByKey("A")
+        Dim oNom As New Hashtable From {{"ItemName", New Hashtable}}
+        oLog = Journal()
+        Assert.False(SBOTools.CompareSboObjectFromAnother(oA, oA2, "Items", excl, oLog, oNom, oNom, oNom))
+        Assert.Contains("ItemName;;Index introuvable", Texte(oLog))
+        SBOTools.LastErrorNum = 0
+        SBOTools.UpdateSboObjectFromAnother(oA, oA2, "Items", excl, Nothing, False, oNom, oNom)
+        Assert.Equal(-1, SBOTools.LastErrorNum)
+        ' En ligne : "EUR" se traduit en 1 alors que la destination est vide, "USD" n'est pas dans la table source
+        Dim oDevSrc As New Hashtable From {{"Currency", New Hashtable From {{"EUR", "Euro"}}}}
+        Dim oDevDst As New Hashtable From {{"Currency", New Hashtable From {{"Euro", 1}}}}
+        Dim oDevRev As New Hashtable From {{"Currency", New Hashtable From {{"1", "Euro"}}}}
+        For Each sDevise As String In {"EUR", "USD"}
+            oA.PriceList.SetCurrentLine(0) : oA.PriceList.Currency = sDevise
+            oLog = Journal()
+            Assert.False(SBOTools.CompareSboObjectFromAnother(oA, oA2, "Items", excl, oLog, oDevSrc, oDevDst, oDevRev), sDevise)
+            Assert.Contains("Currency (Ligne 1)", Texte(oLog))
+        Next
+        SBOTools.LastErrorNum = 0
+        SBOTools.UpdateSboObjectFromAnother(oA, oA2, "Items", excl, Nothing, False, oDevSrc, oDevDst)
+        Assert.Equal(-1, SBOTools.LastErrorNum)
     End Sub
 
     <Fact>
