@@ -227,6 +227,14 @@ Public Class ObsaTixToolsTests
         Assert.Equal(3L, ADOTools.GetSelect(cn, "SELECT COUNT(*) FROM ITM1"))
         Assert.Equal(15.0, CDbl(ADOTools.GetSelect(cn, "SELECT Price FROM ITM1 WHERE ItemCode = 'A1'")))
         Assert.Equal("20250131", ADOTools.GetSelect(cn, "SELECT CAST(MajLe AS TEXT) FROM ITM1 WHERE ItemCode = 'C3'"))
+
+        ' A run stopped on request ends its transaction, so the next run can open its own.
+        Assert.True(ADOTools.DataTableToDB_AskToStop())
+        ADOTools.DataTableToDB(dt, cn, pKeyFieldForDeleteByRowOrUpdate:="ItemCode,PriceList", pUseTransaction:=True, pUseUpdate:=True)
+        Assert.Equal("Ok", ADOTools.DataTableToDB_ResultOfStopRequest)
+        dt.Rows(0)("Price") = 20
+        ADOTools.DataTableToDB(dt, cn, pKeyFieldForDeleteByRowOrUpdate:="ItemCode,PriceList", pUseTransaction:=True, pUseUpdate:=True)
+        Assert.Equal(20.0, CDbl(ADOTools.GetSelect(cn, "SELECT Price FROM ITM1 WHERE ItemCode = 'A1'")))
     End Sub
 
     <Fact>

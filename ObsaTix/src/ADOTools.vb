@@ -2459,6 +2459,13 @@ Err_:
                 If _DataTableToDB_StopAsked = True Then
                     If DataTableToDB_StopAllowed Then
                         'Si possible d'arreter : on arrete
+                        ' The pending background statement ends first, then the recordset is
+                        ' closed and the transaction rolled back, as a failed run does.
+                        Do While Background_Execute_Return = enBackground_Execute_Return.Running
+                            System.Windows.Forms.Application.DoEvents()
+                        Loop
+                        Tb.Close()
+                        If pUseTransaction Then pADOcn.Execute("ROLLBACK TRANSACTION")
                         DataTableToDB_ResultOfStopRequest = "Ok"
                         _DataTableToDB_IsRunning = False
                         _DataTableToDB_StopAsked = False
